@@ -1,0 +1,764 @@
+Partial Public Module COMModuleGlobals
+
+#Region "Globale Enume-Menüs"
+    ''' <summary>
+    ''' One code per user action, grouped by menu or dialog. A member without "=" takes the value of
+    ''' the member above it plus one, in source order, across blank and comment lines. Visual Basic
+    ''' accepts several members with the same value, and ToString on such a value may return either
+    ''' name.
+    ''' </summary>
+    Public Enum FKT
+        HILFE = 10
+
+        '---Kundenverwaltung---
+        KUNDENVERWALTUNG_LIZENZEN = 6500
+        ''' <summary>
+        ''' Implicit numbering gives 6501 here and 6502 for ANGEBOT.
+        ''' </summary>
+        KUNDENVERWALTUNG_EMAIL
+        KUNDENVERWALTUNG_ANGEBOT
+        KUNDENVERWALTUNG_ANGEBOTANZEIGEN = 6522
+        ''' <summary>
+        ''' Explicit 6503 makes the next members 6504 and 6505, and AESABRECHNUNG below becomes
+        ''' 6506. Inserting a member in this chain shifts every implicit value after it.
+        ''' </summary>
+        KUNDENVERWALTUNG_AENDERUNGENSPEICHERN = 6503
+        KUNDENVERWALTUNG_PROTOKOLL
+        KUNDENVERWALTUNG_AUTHCODE
+
+        ''' <summary>
+        ''' Follows AUTHCODE across the blank line, so this is 6506.
+        ''' </summary>
+        KUNDENVERWALTUNG_AESABRECHNUNG
+        ''' <summary>
+        ''' These two are 6541 and 6542, beside DUBLETTENSUCHE at 6540.
+        ''' </summary>
+        KUNDENVERWALTUNG_AESPROFORMAABRECHNUNG = 6541
+        KUNDENVERWALTUNG_AESSAMMELABRECHNUNG
+
+        KUNDENVERWALTUNG_RECHNUNG = 6507
+        ''' <summary>
+        ''' Takes 6508, which fits in the gap before AKTIVIERUNGSLISTE at 6511.
+        ''' </summary>
+        KUNDENVERWALTUNG_RECHNUNGAUSANGEBOT
+        KUNDENVERWALTUNG_RECHNUNGANZEIGEN = 6527
+        ''' <summary>
+        ''' These two are 6528 and 6529.
+        ''' </summary>
+        KUNDENVERWALTUNG_RECHNUNG_OPOS
+        KUNDENVERWALTUNG_RECHNUNGEN_WARTUNG
+
+        KUNDENVERWALTUNG_AKTIVIERUNGSLISTE = 6511
+        KUNDENVERWALTUNG_AKTIVIERUNG
+        KUNDENVERWALTUNG_AESUSER = 6515
+        ''' <summary>
+        ''' Source order decides implicit values: these become 6513 and 6514, below AESUSER (6515)
+        ''' declared above them.
+        ''' </summary>
+        KUNDENVERWALTUNG_AKTIVIERUNGSLISTEAKTUELL = 6513
+        KUNDENVERWALTUNG_AKTIVIERUNGSLISTENURNEU
+        KUNDENVERWALTUNG_BRIEF = 6520
+        KUNDENVERWALTUNG_DUBLETTENSUCHE = 6540
+        KUNDENVERWALTUNG_ALSKUNDEUEBERNEHMEN = 6581
+
+        '-----Lizenzverwaltung-----
+        LIZENZVERWALTUNG_LIZENZSENDEN = 4300
+        ''' <summary>
+        ''' Licence codes run from 4300 to 4306.
+        ''' </summary>
+        LIZENZVERWALTUNG_LIZENZKOPIEREN
+        LIZENZVERWALTUNG_LIZENZERSTELLEN
+        LIZENZVERWALTUNG_LIZENZSUCHEN
+        LIZENZVERWALTUNG_USERANLEGEN
+        LIZENZVERWALTUNG_BEXKEY
+        LIZENZVERWALTUNG_FAWKEY
+
+        '----Formularmenü-----
+        FORMULAR_LOADFAVORITMIN = 100000
+        FORMULAR_LOADFAVORITMAX = 100100
+        ''' <summary>
+        ''' Has the same value as RECHNUNGEN_PROTOKOLL (110000).
+        ''' </summary>
+        FORMULAR_LOADEMPFAENGERSTAMM = 110000
+        FORMULAR_DATEI = 4000
+        FORMULAR_NEU = 4009
+        FORMULAR_AENDERN = 4011
+        FORMULAR_SPEICHERN = 4010
+        FORMULAR_SPEICHERNUNTER = 4015
+        FORMULAR_SPEICHERNSTANDARD = 4020
+        FORMULAR_LOESCHENSTANDARD = 4021
+        FORMULAR_SPEICHERNALSXML = 4030
+        FORMULAR_DRUCKENMENU = 4040
+        FORMULAR_VERWALTUNG = 4050
+
+        FORMULAR_BEARBEITEN = 4100
+        FORMULAR_INPUTUNDO = 4016
+        ''' <summary>
+        ''' INPUTUNDO and INPUTREDO are 4016 and 4017, between SPEICHERNUNTER (4015) and
+        ''' SPEICHERNSTANDARD (4020).
+        ''' </summary>
+        FORMULAR_INPUTREDO
+        FORMULAR_UNDO = 4110
+        FORMULAR_AUSSCHNEIDEN = 4120
+        FORMULAR_KOPIEREN = 4125
+        FORMULAR_EINFUEGEN = 4130
+        FORMULAR_MARKIERTESFELDLOESCHEN = 4140
+        FORMULAR_ALLESMARKIEREN = 4145
+        FORMULAR_SUCHEN = 4155
+        FORMULAR_ERSETZEN = 4160
+        FORMULAR_TEXTBAUSTEINEINFUEGEN = 4180
+        FORMULAR_TEXTBAUSTEINESPEICHERN = 4190
+        FORMULAR_FELDERLEEREN = 4210
+        FORMULAR_ALLEFELDERLEEREN = 4220
+        FORMULAR_FELDATTRIBUTE = 4230
+        FORMULAR_FELDATTRIBUTEAKTUELL = 4231
+        FORMULAR_FELDATTRIBUTEALLE = 4232
+        FORMULAR_FILTERN = 4333
+
+        'Standardfeld
+        FORMULAR_STANDARDFELD = 4410
+        ''' <summary>
+        ''' Standard field codes run from 4411 to 4414. The next member is 4416, so 4415 is free.
+        ''' </summary>
+        FORMULAR_DATENIMPORT
+        FORMULAR_DELETESTANDARDFELD
+        FORMULAR_STANDARDFELDCOUNTER
+        FORMULAR_STANDARDTIMESTAMP
+        FORMULAR_FUERGRUPPEUEBERNEHMEN = 4416
+
+        'Feld- und Formularstatus 
+        FORMULAR_FELDSTATUS = 3333
+        FORMULAR_ERRMELD
+        FORMULAR_TRENNER
+        FORMULAR_FORMATVORLAGEN = 3340
+        FORMULAR_FORMATVORLAGENENTFERNEN
+
+        'Druckvorschau Formular
+        FORMULAR_DRUCKEN = 232
+        ''' <summary>
+        ''' The preview chain runs from 232 to 243, ending with LASTZOOM. It sits just above
+        ''' MDI_DOKUMENT_SENDEN at 231.
+        ''' </summary>
+        FORMULAR_ERSTESEITE
+        FORMULAR_SEITEZURUECK
+        FORMULAR_GEHEZUSEITE
+        FORMULAR_VONSEITENTEXT
+        FORMULAR_SEITEVOR
+        FORMULAR_LETZTESEITE
+        FORMULAR_FIRSTZOOM
+        FORMULAR_PREVZOOM
+        FORMULAR_ZOOMPERCENT
+        FORMULAR_NEXTZOOM
+        FORMULAR_LASTZOOM
+
+        '----Mdiform--
+        MDI_FORMULAR_OEFFNEN = 1
+        MDI_TEXTDOKUMENT_NEU
+        MDI_TEXTDOKUMENT_OEFFNEN
+        MDI_DOKUMENTVERWALTUNG
+
+        '---Mdichild---
+        MDI_DOKUMENT_OEFFNEN = 204
+        MDI_DOKUMENT_LOESCHEN = 207
+        MDI_DOKUMENT_DRUCKEN = 209
+        MDI_DOKUMENT_NEU = 230
+        MDI_DOKUMENT_KOPIEREN = 105
+        ''' <summary>
+        ''' Takes 106, right after MDI_DOKUMENT_KOPIEREN.
+        ''' </summary>
+        MDI_DOKUMENT_EINFUEGEN
+        MDI_DOKUMENT_SENDEN = 231
+
+        '-----ExplorerLV Menü-----
+        EXPLORER_ANSICHT_MINIATUR = 220
+        EXPLORER_ANSICHT_KACHELN = 221
+        EXPLORER_ANSICHT_SYMBOLE = 222
+        EXPLORER_ANSICHT_LISTE = 223
+        EXPLORER_ANSICHT_DETAILS = 224
+
+        '--Ressourcen---
+        RESSOURCE_ALLENTRIES = 600
+        RESSOURCE_VALIDCODES
+        RESSOURCE_CALCULATOR
+        RESSOURCE_CALENDAR
+        RESSOURCE_HELP
+        RESSOURCE_TEXTBLOCK
+        RESSOURCE_SPUR
+
+        'Warenwirtschaft . Auto . WaWi
+        EXPLORER_WAWI_UEBERNEHMEN = 1100
+        EXPLORER_WAWI_ABBRUCH
+        EXPLORER_WAWI_ANSICHT = 1105
+        EXPLORER_WAWI_OPTIONEN = 1110
+        EXPLORER_WAWI_OPTIONEN_BELEGARTEN
+        EXPLORER_WAWI_OPTIONEN_STEUERKENNZEICHEN
+        EXPLORER_WAWI_OPTIONEN_SUCHFILTER = 1114
+        EXPLORER_WAWI_OPTIONEN_ANZAHLTAGEBEACHTEN = 1116
+        EXPLORER_WAWI_OPTIONEN_ANZAHLTAGE = 1117
+        EXPLORER_WAWI_OPTIONEN_NURDATUMBEACHTEN = 1119
+        EXPLORER_WAWI_OPTIONEN_NURDATUM = 1120
+
+        'W . Belegsuche
+        EXPLORER_WAWI_BELEGSUCHE = 1122
+
+        '-----Query------
+        QUERY_OPENDOK = 1700
+        QUERY_DELETEDOK = 1709
+        QUERY_CANCEL = 1701
+        QUERY_SAVE = 1702
+        QUERY_CONDNEW = 1703
+        QUERY_CONDDEL = 1704
+        QUERY_LIST = 1705
+        QUERY_EXPORTPDF = 1706
+        QUERY_EXPORTCSV = 1707
+        QUERY_EXPORTXML = 1710
+        QUERY_IMPORTXML = 1720
+
+        '-----Calendar-----
+        CALENDAR_YEARPREV = 700
+        CALENDAR_MONTHPREV
+        CALENDAR_GOTOMONTH
+        CALENDAR_GOTOYEAR
+        CALENDAR_MONTHNEXT
+        CALENDAR_YEARNEXT
+        CALENDAR_OK
+        CALENDAR_CANCEL
+
+        '----Calculator-----
+        CALCULATOR_OK = 800
+        CALCULATOR_CANCEL
+
+        '----Dialog----
+        DIALOG_OK = 900
+        DIALOG_CANCEL
+        DIALOG_THEMA
+        DIALOG_LOESCHEN
+
+        '----Datagrid-----
+        DGV_ROWSDOWN = 6000
+        DGV_ROWSUP
+        DGV_ROWSDELETE
+        DGV_ROWSCUT
+        DGV_ROWSAPPEND
+        DGV_ROWINSERT
+        DGV_ROWNEW
+        DGV_ROWSCOPY
+        DGV_ROWSCUMULATE
+
+        '--Datenset----
+        DATASET_MOVEPREV = 5001
+        DATASET_MOVEFIRST = 5000
+        DATASET_MOVENEXT = 5005
+        DATASET_MOVELAST = 5006
+        DATASET_MOVETO = 5002
+        DATASET_ANZRECS = 5004
+
+        'Editor
+        '---Datei---
+        EDITOR_FILE = 2000
+        EDITOR_FILECLOSE = 2005
+        EDITOR_FILESAVE = 2010
+        EDITOR_FILESAVEAS = 2015
+        EDITOR_FILEEXPORT = 2020
+        EDITOR_FILEPAGESETUP = 2030
+        EDITOR_FILEPRINTPREVIEW = 2035
+        EDITOR_FILEPRINT = 2040
+        EDITOR_FILESEND = 2050
+        EDITOR_OPENDATASOURCE = 2055
+
+        '--Bearbeiten----
+        EDITOR_EDIT = 2100
+        EDITOR_EDITUNDO = 2105
+        EDITOR_EDITREDO = 2110
+        EDITOR_EDITCUT = 2120
+        EDITOR_EDITCOPY = 2125
+        EDITOR_EDITPASTE = 2130
+        EDITOR_EDITDELETE = 2140
+        EDITOR_EDITSELECTALL = 2145
+        EDITOR_EDITFIND = 2155
+        EDITOR_EDITREPLACE = 2160
+        EDITOR_EDITHYPERLINK = 2170
+        EDITOR_EDITTARGET = 2175
+
+        '--Ansicht----
+        EDITOR_VIEW = 2200
+        EDITOR_VIEWNORMAL = 2205
+        EDITOR_VIEWPAGELAYOUT = 2210
+        EDITOR_VIEWHEADERFOOTER = 2220
+        EDITOR_VIEWTOOLBAR = 2230
+        EDITOR_VIEWBUTTONBAR = 2235
+        EDITOR_VIEWSTATUSBAR = 2240
+        EDITOR_VIEWRULER = 2245
+        EDITOR_VIEWZOOM = 2255
+        EDITOR_VIEWZOOM25 = 2256
+        EDITOR_VIEWZOOM50 = 2257
+        EDITOR_VIEWZOOM75 = 2258
+        EDITOR_VIEWZOOM100 = 2259
+        EDITOR_VIEWZOOM150 = 2260
+        EDITOR_VIEWZOOM200 = 2261
+        EDITOR_VIEWZOOM300 = 2262
+
+        '--Einfügen----
+        EDITOR_INSERT = 2300
+        EDITOR_INSERTFILE = 2305
+        EDITOR_INSERTTEXTFIELD = 2315
+        EDITOR_INSERTIMAGE = 2320
+        EDITOR_INSERTTEXTFRAME = 2325
+        EDITOR_INSERTHYPERLINK = 2335
+        EDITOR_INSERTTARGET = 2340
+        EDITOR_INSERT_PAGEBREAK = 2350
+
+        '--Format---
+        EDITOR_FORMATCHARACTER = 2405
+        EDITOR_FORMATPARAGRAPH = 2410
+        EDITOR_FORMATTAB = 2415
+
+        EDITOR_FORMATBULLETS = 2420
+        EDITOR_FORMATBULLETSATTRIBUTES = 2426
+        EDITOR_FORMATBULLETSINCREASELEVEL = 2427
+        EDITOR_FORMATBULLETSDECREASELEVEL = 2428
+        'Zählt
+        EDITOR_FORMATBULLETS_123 = 2430
+        EDITOR_FORMATBULLETS_GR_ABC = 2431
+        EDITOR_FORMATBULLETS_KL_ABC = 2432
+        EDITOR_FORMATBULLETS_GR_III = 2433
+        EDITOR_FORMATBULLETS_KL_III = 2434
+        'Aufzählung
+        EDITOR_FORMATBULLETS_BULLETS = 2435
+
+        EDITOR_FORMATSTYLES = 2455
+
+        EDITOR_FORMATFOOTERHEADER = 2460
+        EDITOR_FORMATIMAGE = 2465
+        EDITOR_FORMATTEXTFRAME = 2470
+        EDITOR_FORMATTEXTFRAMEMARKERLINES = 2475
+
+        EDITOR_FORMATTEXTCOLOR = 2485
+        EDITOR_FORMATTEXTBGCOLOR = 2490
+        EDITOR_FORMATDOCUMENTCOLOR = 2495
+
+        '---Table
+        EDITOR_TABLE = 2500
+        EDITOR_TABLEINSERT = 2505
+        EDITOR_TABLEINSERTTABLE = 2510
+        EDITOR_TABLEINSERTCOLUMNLEFT = 2520
+        EDITOR_TABLEINSERTCOLUMNRIGHT = 2525
+        EDITOR_TABLEINSERTROWABOVE = 2535
+        EDITOR_TABLEINSERTROWBELOW = 2540
+        EDITOR_TABLEDELETE = 2545
+        EDITOR_TABLEDELETETABLE = 2550
+        EDITOR_TABLEDELETECOLUMN = 2555
+        EDITOR_TABLEDELETEROWS = 2560
+        EDITOR_TABLESPLIT = 2565
+        EDITOR_TABLESPLITABOVE = 2570
+        EDITOR_TABLESPLITBELOW = 2575
+        EDITOR_TABLESELECT = 2580
+        EDITOR_TABLESELECTTABLE = 2585
+        EDITOR_TABLESELECTROW = 2590
+        EDITOR_TABLESELECTCELL = 2595
+        EDITOR_TABLEGRIDLINES = 2596
+        EDITOR_TABLEPROPERTIES = 2597
+
+        '--Optionen---
+        EDITOR_OPTIONS = 2600
+        EDITOR_OPTIONSHTML = 2605
+        EDITOR_OPTIONSPDF = 2610
+
+        '---Fenster
+        EDITOR_WINDOW = 2700
+        EDITOR_WINDOWCASCADE = 2705
+        EDITOR_WINDOWTILE = 2710
+        EDITOR_WINDOWARRANGE = 2715
+
+        '--DokumentVerwaltung----
+        DOKUMENTVERWALTUNG_OEFFNEN = 3000
+        DOKUMENTVERWALTUNG_LOESCHEN
+        DOKUMENTVERWALTUNG_ANZRECS
+        DOKUMENTVERWALTUNG_LEEREN
+        DOKUMENTVERWALTUNG_SCHLIESSEN
+        DOKUMENTVERWALTUNG_TEXTERSETZUNG
+        DOKUMENTVERWALTUNG_OEFFNENXML
+        DOKUMENTVERWALTUNG_SENDEN
+        DOKUMENTVERWALTUNG_AES
+        ''' <summary>
+        ''' Defined relative to OEFFNEN: 3000 + 10 = 3010. AES above is 3008, so the implicit chain
+        ''' has room for only one more member (3009) before it reaches DRUCKEN.
+        ''' </summary>
+        DOKUMENTVERWALTUNG_DRUCKEN = DOKUMENTVERWALTUNG_OEFFNEN + 10
+        '--Achtung letzte funktion von DOKUMENTVERWALTUNG_NUMMER plus 10 nicht größer als FORMULARVERWALTUNG_OEFFNEN
+
+        '---FormularVerwaltung
+        FORMULARVERWALTUNG_OEFFNEN = 3100
+        FORMULARVERWALTUNG_ANZRECS = 3102
+        FORMULARVERWALTUNG_LEEREN = 3103
+        FORMULARVERWALTUNG_SCHLIESSEN = 3104
+        FORMULARVERWALTUNG_EDITIEREN = 3105
+        FORMULARVERWALTUNG_NEU = 3106
+        FORMULARVERWALTUNG_PUBLIZIEREN = 3107
+
+        '---AES-Liste---
+        AESLISTE_AMABD = 3500
+        AESLISTE_AMNEW
+        AESLISTE_AMCOPY
+        AESLISTE_AMSEND
+        AESLISTE_AMVERWALTUNG
+        AESLISTE_AMSEARCH = 3531
+        ''' <summary>
+        ''' Explicit 3505 continues the chain after AMVERWALTUNG (3504), because AMSEARCH jumps to
+        ''' 3531. The following members run from 3506 to 3511.
+        ''' </summary>
+        AESLISTE_AMDELETE = 3505
+        AESLISTE_AMPROT
+        AESLISTE_AMNACHWEIS
+        AESLISTE_AMSTORNO
+        AESLISTE_AMFORM
+        AESLISTE_AMOPEN
+        AESLISTE_AMFILTERRESET
+
+        AESLISTE_DOKUMENTATION = 3520
+        AESLISTE_AMIMPORTDEMO = 3540
+        AESLISTE_AMRGKOMPRIMIEREN = 3555
+
+        AESLISTE_LOGBUCH = 3521
+        AESLISTE_STATUSMELDUNG = 3522
+        AESLISTE_FACHLICHEFEHLER = 3523
+        AESLISTE_TECHNISCHEFEHLER = 3524
+        AESLISTE_FACHLICHEHILFE = 3530
+        AESLISTE_PUBLIZIEREN = 3550
+        AESLISTE_MERKBLATT = 3551
+
+        '--Intrastat
+        INTRASTAT_INVOIVENEW = 13500 + 1
+        INTRASTAT_INVOIVECOPY
+        INTRASTAT_INVOIVEDISKETTE
+        INTRASTAT_INVOIVESEARCH
+        INTRASTAT_INVOIVEDELETE
+        INTRASTAT_INVOIVEPROT
+        ''' <summary>
+        ''' PROT is 13506, so this explicit 13509 leaves 13507 and 13508 without a name. OPEN and
+        ''' FILTERRESET follow as 13510 and 13511.
+        ''' </summary>
+        INTRASTAT_INVOIVEFORM = 13500 + 9
+        INTRASTAT_INVOIVEOPEN
+        INTRASTAT_INVOIVEFILTERRESET
+
+        'Bearbeiten
+        INTRASTAT_SPEICHERN = 94000
+        ''' <summary>
+        ''' Members from COPYPOS to CUTPOS take 94001 to 94006. PASTEPOS is pinned to 94008.
+        ''' </summary>
+        INTRASTAT_COPYPOS
+        INTRASTAT_DELETEPOS
+        INTRASTAT_FESTWERT
+        INTRASTAT_SEARCH
+        INTRASTAT_DELETEPOSALL
+        INTRASTAT_CUTPOS
+        INTRASTAT_PASTEPOS = 94008
+
+        '-----Dialog----
+        DIALOG_DATASOURCE = 300
+
+        '----SendMail----
+        SENDMAIL_SEND = 400
+        SENDMAIL_RECIPIENT = 410
+        SENDMAIL_TOPOSTBOX = 420
+        SENDMAIL_DATENQUELLE = 430
+        SENDMAIL_ADDATTACHMENT = 440
+        SENDMAIL_DELETEATTACHMENT = 450
+
+        '----Druckvorschau----
+        PRINTPREVIEW_PRINT = 7000
+        PRINTPREVIEW_FIRSTPAGE
+        PRINTPREVIEW_PREVPAGE
+        PRINTPREVIEW_MOVETO
+        PRINTPREVIEW_ANZRECS
+        PRINTPREVIEW_NEXTPAGE
+        PRINTPREVIEW_LASTPAGE
+        ''' <summary>
+        ''' Preview codes: pages run 7000 to 7006, zoom 7011 to 7016 with 7014 skipped, moves 7021
+        ''' to 7026, and tools 7301 to 7305.
+        ''' </summary>
+        PRINTPREVIEW_FIRSTZOOM = 7011
+        PRINTPREVIEW_PREVZOOM
+        PRINTPREVIEW_ZOOMPERCENT
+        PRINTPREVIEW_NEXTZOOM = 7015
+        PRINTPREVIEW_LASTZOOM
+        PRINTPREVIEW_MOVELEFT = 7021
+        PRINTPREVIEW_MOVERIGHT
+        PRINTPREVIEW_MOVEUP
+        PRINTPREVIEW_MOVEDOWN
+        PRINTPREVIEW_MOVEVALUE = 7026
+        PRINTPREVIEW_FORM = 7301
+        PRINTPREVIEW_FIELDS
+        PRINTPREVIEW_PDF
+        PRINTPREVIEW_DRAWMODE
+        PRINTPREVIEW_RESET
+
+        '---Feldattribute---
+        FELDATTRIBUTE_SPEICHERN = 8000
+        FELDATTRIBUTE_UEBERNEHMEN
+        FELDATTRIBUTE_ABBRUCH
+        FELDATTRIBUTE_STANDARD
+        FELDATTRIBUTE_SPEICHERNUNTER
+        FELDATTRIBUTE_MARKIERUNGZURUECK
+        FELDATTRIBUTE_FELDSUCHE
+
+        '---compliance---
+        COMPLIANCE_STARTCHECKSINGLE = 80000
+        COMPLIANCE_STARTCHECKMULTI = 81000
+        COMPLIANCE_STARTCHECKMULTIFORTSCHRITT
+        COMPLIANCE_RESETFILTER = 82000
+        ''' <summary>
+        ''' Has the same value as INTRASTAT_SPEICHERN (94000). A Select Case listing both reaches
+        ''' only the first matching Case.
+        ''' </summary>
+        COMPLIANCE_DELETEGOODGUYS = 94000
+        COMPLIANCE_DELETEBADGUYS = 95000
+
+        '---Timerfunction-------
+        TIMERFUNCTION_WS_GET_AM = 9000
+        TIMERFUNCTION_WS_GET_MESSAGE
+
+        '--Textsuche----
+        TEXTSUCHE_START = 10000
+        TEXTSUCHE_ENDE
+
+        ''' <summary>
+        ''' Has the same value as FORMULAR_LOADFAVORITMIN (100000).
+        ''' </summary>
+        VERWALTUNG_SENDKEY4X5X = 100000
+
+        'Warenwirtschaft --belegverwaltung---
+        BELEGVERWALTUNG_SPEICHERN = 20000
+        BELEGVERWALTUNG_SENDEN
+        BELEGVERWALTUNG_DRUCKEN
+        BELEGVERWALTUNG_POSLOESCHEN
+        BELEGVERWALTUNG_BELEGVORSCHAU
+        BELEGVERWALTUNG_STANDARDANGEBOT = 20006
+        BELEGVERWALTUNG_LIZENZBERECHNUNG
+        BELEGVERWALTUNG_OPTIONMIETE
+        BELEGVERWALTUNG_LIZENZBERECHNUNGPARTNER
+
+        '---MailControl
+        MAILCONTROL_SENDALL = 30000
+        MAILCONTROL_SENDNEXT
+        MAILCONTROL_SENDPAUSE
+        MAILCONTROL_CANCEL = 30010
+        MAILCONTROL_SAVETEXTS
+        MAILCONTROL_APPENDATTACHMENTS
+
+        '---Mailserver
+        MAILSERVER_OK = 14000
+        MAILSERVER_LEEREN
+        MAILSERVER_ABBRUCH
+        MAILSERVER_ENTFERNEN
+
+        '--SOVA--Katalog
+        SOVAKATALOG_CLOSECHAPTERS = 15000 + 1
+        ''' <summary>
+        ''' Explicit 15000 lies below CLOSECHAPTERS above it. The next line therefore has to set
+        ''' 15002; left implicit it would take 15001 and match CLOSECHAPTERS.
+        ''' </summary>
+        SOVAKATALOG_AENDERUNGEN = 15000
+
+
+        SOVAKATALOG_CONFIGNAMES = 15000 + 2
+        SOVAKATALOG_SAVECONFIGS
+        SOVAKATALOG_CHECKWBEZ
+        SOVAKATALOG_SUCHMODUS
+        SOVAKATALOG_PROTOKOLL
+        SOVAKATALOG_INWBEZHOLEN
+        ''' <summary>
+        ''' Jumps from INWBEZHOLEN (15007) to 15009. The members after it run from 15010 to 15013.
+        ''' </summary>
+        SOVAKATALOG_DELETECONFIG = 15000 + 9
+        SOVAKATALOG_EIGENEWNR
+        SOVAKATALOG_DELETEWNR
+        SOVAKATALOG_SAVECONFIGS_UNTER
+        SOVAKATALOG_SAVECONFIGS_ERS
+
+        '--INTRASTAT
+        INTRASTAT_MAKEFILES_WRITE = 40000
+        INTRASTAT_MAKEFILES_CLOSE
+        INTRASTAT_MAKEFILES_DE_VERS_UL = 40006
+        INTRASTAT_MAKEFILES_DE_VERS_EG
+        INTRASTAT_MAKEFILES_DE_VERS_WNR
+        INTRASTAT_MAKEFILES_DE_EING_EG
+        INTRASTAT_MAKEFILES_DE_EING_WNR
+        ''' <summary>
+        ''' Implicit numbering after EING_WNR (40010) would also give 40011, so this value holds
+        ''' only while the chain above stays unchanged.
+        ''' </summary>
+        INTRASTAT_MAKEFILES_AT_EING_LAENDER = 40011
+        INTRASTAT_MAKEFILES_AT_EING_VERF
+
+        '--Help
+        HELP_CLOSE = 50000
+        HELP_SHOWPDF
+
+        '--AESASSIST
+        AESASSIST_ADDPOS = 60000
+        AESASSIST_LEEREMASKE
+        AESASSIST_COPYPOS
+        AESASSIST_DELETEPOS
+        ''' <summary>
+        ''' Jumps past PROTOKOLL to AUSLAGERN (60004 to 60008), declared further down. These three
+        ''' become 60009, 60010 and 60011.
+        ''' </summary>
+        AESASSIST_CUMULATEPOS = 60009
+        AESASSIST_COPYPOSVALUE
+        AESASSIST_CUMULATEMASS
+
+
+        ''' <summary>
+        ''' The chain continues at 60004 after DELETEPOS (60003) above and ends with AUSLAGERN at
+        ''' 60008, one below CUMULATEPOS.
+        ''' </summary>
+        AESASSIST_PROTOKOLL = 60004
+        AESASSIST_FORMULAR
+        AESASSIST_SENDEN
+        AESASSIST_SPEICHERN
+        AESASSIST_AUSLAGERN
+        'Zugriff auf die Positionen
+        AESASSIST_EDITPOS = 60100
+        ''' <summary>
+        ''' FORMULAR0733, FORMULARUZ and FORMULARWVB take 60020 to 60022.
+        ''' </summary>
+        AESASSIST_FORMULAR0733 = 60020
+        AESASSIST_FORMULARUZ
+        AESASSIST_FORMULARWVB
+
+        'neu ohne Kontextmenü 
+        AESASSIST_PREVCHAPTER = 60200
+        AESASSIST_NEXTCHAPTER
+        AESASSIST_CHAPTER = 60203
+
+        AESASSIST_RESSOURCE = 60300
+
+        ''' <summary>
+        ''' Sits among the chapter codes: NEXTCHAPTER is 60201 and CHAPTER is 60203.
+        ''' </summary>
+        AESASSIST_SHOWFESTWERTE = 60205
+        AESASSIST_CHANGEFESTWERTE = 60207
+
+        '--Eigene Meldungen
+        AESASSIST_TECHNISCHEFEHLER = 60400
+        AESASSIST_FACHLICHEFEHLER
+        AESASSIST_STATUSMELDUNG
+        AESASSIST_UEBERLASSUNG
+        AESASSIST_AUSFUHRNACHWEIS
+        AESASSIST_LOGBUCH
+        AESASSIST_MERKBLATT
+
+        ' ------- zur kenntlichen Machung wird auf 2er anstelle 0er umgestellt----
+        AESASSIST_SENDEN_EXT = 62006
+        AESASSIST_SPEICHERN_EXT = 62007
+        ''' <summary>
+        ''' Keeps 60005, the same value as AESASSIST_FORMULAR, so any handler keyed on the value
+        ''' treats the two alike.
+        ''' </summary>
+        AESASSIST_FORMULAR_EXT = 60005
+
+        AESASSIST_TECHNISCHEFEHLER_EXT = 62400
+        AESASSIST_FACHLICHEFEHLER_EXT = 62401
+        AESASSIST_STATUSMELDUNG_EXT = 62402
+        AESASSIST_UEBERLASSUNG_EXT = 62403
+        AESASSIST_AUSFUHRNACHWEIS_EXT = 62404
+        AESASSIST_LOGBUCH_EXT = 62405
+
+        'Codelist
+        CODELIST_FILE = 90000
+        CODELIST_OPEN = 90010
+        CODELIST_NEW = 90011
+        CODELIST_EXPORT = 90018
+        ''' <summary>
+        ''' Takes 90019, so CUT at 90020 follows directly.
+        ''' </summary>
+        CODELIST_IMPORT
+
+        CODELIST_EDIT = 90001
+        CODELIST_RESET = 90012
+
+        CODELIST_CUT = 90020
+        CODELIST_DELETE = 90023
+        CODELIST_COPY = 90021
+        CODELIST_INSERT = 90022
+
+        CODELIST_IMPORTAUSGANGSZOLLSTELLEN = 90040
+        CODELIST_IMPORTUNTERLAGEN
+
+        CODELIST_PUBLISH = 90002
+        ''' <summary>
+        ''' COMPANY and WARTUNG become 90016 and 90017, one below CODELIST_EXPORT (90018). Another
+        ''' implicit member here would share 90018.
+        ''' </summary>
+        CODELIST_PUBLISH_ALL = 90015
+        CODELIST_PUBLISH_COMPANY
+        CODELIST_PUBLISH_WARTUNG
+
+        CODELIST_PUBLISH_ALL_CODE = 90030
+        CODELIST_PUBLISH_COMPANY_CODE
+        CODELIST_PUBLISH_WARTUNG_CODE
+
+        'Auswertung von eingehenden Informationsmails
+        WININFO_FINDCOMPANY = 92000
+        WININFO_DELETEMAIL
+        WININFO_FINDMAIL
+        WININFO_SETATTRIBUTES
+
+        ''' <summary>
+        ''' Continues the chain after SETATTRIBUTES (92003), so the status codes run from 92004 to
+        ''' 92008.
+        ''' </summary>
+        WININFO_SETSTATUS_GELOESCHT
+        WININFO_SETSTATUS_SPAM
+        WININFO_SETSTATUS_NEU
+        WININFO_SETSTATUS_GELESEN
+        WININFO_SETSTATUS_ERLEDIGT
+        '-----------
+        WININFO_SETART_BESTELLUNG = 92101
+        WININFO_SETART_ANFRANGEBOT
+        WININFO_SETART_ANFRALLG
+        WININFO_SETART_ANFRLIZENZ
+        '-----------
+        WININFO_SETATTRIBUTES_RESET = 92200
+        '-------------------------------
+        WININFO_SETMARKOHNE = 92301
+        ''' <summary>
+        ''' The marks run from 92301 to 92303.
+        ''' </summary>
+        WININFO_SETMARKATLAS_INTERESSENT
+        WININFO_SETMARKATLAS_KUNDE
+
+        VERTEILER_SPERREN = 93001
+        ''' <summary>
+        ''' These take 93002 to 93004. EXPORTCSV then jumps to 93006.
+        ''' </summary>
+        VERTEILER_INTERESSENT
+        VERTEILER_KEININTERESSE
+        VERTEILER_KEININTERESSEAES
+        VERTEILER_EXPORTCSV = 93006
+        VERTEILER_TEXTMARKIERUNG = 93007
+        VERTEILER_SERIENMAIL = 93010
+
+        'Verwaltung Admin
+        ADMIN_UEBERNAHMEDOKUMENTE = 100002
+        ADMIN_UEBERNAHMETEXTBAUSTEINE
+        ADMIN_UEBERNAHMEWARENBEZ
+        ADMIN_OPENDBSQLSERVER
+        ADMIN_FROMACCESSTOSQLSERVER
+
+        'Verwaltung/Rechnungen
+        RECHNUNGEN_PROTOKOLL = 110000
+
+        'Verwaltung/OPOS-Liste
+        OPOS_LOESCHEN = 120000
+        OPOS_MAHNUNGENDRUCKEN
+
+        'Verwaltung Wartung
+        WARTUNG_VERTRAEGEDRUCKEN = 130000
+
+    End Enum
+#End Region
+
+End Module

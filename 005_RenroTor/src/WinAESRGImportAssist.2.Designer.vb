@@ -1,0 +1,56 @@
+Partial Class WinAESRGImportAssist
+    Inherits WeifenLuo.WinFormsUI.DockContent
+
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer3 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonSelect As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonDeletePos As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonCopyValue As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonMakeAM As System.Windows.Forms.ToolStripButton
+    Friend WithEvents txtSuche As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents WsGetData1 As GarlaVex.de.priralio.wsGetData
+    Friend WithEvents ToolStrip3 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonMarkAllInvoices As System.Windows.Forms.ToolStripButton
+    Friend WithEvents EcSoNomenklaturWebServiceEndpoint1 As GarlaVex.com.tia.z3.ECSoNomenklaturWebServiceEndpoint
+    Friend WithEvents SplitContainer6 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer7 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer8 As System.Windows.Forms.SplitContainer
+    Friend WithEvents cmbPackModelle As System.Windows.Forms.ComboBox
+    Friend WithEvents dgvPackstuecke As System.Windows.Forms.DataGridView
+    Friend WithEvents SplitContainer9 As System.Windows.Forms.SplitContainer
+    Friend WithEvents cmbUnterlagenModelle As System.Windows.Forms.ComboBox
+    Friend WithEvents dgvUnterlagen As System.Windows.Forms.DataGridView
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents SplitContainer4 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer5 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer10 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer11 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents dgvPackstueckeVerd As System.Windows.Forms.DataGridView
+    Friend WithEvents dgvUnterlagenVerd As System.Windows.Forms.DataGridView
+    Friend WithEvents cmbPackModelleVerd As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbUnterlagenModelleVerd As System.Windows.Forms.ComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents SplitContainer12 As System.Windows.Forms.SplitContainer
+    Friend WithEvents cmbTabellen As System.Windows.Forms.ComboBox
+    Friend WithEvents dgvTabelle As System.Windows.Forms.DataGridView
+    Friend WithEvents SplitContainer13 As System.Windows.Forms.SplitContainer
+    Friend WithEvents dgvInvoicePos As System.Windows.Forms.DataGridView
+    Friend WithEvents SplitContainer14 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer15 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer16 As System.Windows.Forms.SplitContainer
+    Friend WithEvents txtBez1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtWBez As System.Windows.Forms.TextBox
+    Friend WithEvents txtBez2 As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStrip4 As System.Windows.Forms.ToolStrip
+End Class

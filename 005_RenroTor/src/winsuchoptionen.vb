@@ -1,0 +1,98 @@
+Imports System.Windows.Forms
+Imports System.Data.Common
+Imports System
+
+Imports GarlaVex.ComMure
+Imports GarlaVex.COMDB
+Imports GarlaVex.COMModuleGlobals
+
+Public Class WINSuchOptionen
+
+  Private ModeReplace As Boolean = False
+
+  Private mnu As WINMenu 'Menü
+  Private FeldAkt As TextBox 'Suchtextbox (der Autotext-box)
+  Private Frm As WinFormular 'Suchform
+
+  Public Sub Call_Fkt(ByVal FktID As FKT)
+    Dim FldName As String = Nothing     '-> Gefundener Feldname
+    Dim Index As Integer
+
+    Select Case FktID
+      Case FKT.SuchenStart
+        Call Suchen(cmbSuchenNach.Text, True, True, FldName, Index)
+      Case FKT.SuchenStop
+        Me.Close()
+    End Select
+  End Sub
+
+  ''' <summary>
+  ''' Finds only the first occurrence in FeldAkt.Text; with no field set, returns before Index is
+  ''' assigned.
+  ''' </summary>
+  Private Function Suchen(ByVal Text As String, ByVal GanzeWoerter As Boolean, ByVal GrossKleinUnterscheiden As Boolean, ByRef FeldName As String, ByRef Index As Integer) As Boolean
+    If FeldAkt Is Nothing Then Exit Function
+
+    Dim ss() As Control
+    Dim s As String
+
+    s = FeldAkt.Text
+    Index = s.IndexOf(Text, 0)
+    If Index >= 0 Then
+      ' Selects the match only when exactly one control in Frm has that name.
+      ss = Frm.Controls.Find(FeldAkt.Name, True)
+      If ss.Length = 1 Then
+        DirectCast(ss(0), TextBox).SelectionStart = Index
+        DirectCast(ss(0), TextBox).SelectionLength = Text.Length
+      End If
+    End If
+  End Function
+
+  Sub TextSuche(ByVal Frm As WinFormular, ByVal ct As TextBox)
+
+    grpErsetzen.Visible = False
+    grpErsetzenIn.Text = "Suchen in"
+
+    ModeReplace = False
+
+    cmbSuchbereich.Items.Add("Nur aktuelles Feld durchsuchen")
+    cmbSuchbereich.Items.Add("Gesamtes Formular durchsuchen")
+
+    ' Moves the scope group into the hidden replace group's slot.
+    grpErsetzenIn.Top = grpErsetzen.Top
+
+    mnu = New WINMenu("TEXTSUCHE", Me, GetImageList(False))
+
+    Me.Frm = Frm
+    FeldAkt = ct
+
+    ' Blocks until closed; the search below then uses the dialog's final text and options.
+    ShowDialog()
+
+    Dim FldNam As String = Nothing
+    Dim Index As Integer
+
+    Call Suchen(cmbSuchenNach.Text, chkGanzesWort.Checked, chkGrossKlein.Checked, FldNam, Index)
+  End Sub
+
+  Sub TextErsetzung(ByVal Frm As WinFormular, ByVal ct As TextBox)
+    ModeReplace = True
+
+    cmbSuchbereich.Items.Add("Nur aktuelles Feld durchsuchen")
+    cmbSuchbereich.Items.Add("Gesamtes Formular durchsuchen")
+    cmbSuchbereich.Items.Add("Gespeicherte Dokumente durchsuchen")
+  End Sub
+
+
+
+  Private Sub WINSuchOptionen_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    If CString(glb_Par.LizenzKeyExtern) <> "" Then
+      Me.BackgroundImage = Nothing
+    End If
+
+    ' Integer division centres the window, e.g. a 300-high window on a 768 screen gives Top = 234.
+    Top = (Screen.PrimaryScreen.Bounds.Height - Height) \ 2
+    Left = (Screen.PrimaryScreen.Bounds.Width - Width) \ 2
+  End Sub
+
+End Class

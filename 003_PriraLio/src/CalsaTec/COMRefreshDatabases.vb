@@ -27,7 +27,7 @@ Public Class COMRefreshDatabases
     Public Shared SystemzeitDiff As Long
 #End Region
 
-    Public Shared glb_Proxy As Type_Proxy = New Type_Proxy()
+    Public Shared glb_Proxy As PriraLio.Type_Proxy = New PriraLio.Type_Proxy()
 
 
     Public Shared Function GetProxyXml() As String

@@ -11,6 +11,7 @@ Imports ICSharpCode.SharpZipLib.Core
 Imports ICSharpCode.SharpZipLib.Checksums
 
 Imports CalsaTec.de.sybelix.www
+Imports CalsaTec.COMRefreshDatabases
 
 
 Namespace CalsaTec
@@ -629,7 +630,7 @@ Public Class Update
     Private Sub Update_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Dim pathClient As String
         Dim lizstr As String
-        Dim Versionstr = File_GetInfo(Application.StartupPath & "\LorleLio.EXE", FileInfo_Version)
+        Dim Versionstr = File_GetInfo(Application.StartupPath & "\LorleLio.exe", FileInfo_Version)
 
         Dim pathKeyFile As String
 
@@ -641,7 +642,7 @@ Public Class Update
 
         Me.Cursor = Cursors.WaitCursor
 
-        pathClient = Application.StartupPath & "\LorleLio.EXE"
+        pathClient = Application.StartupPath & "\LorleLio.exe"
         lizstr = GetLicenseNumber()
         pathKeyFile = Application.StartupPath & "\" & lizstr & ".KEY"
 
@@ -650,6 +651,7 @@ Public Class Update
         If System.IO.File.Exists(pathKeyFile) Then
             Process.Start(pathClient)
             Me.Close()
+            Exit Sub
         End If
 
         'PROXY-Klasse abrufen, damit man Proxy-fähig Webservices aufrufen kann
@@ -666,6 +668,7 @@ Public Class Update
             Timer1.Start()
             Process.Start(pathClient)
             Me.Close()
+            Exit Sub
         End If
 
         Timer1.Stop()

@@ -6,7 +6,7 @@ Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
 
-Namespace PriraLio.de.priralio.www
+Namespace CalsaTec.de.sybelix.www
     
     ''' <summary>
     ''' Each delegate takes the sender and an argument type that belongs to one web method only. A

@@ -3,7 +3,7 @@ Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
 
-Namespace PriraLio.de.priralio.www
+Namespace CalsaTec.de.sybelix.www
 
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "2.0.50727.4927"),  _
      System.SerializableAttribute(),  _

@@ -6,7 +6,7 @@ Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
 
-Namespace PriraLio.de.priralio.www
+Namespace CalsaTec.de.sybelix.www
     
     ''' <summary>
     ''' Client for the wsGetData SOAP service. Each operation has three parts: a blocking method

@@ -8,6 +8,7 @@ Imports System.Diagnostics
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
+Imports CalsaTec.de.sybelix.www
 
 Namespace PriraLio.de.sybelix.www
     
@@ -148,7 +149,7 @@ Namespace PriraLio.de.sybelix.www
     
 End Namespace
 
-Namespace PriraLio.de.priralio.www
+Namespace CalsaTec.de.sybelix.www
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.4927"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _

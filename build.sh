@@ -1,0 +1,20 @@
+#!/usr/bin/env bash
+# Builds every part (LorleLio.sln) and runs the tests under Mono; ends with "N passed, N failed".
+set -uo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build LorleLio.sln -v q -nologo || exit 1
+runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+passed=0; failed=0; rc=0
+for dll in */*Tests/bin/Debug/*.Tests.dll; do
+  [ -f "$dll" ] || continue
+  out=$(xvfb-run -a mono "$runner" "$dll" -noshadow 2>&1); code=$?
+  echo "$out"
+  line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
+  t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
+  [ -n "$line" ] || { t=0; f=1; }
+  passed=$((passed + t - f)); failed=$((failed + f))
+  [ $code -eq 0 ] || rc=1
+done
+echo "$passed passed, $failed failed"
+exit $rc

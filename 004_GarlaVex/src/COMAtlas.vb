@@ -1,4 +1,4 @@
-Module COMAtlas
+Public Module COMAtlas
 
     Public Function AES_Zollstatus_Get(ByVal StatusText As String) As String
         Select Case StatusText

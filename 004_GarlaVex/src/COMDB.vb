@@ -412,7 +412,7 @@ Public Class COMDB
     ' Created:	    18.08.2006
     ' 
     ' ************************************************************************************************
-    Public Shared Function Table_ExecuteNonQuery(ByRef conn As Type_Conn, ByVal SQL As String, ByVal MsgStr As String) As Integer
+    Public Shared Function Table_ExecuteNonQuery(ByRef conn As Type_Conn, ByVal SQL As String, Optional ByVal MsgStr As String = "") As Integer
         Dim cmd As OleDbCommand
         Dim cmdSQL As SqlCommand
         conn.ErrorMessage = ""
@@ -507,7 +507,7 @@ Public Class COMDB
     ' 
     ' ************************************************************************************************
     Public Shared Function Table_RecInsert(ByRef Conn As Type_Conn, ByVal TblDef As Object, ByRef fl As Type_FldVal(), _
-                                           ByVal SetAutoID As Boolean, ByVal SetAutoFields As Boolean, ByVal AutoValues As Type_DBStandardValues) As Object
+                                           Optional ByVal SetAutoID As Boolean = True, Optional ByVal SetAutoFields As Boolean = False, Optional ByVal AutoValues As Type_DBStandardValues = Nothing) As Object
         Dim Success As Boolean = True
         Dim id As Object
         Dim ok As Long
@@ -2295,7 +2295,7 @@ Public Class COMDB
 
     <DebuggerStepThrough()> _
     Public Overloads Shared Sub TypeFldVal_Set(ByRef fl() As Type_FldVal, ByVal name As String, _
-                                               ByVal val As Object, ByVal typ As String)
+                                               Optional ByVal val As Object = Nothing, Optional ByVal typ As String = Nothing)
         Dim idx As Integer
 
         SetDim(fl)
@@ -3108,7 +3108,7 @@ Public Class COMDB
     '
     ' Created:	    10.10.2006
     ' ************************************************************************************************
-    Public Shared Function Table_Select(ByVal Conn As Type_Conn, ByVal Sql As String, ByVal params As System.Collections.Specialized.NameValueCollection) As DataTable
+    Public Overloads Shared Function Table_Select(ByVal Conn As Type_Conn, ByVal Sql As String, ByVal params As System.Collections.Specialized.NameValueCollection) As DataTable
         Dim tb As DataTable
         Dim da As OleDbDataAdapter
         Dim cmd As OleDbCommand
@@ -3348,8 +3348,8 @@ Public Class COMDB
     ' Created:	    02.08.2006
     ' ************************************************************************************************
     Public Overloads Shared Function Table_Select(ByRef Conn As Type_Conn, ByVal TblDef As Object, _
-                                                  ByVal Distinct As Boolean, ByRef flselect() As Type_FldVal, ByRef flwhere() As Type_FldVal, _
-                                                  ByRef florder() As Type_FldVal, ByRef flgroupby() As Type_FldVal) As DataTable
+                                                  Optional ByVal Distinct As Boolean = False, Optional ByRef flselect() As Type_FldVal = Nothing, Optional ByRef flwhere() As Type_FldVal = Nothing, _
+                                                  Optional ByRef florder() As Type_FldVal = Nothing, Optional ByRef flgroupby() As Type_FldVal = Nothing) As DataTable
 
         Dim dt As New DataTable
         Dim sel As String

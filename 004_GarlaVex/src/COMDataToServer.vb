@@ -8,13 +8,6 @@ Partial Public Module COMDataToServer
     Public Const TIA_SEPCHAR_ANMELDUNGEN As String = ";"
     Public Const TIA_DELIMITER_MELDUNGEN As String = "^"
 
-    Enum AES_MSG
-        EXP_DAT
-        EXP_ENT
-        EXP_CAN
-        EXP_EXT
-    End Enum
-
     Public Test_IDList As List(Of String) = Nothing
 
     Private Function wTIA(ByVal w As String) As String
@@ -110,7 +103,7 @@ Partial Public Module COMDataToServer
                     Dim daten() As Byte = GetAMPDFFile(s_conn, "AES", bistag, IdIdent)
                     If daten Is Nothing Then Continue For
                     If daten.Length = 0 Then Continue For
-                    Table_UpdateBinary(d_conn, "AES", bistagStr, IdIdent, daten)
+                    Table_InsertBinary(d_conn, "AES", bistagStr, IdIdent, daten)
                 Next
             End If
         Next

@@ -514,7 +514,7 @@ Public Class COMImport
     ''' items; e.g. "(A^1),(B^2)" with Spec "Code,Menge" gives two rows. Values map to Spec fields
     ''' by position, and missing ones become empty, so values must not contain "," or "^".
     ''' </summary>
-    Private Sub SaveSubRec(ByVal conn As Type_Conn, ByVal f As COMFormProps, ByVal MainID, ByVal ParentID, ByVal It As Type_ImportSubRec)
+    Private Sub SaveSubRec(ByVal conn As Type_Conn, ByVal f As COMFormProps, ByVal MainID As Object, ByVal ParentID As Object, ByVal It As Type_ImportSubRec)
 
         Dim itemvals As String = CString(It.Val)
         Dim nn As Integer
@@ -586,7 +586,7 @@ Public Class COMImport
     ''' mode it only collects syntax errors in ErrList and returns 0.
     ''' </summary>
     Private Function SaveRec(ByVal f As COMFormProps, ByRef conn As Type_Conn, ByRef Pos As Long, ByRef MainTableName As String, ByRef KeyVal As String, ByRef KeyValVorh As String, _
-                             ByVal Daten As DataTable, ByVal Index As Integer, ByVal cfg As DataRow, ByVal MainID, ByVal ParentID, ByVal CheckSyntax As Boolean, ByRef ErrList As List(Of Type_Error), ByVal IDType As COMModuleGlobals.IDS)
+                             ByVal Daten As DataTable, ByVal Index As Integer, ByVal cfg As DataRow, ByVal MainID As Object, ByVal ParentID As Object, ByVal CheckSyntax As Boolean, ByRef ErrList As List(Of Type_Error), ByVal IDType As COMModuleGlobals.IDS)
         Dim RowIDs() As Object = Nothing
         Dim SavedID
 
@@ -879,7 +879,7 @@ Public Class COMImport
     ''' configuration must not contain a cycle, or the recursion does not end.
     ''' </summary>
     Private Sub Import_WriteLine(ByVal f As COMFormProps, ByRef conn As Type_Conn, ByRef Pos As Long, ByRef MainTableName As String, ByVal Daten As DataTable, ByVal Index As Integer, ByVal dtcfg As DataTable, ByVal ParIDCfg As Long, ByRef KeyVal As String, ByRef KeyValVorh As String, _
-                                ByRef MainID, ByVal CheckSyntax As Boolean, ByRef ErrList As List(Of Type_Error), ByRef RecParentID, ByRef IDList As List(Of Object), ByVal IDType As COMModuleGlobals.IDS)
+                                ByRef MainID As Object, ByVal CheckSyntax As Boolean, ByRef ErrList As List(Of Type_Error), ByRef RecParentID As Object, ByRef IDList As List(Of Object), ByVal IDType As COMModuleGlobals.IDS)
 
         Dim drs = dtcfg.Select(W(2065) & " = '" & ParIDCfg.ToString & "'")
 
@@ -1400,7 +1400,7 @@ Public Class COMImport
                         If bZip Then
 
                             ' Zip names come from the current time, one zip per file.
-                            Dim sZipFileName As String = System.IO.Path.Combine(BackupPath, GetTimeStamp(GetSystemTime) & ".ZIP")
+                            Dim sZipFileName As String = System.IO.Path.Combine(BackupPath, GetTimeStamp() & ".ZIP")
                             Zip_MakeSingleFile(Ausgabe, sZipFileName, fi.Name)
                             Dim zip As New FileInfo(sZipFileName)
                             BackupFiles.Add(zip.FullName)

@@ -47,7 +47,6 @@ Partial Public Module COMModuleGlobals
     Public glb_DBopenList As Collections.Hashtable
     Public Const MODUS_SHOW = 0
     Public Const MODUS_EDIT = 1
-    Public Const PartnerCodeGarant = "PARTNERCODE"
 
     Public Const NAME_DOKNAMEAUTOSAVE As String = "AUTOSAVE"
     Public glb_AutoSaveDir As String

@@ -4,7 +4,7 @@ Imports System.Data.Common
 ''' <summary>
 ''' Functions, which are NOT Queries.
 ''' </summary>
-Module COMModulMessenger
+Public Module COMModulMessenger
     ''' <summary>
     ''' Passes the SQL text unchanged to Table_Select on a freshly opened connection.
     ''' </summary>

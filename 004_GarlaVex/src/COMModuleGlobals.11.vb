@@ -18,6 +18,25 @@ Partial Public Module COMModuleGlobals
         INVISIBLE = -1
         ENABLED = 0
         DISABLED = 1
+        ' The other names the windows pass to WINMenu.Function_ToolStripItemsStatus.
+        Hide = INVISIBLE
+        None = INVISIBLE
+        DontCare = INVISIBLE
+        UNKNOWN = INVISIBLE
+        frei = ENABLED
+        active = ENABLED
+        Normal = ENABLED
+        VISIBLE = ENABLED
+        MNU_STATUS_ENABLED = ENABLED
+        _IU = ENABLED
+        gesperrt = DISABLED
+        grayed = DISABLED
+        inactive = DISABLED
+        MNU_STATUS_DISABLED = DISABLED
+        _OFF = DISABLED
+        Checked = 2
+        sCHECK = 2
+        TEXT = 3
     End Enum
 
     Public Enum FORMULARTYP
@@ -483,6 +502,8 @@ Partial Public Module COMModuleGlobals
         ''' neither LONGSET nor TEXTSET until it is assigned.
         ''' </summary>
         Public IDType As IDS
+        Public ServerHandle_Maske As Integer
+        Public ServerHandle_Daten As Integer
     End Structure
 
     Public Structure Type_Anmeldedaten
@@ -503,6 +524,7 @@ Partial Public Module COMModuleGlobals
         Public IDRec As Object
         Public ModeExtern As Boolean
         Public SaveOk As Boolean
+        Public ServerHandle As Integer
     End Structure
 
     ''' <summary>
@@ -552,6 +574,19 @@ Partial Public Module COMModuleGlobals
         Public SQLString() As String
         Public SendErrorMessageToServer As Boolean
         Public DBIsOpen As Boolean
+        Public ServerHandle As Integer
+        Private _ErrorMessages As List(Of String)
+        Public ReadOnly Property ErrorMessages As List(Of String)
+            Get
+                If _ErrorMessages Is Nothing Then _ErrorMessages = New List(Of String)
+                Return _ErrorMessages
+            End Get
+        End Property
+        Public ReadOnly Property LastErrorMessage As String
+            Get
+                Return ErrorMessage
+            End Get
+        End Property
     End Structure
 
     Public Structure Type_DataSourceConfig
@@ -610,6 +645,9 @@ Partial Public Module COMModuleGlobals
         Public AsAlias As String
         Public ConOp As String 'Verknüpfung mit Folgebedingung (und oder oder)!
         Public Index As Integer
+        Public Enum FLDTYPE
+            NUM = CON.TLONG
+        End Enum
     End Structure
     Public Structure KundenLoginInputDTO
         Public partnerNummer As String
@@ -710,6 +748,7 @@ Partial Public Module COMModuleGlobals
         ASP_LIZENZMODULE
         HILFETEXTE
         FORMULARREGELN
+        TBL_COM_CONFIG
 
     End Enum
 

@@ -625,12 +625,6 @@ Partial Public Module COMModuleGlobals
 
 #Region "Codetafel"
 
-    Public Enum VALS
-        EQUAL = 0
-        GREATER
-        LESS
-        [ERROR]
-    End Enum
     ''' <summary>
     ''' Equal values are checked first. Two numbers compare numerically. Two dates are formatted
     ''' year first so that text comparison follows time order to the second. Everything else

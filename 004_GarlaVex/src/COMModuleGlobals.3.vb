@@ -11,7 +11,6 @@ Partial Public Module COMModuleGlobals
     Public Const DefaultFontName As String = "Courier New"
 
 
-    Public Const EQUAL_MAXLEN As Integer = 16
 
 
     Public Function Data_GetPDFPath(ByRef RecDef As Type_RecDefine) As String
@@ -69,7 +68,7 @@ Partial Public Module COMModuleGlobals
 
     End Sub
 
-    Public Sub pdfImportItemLine(ByRef Items As List(Of Type_PDFObj), x1 As Double, y1 As Double, Len As Double, y2 As Double, d As Double)
+    Public Sub pdfImportItemLine(ByRef Items As List(Of Type_PDFObj), x1 As Double, y1 As Double, Len As Double, y2 As Double, d As Double, Optional R As Integer = 0, Optional G As Integer = 0, Optional B As Integer = 0)
 
         Dim Item As New Type_PDFObj
         Item.Einh = "MM"
@@ -82,9 +81,9 @@ Partial Public Module COMModuleGlobals
         Item.y2 = y2
         Item.ThickN = d
         Item.Txt = PDFITEM_LINE
-        Item.Col_R = 0
-        Item.Col_G = 0
-        Item.Col_B = 0
+        Item.Col_R = R
+        Item.Col_G = G
+        Item.Col_B = B
         Items.Add(Item)
 
     End Sub
@@ -101,7 +100,7 @@ Partial Public Module COMModuleGlobals
     ''' emits a page break instead, restarts at yMin, redraws the header and returns True. After a
     ''' break, yAdd is not applied; y ends below the header.
     ''' </summary>
-    Public Function pdfAddYPos(ByRef y As Double, yAdd As Double, yMin As Double, yHgt As Double, LineHgt As Double, ByRef PDFItems As List(Of Type_PDFObj), HeaderItems() As Type_PDFObj) As Boolean
+    Public Function pdfAddYPos(ByRef y As Double, yAdd As Double, yMin As Double, yHgt As Double, LineHgt As Double, ByRef PDFItems As List(Of Type_PDFObj), Optional HeaderItems() As Type_PDFObj = Nothing) As Boolean
 
         If y + yAdd <= yHgt Then
             y = y + yAdd
@@ -126,7 +125,7 @@ Partial Public Module COMModuleGlobals
 
     End Function
 
-    Public Sub pdfImportItemText(ByRef Items As List(Of Type_PDFObj), x As Double, y As Double, Txt As String, FntName As String, FntHgt As Double, FntSchnitt As Integer, Ok As Boolean)
+    Public Sub pdfImportItemText(ByRef Items As List(Of Type_PDFObj), x As Double, y As Double, Txt As String, FntName As String, FntHgt As Double, FntSchnitt As Integer, Optional Ok As Boolean = True)
 
         Dim Item As New Type_PDFObj
         Item.FntName = FntName

@@ -1008,8 +1008,8 @@ Partial Public Module COMModuleGlobals
     '********************************************************************
     '
     Public Function FormelWerte(ByVal Daten As DataTable, ByVal Index As Integer, ByVal s As String, _
-                                ByVal Multi As Boolean, ByVal PageCount As Integer, ByVal PageAnz As Integer, _
-                                ByVal ArgExtern() As String) As String
+                                Optional ByVal Multi As Boolean = False, Optional ByVal PageCount As Integer = 0, Optional ByVal PageAnz As Integer = 0, _
+                                Optional ByVal ArgExtern() As String = Nothing) As String
         Dim i As Integer
         Dim tempText As String = ""
 

@@ -270,7 +270,7 @@ Partial Public Module COMModuleGlobals
     ''' <param name="r">DataRow; aus DBMreldef</param>
     ''' <returns>Feldtyp</returns>
     ''' <remarks></remarks>
-    Public Function Field_GetType(ByVal r As DataRow, ByRef Len As Integer) As String
+    Public Function Field_GetType(ByVal r As DataRow, Optional ByRef Len As Integer = 0) As String
         Dim Pos As Single
         Dim Len_H As Single
         Dim FldType As String

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 Imports System.IO
-Public Module COMModuleGlobals
+Partial Public Module COMModuleGlobals
 #Region "Konstanten"
 
     Public Const FORMAT_INTEGER As String = "###0"
@@ -112,7 +112,7 @@ Public Module COMModuleGlobals
         DataTable_Select = resdt
     End Function
 
-    Public Function DataTable_Select(ByVal dt As DataTable, ByRef flselect() As Type_FldVal, ByRef flwhere() As Type_FldVal, ByRef florder() As Type_FldVal, ByVal Distinct As Boolean) As DataTable
+    Public Function DataTable_Select(ByVal dt As DataTable, Optional ByRef flselect() As Type_FldVal = Nothing, Optional ByRef flwhere() As Type_FldVal = Nothing, Optional ByRef florder() As Type_FldVal = Nothing, Optional ByVal Distinct As Boolean = False) As DataTable
         Dim dbConn As Type_Conn
         Dim WHERECLAUSE, oderstr As String
         dbConn = Nothing
@@ -523,7 +523,7 @@ Public Module COMModuleGlobals
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function String_Fill(ByVal s As String, ByVal c As Char, _
-                                ByVal Length As Int32, ByVal Mode As Int32) As String
+                                ByVal Length As Int32, Optional ByVal Mode As Int32 = 0) As String
         Dim sr, fs As String
         sr = ""
         ' Longer input is cut to Length. Mode 1 pads on the right and any other Mode on the left:

@@ -5,7 +5,7 @@ Imports System.Globalization.CultureInfo
 Imports System.Data.SqlClient
 
 Partial Public Module COMModuleGlobals
-    Public Function ExtractItems(ByVal s As String, ByVal sep As String) As String()
+    Public Function ExtractItems(ByVal s As String, Optional ByVal sep As String = vbCrLf) As String()
         Dim answer() As String
         Dim actChar, lastChar As String
         Dim sepStart As Boolean
@@ -52,7 +52,7 @@ Partial Public Module COMModuleGlobals
         Return answer
     End Function
 
-    Public Function ExtractItem(ByVal idx As Integer, ByVal s As String, ByVal sep As String, ByVal toTrim As Boolean) As String
+    Public Function ExtractItem(ByVal idx As Integer, ByVal s As String, Optional ByVal sep As String = " ", Optional ByVal toTrim As Boolean = False) As String
         Dim answer As String = ""
 
         If s = "" Then
@@ -235,6 +235,8 @@ Partial Public Module COMModuleGlobals
         DATATABLE = -1
         ACCESS = 0
         SQLEXPRESS = 1
+        SQLSERVER = 1
+        ADO_Sql2000 = 1
         MYSQL = 2
     End Enum
 

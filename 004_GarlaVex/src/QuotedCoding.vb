@@ -1,6 +1,5 @@
 Option Strict Off
 Imports System.Text
-Imports System.Text.Encoding
 Imports System.Convert
 
 Public MustInherit Class QuotedCoding

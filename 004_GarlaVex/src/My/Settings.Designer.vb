@@ -39,6 +39,46 @@ Namespace My
                 Return CType(Me("stammConnectionString"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/CloudSybelix/wsGetData.asmx")>  _
+        Public ReadOnly Property GarlaVex_CloudSybelix_wsGetData() As String
+            Get
+                Return CType(Me("GarlaVex_CloudSybelix_wsGetData"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/priralio/wsGetData.asmx")>  _
+        Public ReadOnly Property GarlaVex_de_priralio_wsGetData() As String
+            Get
+                Return CType(Me("GarlaVex_de_priralio_wsGetData"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/z3/ECS_oNomenklatur_WebService_Endpoint")>  _
+        Public ReadOnly Property GarlaVex_com_tia_z3_ECS_oNomenklatur_WebService_Endpoint() As String
+            Get
+                Return CType(Me("GarlaVex_com_tia_z3_ECS_oNomenklatur_WebService_Endpoint"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/z31/ECS_CheckUp_WebService_Endpoint")>  _
+        Public ReadOnly Property GarlaVex_com_tia_z31_ECS_CheckUp_WebService_Endpoint() As String
+            Get
+                Return CType(Me("GarlaVex_com_tia_z31_ECS_CheckUp_WebService_Endpoint"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -1,0 +1,63 @@
+Public Class GarlaVexTests
+
+    Public Sub New()
+        ' What Const_Load would have read from the text table: ID type * 1000 + slot.
+        FLDTexts = New String(10) {}
+        FLDTexts(6) = "ID"
+        CONTexts = {"TEXT", "LONG", "", "", "", "", "DATETIME", "DOUBLE", "BOOLEAN"}
+    End Sub
+
+    <Fact>
+    Public Sub W_SplitsIdIntoTypeAndSlot()
+        Assert.Equal("ID", W(2006))
+        Assert.Equal("DATETIME", W(7006))
+        Assert.Equal("TEXTE", W(100000001))
+        Assert.Equal("", W(12345))
+    End Sub
+
+    <Fact>
+    Public Sub TableSelect_SqlServer_QuotesTextAndConvertsDates()
+        Dim conn As New Type_Conn With {.DBType = DB_SQLSERVER, .LocalHost = True}
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, "Name", "O'Brien")
+        TypeFldVal_Set(wh, "Datum", New Date(2024, 1, 31, 12, 0, 0), W(7006))
+        Table_Select(conn, "Kunden", False, Nothing, wh)
+        Dim sql As String = conn.SQLString(conn.SQLString.Length - 1)
+        Assert.StartsWith("SELECT * FROM Kunden WHERE (Kunden.[Name]", sql)
+        Assert.Contains("'O''Brien')", sql)
+        Assert.Contains("CONVERT(DATETIME, '2024-01-31 12:00:00' , 102)", sql)
+    End Sub
+
+    <Fact>
+    Public Sub RecUpdate_SqlServer_BracketsNamesAndQuotesValues()
+        Dim conn As New Type_Conn With {.DBType = DB_SQLSERVER}
+        Dim fl() As Type_FldVal = Nothing
+        TypeFldVal_Set(fl, "Name", "O'Brien", W(7000))
+        TypeFldVal_Set(fl, "Datum", New Date(2024, 1, 31, 12, 0, 0), W(7006))
+        TypeFldVal_Set(fl, "Anzahl", 3, W(7001))
+        Assert.Equal("[Name] = 'O''Brien',[Datum] = '20240131 12:00:00',[Anzahl] = 3", SQL_MakeUpdateString(conn, fl))
+    End Sub
+
+    <Fact>
+    Public Sub ExtractItem_DefaultsToBlankSeparator()
+        Assert.Equal("kg", ExtractItem(1, "12 kg"))
+        Assert.Equal("b", ExtractItem(1, "a; b ;c", ";", True))
+        Assert.Equal("", ExtractItem(5, "a;b", ";"))
+        Assert.Equal({"a", "", "b"}, ExtractItems("a" & vbCrLf & vbCrLf & "b"))
+    End Sub
+
+    <Fact>
+    Public Sub StringSplit_WrapsAtBlanks()
+        Assert.Equal({"Ware nicht", "gestellt"}, String_Split("Ware nicht gestellt", 12, True).ToArray)
+        Assert.Equal({"abcde", "fgh"}, String_Split("abcdefgh", 5, True).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub COMCrypto_RoundTripNeedsTheKey()
+        Dim c As String = COMCrypto.Encrypt("00001;Firma;;12345;Ort;Str;AES", "schluessel")
+        Assert.NotEqual("00001;Firma;;12345;Ort;Str;AES", c)
+        Assert.Equal("00001;Firma;;12345;Ort;Str;AES", COMCrypto.Decrypt(c, "schluessel"))
+        Assert.ThrowsAny(Of Exception)(Function() COMCrypto.Decrypt(c, "falsch"))
+    End Sub
+
+End Class

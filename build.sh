@@ -5,6 +5,12 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build LorleLio.sln -v q -nologo || exit 1
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+# The stand-ins of SQL Server and of the vendor's web services, on fresh data for each run.
+data=$(mktemp -d); cp -r stubs/WebServiceStandIn/server.sql stubs/WebServiceStandIn/files "$data/"
+mono stubs/SqlServerStandIn/bin/Debug/SqlServerStandIn.exe 14330 "$data" 001_LorleLio/src/Database >"$data/sql.log" 2>&1 & sqlpid=$!
+mono stubs/WebServiceStandIn/bin/Debug/WebServiceStandIn.exe 8088 "$data" >"$data/ws.log" 2>&1 & wspid=$!
+trap 'kill $sqlpid $wspid 2>/dev/null; rm -rf "$data"' EXIT
+sleep 2
 passed=0; failed=0; rc=0
 for dll in */*Tests/bin/Debug/*.Tests.dll; do
   [ -f "$dll" ] || continue

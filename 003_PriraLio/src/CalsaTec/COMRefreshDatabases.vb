@@ -34,15 +34,15 @@ Public Class COMRefreshDatabases
         Dim proxy As String = String.Empty
 
         Dim sql As String
-        Dim sqlCommand As OleDb.OleDbCommand
+        Dim sqlCommand As SqlClient.SqlCommand
 
-        Dim sqlConnection As New System.Data.OleDb.OleDbConnection _
+        Dim sqlConnection As New System.Data.SqlClient.SqlConnection _
             (System.Configuration.ConfigurationManager.ConnectionStrings("Data").ConnectionString & ";")
 
         Using sqlConnection
             sqlConnection.Open()
             sql = "select Optionen from Optionen where Typ=19"
-            sqlCommand = New OleDb.OleDbCommand(sql, sqlConnection)
+            sqlCommand = New SqlClient.SqlCommand(sql, sqlConnection)
             ' Gives an empty string when no matching option row exists.
             proxy = CString(sqlCommand.ExecuteScalar)
         End Using

@@ -2009,7 +2009,7 @@ Public Class COMBrabevexDataTransfer
             End If
         Next
     End Sub
-    Private Shared Sub DocIDListAdd(ByVal DokMaske As String, ByVal DokName As String, ByVal DokID As Long, ByVal FormDef As Type_FormDefine, ByRef DokList As ArrayList)
+    Public Shared Sub DocIDListAdd(ByVal DokMaske As String, ByVal DokName As String, ByVal DokID As Long, ByVal FormDef As Type_FormDefine, ByRef DokList As ArrayList)
         Dim s As String
         Dim LocHostMaske As Integer
         Dim LocHostData As Integer

@@ -83,6 +83,33 @@ Partial Public Module COMModuleGlobals
     Public glb_ServerURLs As New Hashtable
     Public glb_DiagnoseMode As Boolean
     Public glb_DiagnoseCount As Long
+    ''' <summary>Server of the unattended sanction-list check (002 sets it from glb_Server).</summary>
+    Public glb_ServerMode As Integer
+
+    ''' <summary>Option types (Optionen.Typ) of the proxy and the sign-in data that the login saves.</summary>
+    Public Enum ENUM_TYPE_MODULE
+        Proxy = OPTIONS.PROXY
+        Anmeldedaten = OPTIONS.ANMELDUNG
+    End Enum
+
+    ''' <summary>
+    ''' glb_Par.ProgrammMode: the AES module the licence holds (AESEASY runs as AESULTRA). Mode 3 (Mandant) offers the
+    ''' local/external choice, modes 1 and 5 leave out the declarant, mode 5 shows only the history.
+    ''' </summary>
+    Public Enum Type_PROGRAMM_MODE
+        AESNORMAL = 1
+        AESAGENTUR = 2
+        AESMANDANT = 3
+        AESPARTNER = 4
+        AESULTRA = 5
+    End Enum
+
+    ''' <summary>Further values of glb_Par.ProgrammMode, apart from the AES modes of Type_PROGRAMM_MODE.</summary>
+    Public Enum ProgrammModeEnum
+        Demo = 10
+        Admin = 11
+        Developer = 12
+    End Enum
 
     ''' <summary>Counts of the export declarations (AM), in total and per day of the last days.</summary>
     Public Structure Type_AESStatistik

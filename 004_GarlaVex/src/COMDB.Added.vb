@@ -40,4 +40,11 @@ Partial Public Class COMDB
         End Using
     End Sub
 
+    ''' <summary>Database handles by name: GLB is the global database (ASP_Firmen ...).</summary>
+    Public Class DBNames
+        Public Enum DBName
+            GLB = COMModuleGlobals.DB.ADMINISTRATION
+        End Enum
+    End Class
+
 End Class

@@ -100,6 +100,23 @@ Public Class COMDB
     End Function
 
 
+    ''' <summary>
+    ''' Full path of the database file of DBHandle (|DataDirectory| is StartUpPath); "" for a database on a server.
+    ''' Ok tells whether the file exists.
+    ''' </summary>
+    Public Shared Function DB_GetDBPath(ByVal StartUpPath As String, ByVal DBHandle As Integer, ByVal LocalHost As Boolean, ByRef Ok As Boolean) As String
+        Ok = False
+        If GetProviderName(DBHandle).ToLower <> "system.data.oledb" Then Return ""
+        For Each item As String In GetConnStr(DBHandle).Split(";"c)
+            If ExtractItem(0, item, "=", True).Trim = "Data Source" Then
+                Dim p As String = ExtractItem(1, item, "=", True).Trim.Trim("'"c).Replace("|DataDirectory|", StartUpPath)
+                Ok = File_Exists(p)
+                Return p
+            End If
+        Next
+        Return ""
+    End Function
+
     Private Shared Function GetProviderName(ByVal dbHdl As Integer) As String
         Dim dn As String = "System.Data.OleDb"
         Select Case dbHdl
@@ -113,6 +130,8 @@ Public Class COMDB
                 Return GetProviderNameFromConfig("OBJECTS")
             Case DB_HDL_COMPLIANCE
                 Return GetProviderNameFromConfig("COMPLIANCE")
+            Case DB_HDL_ADMIN
+                Return GetProviderNameFromConfig("ADMINISTRATION")
         End Select
         Return dn
     End Function
@@ -152,17 +171,17 @@ Public Class COMDB
 
         Select Case dbHdl
             Case DB_HDL_ADMIN
-                Return System.Configuration.ConfigurationManager.ConnectionStrings("ADMINISTRATION").ConnectionString
+                Return GetConnStrFromConfig("ADMINISTRATION")
             Case DB_HDL_DATA
                 Return GetConnStrFromConfig("DATA")
             Case DB_HDL_DATASQL
                 Return GetConnStrFromConfig("DATASQL")
             Case DB_HDL_COMPLIANCE
-                Return GetConnStrFromConfig("COMPLIANCE") & ";Jet OLEDB:Database Password = <DB_PASSWORD>;"
+                Return GetConnStrFromConfig("COMPLIANCE") & If(GetProviderName(dbHdl) = "System.Data.OleDb", ";Jet OLEDB:Database Password = <DB_PASSWORD>;", "")
             Case DB_HDL_CUSTOMS
                 Return GetConnStrFromConfig("CUSTOMS")
             Case DB_HDL_OBJECTS
-                Return GetConnStrFromConfig("OBJECTS") & ";Jet OLEDB:Database Password = <DB_PASSWORD>;"
+                Return GetConnStrFromConfig("OBJECTS") & If(GetProviderName(dbHdl) = "System.Data.OleDb", ";Jet OLEDB:Database Password = <DB_PASSWORD>;", "")
             Case Else
                 Return String.Empty
         End Select
@@ -255,7 +274,7 @@ Public Class COMDB
 #End Region
 
 #Region " Document functions "
-    Shared Sub Data_SaveDocumentPDF(ByVal FormName As String, ByVal DokumentName As String, ByVal Bezugsnummer1 As String, ByVal Bezugsnummer2 As String, ByVal Vorlagenname As String, ByVal PathName As String, ByVal AktualisiereHeader As Boolean)
+    Shared Sub Data_SaveDocumentPDF(ByVal FormName As String, ByVal DokumentName As String, ByVal Bezugsnummer1 As String, ByVal Bezugsnummer2 As String, ByVal Vorlagenname As String, ByVal PathName As String, Optional ByVal AktualisiereHeader As Boolean = True)
         Dim conn As Type_Conn
         Dim DocumentSaved As Boolean = False
         Dim std As Type_DBStandardValues = glb_Par.RecMarkDefault
@@ -2797,7 +2816,7 @@ Public Class COMDB
     End Function
 
     Shared Sub OEM_SetDBValue(ByVal conn As Type_Conn, ByVal TblDef As Object, _
-                              ByVal ID As String, ByVal FieldName As String, ByVal FieldVal As Object, ByVal FieldType As String)
+                              ByVal ID As String, ByVal FieldName As String, ByVal FieldVal As Object, Optional ByVal FieldType As String = "")
         Dim UpdateFields() As Type_FldVal = Nothing
         Dim UpdateFields2() As Type_FldVal = Nothing
 
@@ -2809,7 +2828,7 @@ Public Class COMDB
     End Sub
 
     Shared Sub OEM_SetDBValue(ByVal LocalHost As Boolean, ByVal TblDef As Object, _
-                            ByVal ID As String, ByVal FieldName As String, ByVal FieldVal As Object, ByVal FieldType As String)
+                            ByVal ID As String, ByVal FieldName As String, ByVal FieldVal As Object, Optional ByVal FieldType As String = "")
         Dim UpdateFields() As Type_FldVal = Nothing
         Dim UpdateFields2() As Type_FldVal = Nothing
         Dim conn As Type_Conn

@@ -1885,10 +1885,15 @@ Public Class COMDBSchema
         End Using
     End Sub
     Public Shared Sub Update_CodeTabellenUndFormulare(progVers As Object, firmennummer As Object)
+        Update_CodeTabellenUndFormulare(glb_Server, progVers, firmennummer, DB_HDL_DATA, 1, Nothing)
+    End Sub
+
+    ''' <summary>Applies the server's code-table and form files for progVers not yet applied; msg gets a line per file; True when one was.</summary>
+    Public Shared Function Update_CodeTabellenUndFormulare(Server As Integer, progVers As Object, firmennummer As Object, DBHandle As Integer, ServerHandle As Integer, ByRef msg As List(Of String)) As Boolean
         Using ws As de.sybelix.www.wsGetData = ws_Get()
             Dim ds As DataSet
             ds = ws.wsGetVersionedCodeTablesExt(progVers, firmennummer)
-            If ds Is Nothing Then Exit Sub
+            If ds Is Nothing Then Exit Function
             Dim dr() As DataRow
             dr = ds.Tables(0).Select("", W(2007) & " asc")
             Dim i As Integer
@@ -1929,14 +1934,15 @@ Public Class COMDBSchema
                     If Not ExecuteChanges(typ, isLocal, Nothing, ws, tabellenname, filename, localPfad, schema) Then
                         Continue For
                     End If
-
+                    If msg IsNot Nothing Then msg.Add(tabellenname & " aktualisiert (" & filename & ")")
+                    Update_CodeTabellenUndFormulare = True
                 Catch ex As Exception
 
                 End Try
 
             Next
         End Using
-    End Sub
+    End Function
 
     Private Shared Function ExecuteChanges(dbHandle As DB_TYP, localhost As Boolean, conn As Type_Conn, ws As de.sybelix.www.wsGetData, tabellenname As String, filename As String, pfad As String, schema As String) As Boolean
         Dim fl() As Type_FldVal

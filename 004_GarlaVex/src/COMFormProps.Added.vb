@@ -85,8 +85,19 @@ Partial Public Class COMFormProps
             List_Fields = Table_Select(conn, TBL.FORMULARFELDER, False, Nothing, fv)
             List_Formulas = Table_Select(conn, TBL.FORMULARFORMELN, False, Nothing, fv)
             List_FormGrids = Table_Select(conn, TBL.FORMULARGRIDS, False, Nothing, fv)
+            ' Tab controls and pages in the column order VBNETForm_ToFormProps adds its rows in.
+            List_TabControls = LoadList(Table_Select(conn, TBL.FORMULARTABCONTROLS, False, Nothing, fv), "Formularname", "Objektnummer", "Seitennummer", "X1", "Y1", "Länge", "Höhe", "ID")
+            List_TabPages = LoadList(Table_Select(conn, TBL.FORMULARTABPAGES, False, Nothing, fv), "Formularname", "TabID", "Objektnummer", "Beschriftung", "ImageID", "ID")
+            ' The columns the windows keep per field: check result, format change, previous format group, changed.
+            If List_Fields IsNot Nothing Then
+                For Each c As DataColumn In {New DataColumn("ok", GetType(Boolean)) With {.DefaultValue = True}, New DataColumn("FormatAendern", GetType(Integer)) With {.DefaultValue = 0},
+                                             New DataColumn("Format_vorh") With {.DefaultValue = ""}, New DataColumn("Changed", GetType(Integer)) With {.DefaultValue = 0}, New DataColumn("Feldart") With {.DefaultValue = ""}}
+                    If Not List_Fields.Columns.Contains(c.ColumnName) Then List_Fields.Columns.Add(c)
+                Next
+            End If
             If Not DataTable_IsEmpty(hdr) Then
                 Dim h As DataRow = hdr.Rows(0)
+                Beschreibung = CString(h(W(FLD.BESCHREIBUNG)))
                 Wid = CSng(CDouble(h("Breite"))) : Hgt = CSng(CDouble(h("Höhe")))
                 If CString(h("Einheit")) <> "" Then Einheit = CString(h("Einheit"))
                 maxPage = Math.Max(1, CInteger(h("Seiten")))
@@ -104,6 +115,7 @@ Partial Public Class COMFormProps
                 Next
             Next
         End Using
+        LoadStandardwerte()
     End Sub
 
     Private Function LoadObjects(ByRef conn As Type_Conn, ByVal Tbl As TBL, ByVal fv() As Type_FldVal, ByVal colors As DataTable, ByVal ColField As String, ByVal Prefix As String) As DataTable
@@ -272,6 +284,250 @@ Partial Public Class COMFormProps
     Private Function FieldTable(ByVal Feld As String) As DataTable
         If List_Details Is Nothing Then Return Nothing
         Return List_Details.Tables.Cast(Of DataTable).FirstOrDefault(Function(t) t.Columns.Contains(Feld.Trim("["c, "]"c)))
+    End Function
+
+    ' What the windows keep on the form they show.
+    Public Beschreibung As String
+    Public ZuSpeichern As Boolean
+    Public XMLPath As String = ""
+    Public XMLKill As Boolean
+    Public IsLoaded As Boolean
+    Public PageMode As Boolean
+    Public ImportData As Boolean
+    Public VollDruckErlaubt As Boolean
+    Public FieldModeDefault As Integer
+    Public SaveMode As Integer
+    Public ContainerUebersichtIdx As Integer
+    Public KonfigurationUebernahme As String
+    Public FormatVorlageAkt As String = ""
+    Public FormatVorlageVorher As String = ""
+    Public StandardVorlageVorhanden As Boolean
+    Public StandardFelderVorhanden As Boolean
+    ''' <summary>Names of the format templates (column 0).</summary>
+    Public List_FormatVorlagen As New DataTable
+    Public List_TabControls As DataTable
+    Public List_TabPages As DataTable
+    ''' <summary>Grid cells of a record kept as document (Ctr = grid ID, Position, Feldname, Feldinhalt).</summary>
+    Public List_GridDetails As DataTable
+
+    ''' <summary>A table with the columns Cols (numbers as Double), then src's other columns, holding src's rows.</summary>
+    Private Shared Function LoadList(ByVal src As DataTable, ByVal ParamArray Cols() As String) As DataTable
+        Dim dt As New DataTable
+        For Each c As String In Cols
+            dt.Columns.Add(c, If(c = "Formularname" OrElse c = "Beschriftung", GetType(String), GetType(Double)))
+        Next
+        If src Is Nothing Then Return dt
+        For Each c As DataColumn In src.Columns
+            If Not dt.Columns.Contains(c.ColumnName) Then dt.Columns.Add(c.ColumnName, c.DataType)
+        Next
+        For Each r As DataRow In src.Rows
+            Dim n As DataRow = dt.NewRow
+            For Each c As DataColumn In src.Columns
+                If r(c) IsNot DBNull.Value Then n(c.ColumnName) = r(c)
+            Next
+            dt.Rows.Add(n)
+        Next
+        Return dt
+    End Function
+
+    Private Shared Function NextID(ByVal dt As DataTable) As Long
+        If DataTable_IsEmpty(dt) Then Return 1
+        Return dt.Rows.Cast(Of DataRow).Max(Function(r) CLong(r(W(DBF_ID)))) + 1
+    End Function
+
+    ''' <summary>The next free IDs of the tab controls, tab pages and grids.</summary>
+    Public Function NextIDTabCtrl() As Long
+        Return NextID(List_TabControls)
+    End Function
+    Public Function NextIDTabPage() As Long
+        Return NextID(List_TabPages)
+    End Function
+    Public Function NextIDGrid() As Long
+        Return NextID(List_FormGrids)
+    End Function
+
+    ''' <summary>True when table Index of List_Details (-1: any table) holds a row.</summary>
+    Public Function HasData(ByVal Index As Integer) As Boolean
+        If List_Details Is Nothing Then Return False
+        Return List_Details.Tables.Cast(Of DataTable).Where(Function(t, i) Index < 0 OrElse i = Index).Any(Function(t) t.Rows.Count > 0)
+    End Function
+
+    ' The user's own default entries of fields: table Personalisierungsdaten of the data database.
+    Private Const STANDARDEINTRAG As String = "persönlicher Standardeintrag"
+
+    ''' <summary>The user's default entries become the fields' Standardwert.</summary>
+    Private Sub LoadStandardwerte()
+        If DataTable_IsEmpty(List_Fields) Then Return
+        Dim conn As New Type_Conn, dt As DataTable
+        Using DB_Open(FormDef.DBHandle_Daten, FormDef.ServerHandle_Daten, conn)
+            dt = Table_Select(conn, TBL.USERFELDFORMATE, False, Nothing, FormatKey("", ""))
+        End Using
+        If DataTable_IsEmpty(dt) OrElse Not dt.Columns.Contains(W(FLD.TABELLENNAME)) Then Return
+        For Each s As DataRow In dt.Rows
+            For Each r As DataRow In List_Fields.Select(W(DBF_FELDNAME) & " = '" & CString(s(W(DBF_FELDNAME))).Replace("'", "''") & "' AND " &
+                                                        W(FLD.TABELLENNAME) & " = '" & CString(s(W(FLD.TABELLENNAME))).Replace("'", "''") & "'")
+                r("Standardwert") = s(STANDARDEINTRAG) : r("StandardwertConfig") = s(STANDARDEINTRAG)
+                StandardFelderVorhanden = True
+            Next
+        Next
+    End Sub
+
+    ''' <summary>The key of the user's entry for field FeldName ("" = all fields) of table Tabellenname ("" = all).</summary>
+    Private Shared Function FormatKey(ByVal FeldName As String, ByVal Tabellenname As String) As Type_FldVal()
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, W(DBF_FIRMENNUMMER), glb_Par.Firmen_Nummer)
+        TypeFldVal_Set(wh, W(FLD.USERINSERT), glb_Par.User)
+        If CString(FeldName) <> "" Then TypeFldVal_Set(wh, W(DBF_FELDNAME), FeldName)
+        If CString(Tabellenname) <> "" Then TypeFldVal_Set(wh, W(FLD.TABELLENNAME), Tabellenname)
+        Return wh
+    End Function
+
+    ''' <summary>Deletes the user's entry Art ("STANDARDEINTRAG": the default value) of field FeldName of table Tabellenname.</summary>
+    Public Sub DeleteFormat(ByVal conn As Type_Conn, ByVal Vorlage As String, ByVal f As COMFormProps, ByVal FeldName As String, ByVal Art As String, ByVal Tabellenname As String)
+        Table_RecDelete(conn, TBL.USERFELDFORMATE, FormatKey(FeldName, Tabellenname))
+    End Sub
+
+    ''' <summary>Stores Wert as the user's entry Art ("STANDARDEINTRAG": the default value) of field FeldName of table Tabellenname.</summary>
+    Public Sub SaveFormat(ByVal conn As Type_Conn, ByVal Vorlage As String, ByVal f As COMFormProps, ByVal FeldName As String, ByVal Art As String, ByVal Wert As String, ByVal Tabellenname As String)
+        Dim fl() As Type_FldVal = FormatKey(FeldName, Tabellenname)
+        TypeFldVal_Set(fl, STANDARDEINTRAG, Wert)
+        TypeFldVal_Set(fl, W(FLD.TIMEINSERT), GetSystemTime(), W(7006))
+        Table_RecInsert(conn, TBL.USERFELDFORMATE, fl, True, False)
+    End Sub
+
+    ''' <summary>Text as field type FeldTyp shows it: numbers and dates in the format FormatHandle (table Feldformate) or the type's own (N2, d ...).</summary>
+    Public Function Field_FormatText(ByVal Text As String, ByVal FormatHandle As Integer, ByVal MultiLine As Boolean, ByVal FeldTyp As String) As String
+        Dim attr As New Type_FieldAttr
+        Format_GetAttr(Me, "", -1, CString(FeldTyp), attr)
+        Dim fmt As String = If(FormatHandle <> 0, FieldFormat_Get(FormatHandle), CString(attr.Formatierung))
+        If fmt = "" OrElse CString(Text).Trim = "" Then Return Text
+        If fmt.StartsWith("N") AndAlso IsNumeric(Text) Then Return CDbl(Text).ToString(fmt)
+        If IsDate(Text) AndAlso Not IsNumeric(Text) Then Return CDate(Text).ToString(fmt)
+        Return Text
+    End Function
+
+    ''' <summary>Gives control ctl the font (at Zoom), lock, alignment, length and lines of Attr.</summary>
+    Public Sub Field_SetAttr(ByVal ctl As Control, ByVal Attr As Type_FieldAttr, ByVal g As Graphics)
+        ctl.Font = New Font(CString(Attr.FontName), CSng(If(IsNumeric(Attr.FontSize), CDbl(Attr.FontSize), 10)) * Zoom, FontStyle_FromHandle(Attr.FontSchnitt), GraphicsUnit.Point)
+        ctl.Enabled = Not Attr.FeldSperre
+        If TypeOf ctl Is TextBox Then
+            With CType(ctl, TextBox)
+                .Multiline = Attr.MultiLine
+                If Attr.MaxLen > 0 Then .MaxLength = Attr.MaxLen
+                .TextAlign = If(Attr.TextAlignment = 1, HorizontalAlignment.Right, If(Attr.TextAlignment = 2, HorizontalAlignment.Center, HorizontalAlignment.Left))
+            End With
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The items of field row r's resource menu: all entries (when asked), the value lookup, locating and
+    ''' new entries for a field with a resource, context and branch help for its help codes, its properties.
+    ''' </summary>
+    Public Sub Field_GetMenuAttr(ByVal r As DataRow, ByRef x As Integer, ByRef y As Integer, ByVal ShowAllEntries As Boolean, ByRef AllEntriesVisible As Boolean,
+                                 ByRef FieldValueLookup As Boolean, ByRef ShowKontext As Boolean, ByRef ShowZweig As Boolean, ByRef ShowEig As Boolean,
+                                 ByRef ShowLocate As Boolean, ByRef ShowNeu As Boolean)
+        Dim Ress As Boolean = Field_GetRessCode(r, False, False, False, False, False, 0) <> ""
+        Dim Hilfe = Function(c As String) r.Table.Columns.Contains(c) AndAlso CString(r(c)).Trim <> ""
+        AllEntriesVisible = ShowAllEntries And Ress
+        FieldValueLookup = Ress : ShowLocate = Ress : ShowNeu = Ress
+        ShowKontext = Hilfe("Hilfecode1") : ShowZweig = Hilfe("Hilfecode2") : ShowEig = True
+    End Sub
+
+    ''' <summary>
+    ''' Checks the value (column Text) of every field (Field_CheckValue): each fault goes into ErrList, and
+    ''' a field whose result changed gets ok set anew and FormatAendern = 1.
+    ''' </summary>
+    Public Sub Field_CheckBedingungen(ByRef ErrList As List(Of Type_Error))
+        If DataTable_IsEmpty(List_Fields) Then Return
+        For Each r As DataRow In List_Fields.Rows
+            Dim Wert As String = CString(r("Text"))
+            Dim Code As String = Field_CheckValue(Wert, r, False, CStr(False), Nothing)
+            If CBoolean(r("ok")) <> (Code = "0") Then r("ok") = (Code = "0") : r("FormatAendern") = 1
+            If Code <> "0" AndAlso ErrList IsNot Nothing Then
+                ErrList.Add(New Type_Error With {.Code = Code, .FieldName = CString(r(W(DBF_FELDNAME))), .TableName = CString(r(W(FLD.TABELLENNAME))), .FeldInhalt = Wert})
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The message to a result of Field_CheckValue ("" for "0").</summary>
+    Public Function GetErrMessage(ByVal Wert As String, ByVal Code As String) As String
+        Select Case CString(Code)
+            Case "", "0" : Return ""
+            Case "8001" : Return "Pflichtfeld ist nicht ausgefüllt"
+            Case "8002" : Return "'" & Wert & "' entspricht nicht dem Format des Feldes"
+            Case "8003" : Return "'" & Wert & "' ist in der Auswahlliste nicht vorhanden"
+            Case "8005" : Return "'" & Wert & "' ist kein gültiges Datum"
+            Case "8006" : Return "'" & Wert & "' ist keine gültige Zahl"
+        End Select
+        Return "Fehler " & Code & ": '" & Wert & "'"
+    End Function
+
+    ''' <summary>
+    ''' Reads a grid's ShowFields "x;y;w;Container;Font;Column|Width;...": where its pick list of rows
+    ''' stands, in which container and font, and the columns it shows. False when it names no column.
+    ''' </summary>
+    Public Function dgv_HasRelatedComboBox(ByVal Def As String, ByRef x As Integer, ByRef y As Integer, ByRef w As Integer, ByRef Ctr As Integer,
+                                           ByRef FontHandle As Integer, ByRef ShowFields() As String) As Boolean
+        Dim p() As String = CString(Def).Split(";"c)
+        If p.Length < 6 Then Return False
+        x = CInteger(p(0)) : y = CInteger(p(1)) : w = CInteger(p(2)) : Ctr = CInteger(p(3)) : FontHandle = CInteger(p(4))
+        ShowFields = p.Skip(5).Where(Function(s) s.Trim <> "").ToArray
+        Return ShowFields.Length > 0
+    End Function
+
+    ''' <summary>
+    ''' Saves List_Details as record RecDef with conn (FldVals first set in every row of the main table):
+    ''' in EditMode over the stored record, whose rows are replaced, else as a new record; RecDef.IDRec
+    ''' gets its ID. With Pruefen the fields are checked first (Field_CheckBedingungen into Protokoll,
+    ''' ErrorsRead when there were faults). Returns List_Details, or Nothing with ErrNumber and ErrNr.
+    ''' </summary>
+    Public Function Data_SaveRecord(ByVal Func As FKT, ByRef RecDef As Type_RecDefine, ByVal RecIdx As Integer, ByVal RecCount As Integer, ByVal EditMode As Boolean,
+                                    ByVal AnzErrSemantik As Integer, ByRef ErrorsRead As Boolean, ByVal FirstRec As Boolean, ByRef Protokoll As List(Of Type_Error),
+                                    ByRef ErrNumber As Long, ByRef ErrNr As String, ByVal StandardValues As Object, ByVal Progress As Object,
+                                    ByVal FldVals() As Type_FldVal, ByVal Path As String, ByVal XMLMode As Boolean, ByRef conn As Type_Conn, ByVal Pruefen As Boolean) As DataSet
+        If List_Details Is Nothing OrElse Not List_Details.Tables.Contains(MainTableName) Then ErrNr = "Keine Daten zum Speichern" : Return Nothing
+        If Pruefen Then
+            If Protokoll Is Nothing Then Protokoll = New List(Of Type_Error)
+            Field_CheckBedingungen(Protokoll)
+            ErrorsRead = Protokoll.Count > 0
+        End If
+        For Each v As Type_FldVal In If(FldVals, New Type_FldVal() {})
+            For Each r As DataRow In List_Details.Tables(MainTableName).Rows
+                If r.Table.Columns.Contains(v.Name) Then r(v.Name) = v.Value
+            Next
+        Next
+        Dim Neu As Boolean = Not EditMode OrElse Not ID_IsValid(RecDef.IDRec)
+        Dim std As Type_DBStandardValues = glb_Par.RecMarkDefault
+        std.UserInsert = glb_Par.User : std.UserLastChange = glb_Par.User
+        std.UserTimeInsert = GetSystemTime() : std.UserTimeLastChange = std.UserTimeInsert
+        Dim ID As Object
+        Using DB_Open(RecDef.DBHandle, If(RecDef.LocalHost, 0, RecDef.ServerHandle), conn)
+            If Not Neu Then
+                For Each dt As DataTable In List_Details.Tables
+                    Dim wh() As Type_FldVal = Nothing
+                    TypeFldVal_Set(wh, W(If(dt.TableName = MainTableName(), DBF_ID, FLD.IDMAIN)), RecDef.IDRec, ID_GetTypeFromValue(RecDef.IDRec))
+                    Table_RecDelete(conn, dt.TableName, wh)
+                Next
+            End If
+            ID = Data_SaveDataSet(conn, If(Neu, Nothing, RecDef.IDRec), Neu, std, AnzErrSemantik)
+        End Using
+        If Not ID_IsValid(ID) Then
+            ErrNumber = conn.ErrorCode
+            ErrNr = If(CString(conn.ErrorMessage) = "", "Fehler beim Speichern", conn.ErrorMessage)
+            Return Nothing
+        End If
+        RecDef.IDRec = ID
+        Return List_Details
+    End Function
+
+    ''' <summary>Saves the record shown (List_Details) as RecDef(RecPtr) (Data_SaveRecord); False, with a message unless Still, when that failed.</summary>
+    Public Function DB_Save(ByVal Still As Boolean) As Boolean
+        Dim conn As New Type_Conn, ErrNr As String = ""
+        If RecDef Is Nothing OrElse RecPtr > RecDef.GetUpperBound(0) Then Return False
+        If Data_SaveRecord(FKT.FORMULAR_SPEICHERN, RecDef(RecPtr), RecPtr, RecDef.Length, True, 0, False, False, Nothing, 0, ErrNr, Nothing, Nothing,
+                           Nothing, "", False, conn, False) IsNot Nothing Then Return True
+        If Not Still Then MsgBox(ErrNr, MsgBoxStyle.Exclamation)
+        Return False
     End Function
 
 End Class

@@ -290,6 +290,13 @@ Public Class COMImport
     End Function
 
     Private _dtPack As DataTable
+
+    ''' <summary>As the constructor below, for callers that pass UserOffMode as a flag (and a progress item it does not use).</summary>
+    Public Sub New(ByVal NameSchema As String, ByVal Path As String, ByVal Lesen As Boolean, ByVal MnuItemProgress As System.Windows.Forms.ToolStripItem,
+                   ByVal DirektErsetzen As Boolean, ByVal UserOffMode As Boolean, ByVal FirmenNr As String)
+        MyClass.New(NameSchema, False, Path, Lesen, DirektErsetzen, If(UserOffMode, 1, 0), FirmenNr, 0, Nothing)
+    End Sub
+
     ''' <summary>
     ''' Reads the configured definitions for NameSchema and, when Lesen is set, reads, checks and
     ''' cumulates their data. UserOffMode is a flag on entry and returns the configuration index.

@@ -758,6 +758,13 @@ Partial Public Module COMModuleGlobals
         'Verwaltung Wartung
         WARTUNG_VERTRAEGEDRUCKEN = 130000
 
+        ' The names the windows use: save a draft, go to the first record picked in the search
+        ' grid, start and close the text search.
+        FormularZwischenspeichern = FORMULAR_SPEICHERN
+        GridSearch = DATASET_MOVEFIRST
+        SuchenStart = TEXTSUCHE_START
+        SuchenStop = TEXTSUCHE_ENDE
+
     End Enum
 #End Region
 

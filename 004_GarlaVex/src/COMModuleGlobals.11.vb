@@ -63,6 +63,10 @@ Partial Public Module COMModuleGlobals
     Public Enum IDS
         LONGSET = 9000
         TEXTSET = 9001
+        ' The ID types the windows name after their records: text IDs.
+        AES = TEXTSET
+        Obj_Packstueck = TEXTSET
+        Tabelle9001_RechnungsEingangsListe = TEXTSET
     End Enum
     Public Enum MSG
         CONFIRMDELETEDOC = 6000
@@ -142,9 +146,13 @@ Partial Public Module COMModuleGlobals
         COMPLIANCE = 26
     End Enum
 
+    Public Enum enum_Compliance_Options
+        REG_COMPLIANCE = OPTIONS.COMPLIANCE
+    End Enum
+
     ''' <summary>
     ''' Codes run from 2000 to 2110 without gaps, so the next free field code is 2111. The blocks of
-    ''' TBL (1000 to 1072), FLD (2000s), SQL (3000s), MSG (6000s), PTH (8000) and IDS (9000s) do not
+    ''' TBL (1000 to 1075), FLD (2000s), SQL (3000s), MSG (6000s), PTH (8000) and IDS (9000s) do not
     ''' overlap. Keep new codes inside their own block so they stay apart.
     ''' </summary>
     Public Enum FLD
@@ -406,6 +414,7 @@ Partial Public Module COMModuleGlobals
         Public LizenzKeyExtern As String
         Public DemoOnly As Boolean
         Public ModeAutoSave As AUTOSAVEMODE
+        Public Password As String
     End Structure
 
     Public Structure Type_AnwenderOEM
@@ -748,7 +757,30 @@ Partial Public Module COMModuleGlobals
         ASP_LIZENZMODULE
         HILFETEXTE
         FORMULARREGELN
-        TBL_COM_CONFIG
+        ' The data sources (VorgangsID, Schema, Felder ...) of WINDataSource.
+        TBL_COM_CONFIG = DATENQUELLEN
+        ' The names other parts give the tables of TEXTE (type TBL).
+        Tabelle1034_CodeTabelle = TEXTBAUSTEINE
+        Tabelle1035_Dokumente = DOCUMENT
+        Dokumente = DOCUMENT
+        AES_Ausfuhr_Dokumente = DOCUMENT
+        Tabelle1036_DokumentenContainer = DOCUMENTDETAILS
+        AES_Übermittlung = AM
+        Tabelle1045_Warenbezeichnungen = AMPOSITIONEN
+        FT_USER = ASP_ANWENDER
+        TBL_WAW_TELOSNETZ_BENUTZERVERWALTUNG = ASP_ANWENDER
+        TBL_COM_PARTNER_ADRESSEN = ASP_PARTNER
+        ASP_PERSON = ASP_PERSONEN
+        TBL_BRABEVEX_Personen = ASP_PERSONEN
+        Tabelle1066_Personalisierungsdaten = USERFELDFORMATE
+        GARANT = ASP_LIZENZEN
+        TBL_WAW_TELOSNETZ_LIZENZEN = ASP_LIZENZEN
+        TBL_BRABEVEX_Lizenzen = ASP_LIZENZEN
+        GARANT_Programmmodule = ASP_LIZENZMODULE
+        ' TEXTE 1073 to 1075: the items of the AM, its export documents (ABD), the users.
+        Ausfuhranmeldung = 1073
+        AMABD = 1074
+        ASP_USER = 1075
 
     End Enum
 
@@ -783,6 +815,12 @@ Partial Public Module COMModuleGlobals
         TABLEPROTOKOLL
         INTRAVERSPROTOKOLL
         AKTIVIERUNGSLISTE
+        ' The names of WINModuleGlobals.Path_Make.
+        PT_DAT_PERSONENLISTE = USERTEMPPDF
+        PT_DAT_FIRMENLISTE = FIRMENPROTOKOLL
+        PT_DAT_FIRMENFORMBRIEF = TABLEPROTOKOLL
+        PT_DAT_INTRASTAT_VERSENDUNG = INTRAVERSPROTOKOLL
+        PATH_DB = AKTIVIERUNGSLISTE
 
     End Enum
 
@@ -796,6 +834,10 @@ Partial Public Module COMModuleGlobals
         KEININTERESSE = 10
         KEININTERESSEAES = 11
         NICHTANSCHREIBEN = 99
+        USER6_0_AES = USERAES
+        KEIN_INTERESSE = KEININTERESSE
+        KEIN_INTERESSE_AES = KEININTERESSEAES
+        NICHT_ANSCHREIBEN = NICHTANSCHREIBEN
     End Enum
 
     ''' <summary>

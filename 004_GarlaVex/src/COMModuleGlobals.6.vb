@@ -705,7 +705,7 @@ Partial Public Module COMModuleGlobals
         DB_Close(Conn)
     End Function
 
-    Public Sub Options_Delete(ByVal Typ As Integer, ByVal Bereich As String, ByVal UserAbh As Boolean)
+    Public Sub Options_Delete(ByVal Typ As Integer, ByVal Bereich As String, Optional ByVal UserAbh As Boolean = False)
         Dim Conn As Type_Conn
         Conn = New Type_Conn
 
@@ -782,7 +782,7 @@ Partial Public Module COMModuleGlobals
         End Using
     End Function
 
-    Public Function Options_Read(ByVal Typ As Integer, ByVal Bereich As String, ByVal UserAbh As Boolean) As DataTable
+    Public Function Options_Read(ByVal Typ As Integer, ByVal Bereich As String, Optional ByVal UserAbh As Boolean = False) As DataTable
         Dim Conn As Type_Conn
         Conn = New Type_Conn
 

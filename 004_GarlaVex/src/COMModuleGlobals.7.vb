@@ -46,7 +46,7 @@ Partial Public Module COMModuleGlobals
     ''' <param name="Order">Sortierung, Feldliste durch Komma getrennt</param>
     ''' <returns>DataTable</returns>
     ''' <remarks></remarks>
-    Public Function DataTable_Select(ByVal dt As DataTable, ByRef flselect() As Type_FldVal, ByVal Filter As String, ByVal Order As String, ByVal Distinct As Boolean) As DataTable
+    Public Function DataTable_Select(ByVal dt As DataTable, ByRef flselect() As Type_FldVal, ByVal Filter As String, ByVal Order As String, Optional ByVal Distinct As Boolean = False) As DataTable
         Dim resdt As DataTable
         Dim iSpal, Idx As Int32
         Dim dtRows() As DataRow

@@ -118,6 +118,37 @@ Partial Public Module COMModuleGlobals
     End Function
 
 
+    ''' <summary>
+    ''' Loads the texts that Const_Load reads from the databases (rows ID, TEXT, RESSTYPE of TEXTE and
+    ''' KONFIGURATION) from the file const.xml in Path. False when the file is missing.
+    ''' </summary>
+    Public Function Const_LoadXML(ByVal Path As String) As Boolean
+        Dim FileName As String = System.IO.Path.Combine(CString(Path), "const.xml")
+        If Not File_Exists(FileName) Then Return False
+        Dim ds As New DataSet
+        ds.ReadXml(FileName)
+        For Each tb As DataTable In ds.Tables
+            For Each r As DataRow In tb.Rows
+                Dim iID As Integer = CInt(r("ID")) Mod 1000
+                Dim s As String = CStr(r(FTYP_TEXT))
+                Select Case r("RESSTYPE").ToString.ToUpper
+                    Case "PATH" : ReDim Preserve PATH_Configs(iID) : PATH_Configs(iID) = s
+                    Case "TBL" : ReDim Preserve TBLTexts(iID) : TBLTexts(iID) = s
+                    Case "DB" : ReDim Preserve DBTexts(iID) : DBTexts(iID) = s
+                    Case "SQL" : ReDim Preserve SQLTexts(iID) : SQLTexts(iID) = s
+                    Case "ERR" : ReDim Preserve ERRTexts(iID) : ERRTexts(iID) = s
+                    Case "HLP" : ReDim Preserve HLPTexts(iID) : HLPTexts(iID) = s
+                    Case "MSG" : ReDim Preserve MSGTexts(iID) : MSGTexts(iID) = s
+                    Case "FLD" : ReDim Preserve FLDTexts(iID) : FLDTexts(iID) = s
+                    Case "CON" : ReDim Preserve CONTexts(iID) : CONTexts(iID) = s
+                    Case "IDS" : ReDim Preserve IDTexts(iID) : IDTexts(iID) = s
+                    Case "AES" : ReDim Preserve AESTexts(iID) : AESTexts(iID) = s
+                End Select
+            Next
+        Next
+        Return True
+    End Function
+
     Public Function File_GetStream(ByVal Path As String) As Byte()
 
         '−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−−

@@ -176,6 +176,10 @@ Partial Public Module COMModuleGlobals
         NONE = 0
         DB = 1
         FILE = 2
+        ' The names the windows use: drafts off, into the database, into an XML file.
+        Off = NONE
+        DB2DB = DB
+        DB2XML = FILE
     End Enum
 
     Public Enum C
@@ -220,6 +224,23 @@ Partial Public Module COMModuleGlobals
         FORMULAR_PROTOKOLL = 13
         FORMULAR_PRINT = 14
         FORMULAR_PUBLISH = 15
+        ' The other names the windows pass: document types of table Document (Datentyp) and the
+        ' modes of OEM_DocumentsMake.
+        KEIN = FORMULAR_NORMAL
+        unknown = FORMULAR_NORMAL
+        DOKUMENT = FORMULAR_EXTERN
+        DOCUMENT = FORMULAR_EXTERN
+        PDF = FORMULAR_PDF
+        ZEICHENKETTE = TEXT
+        DataSet = FORMULAR_AM_AES
+        AM0734 = FORMULAR_AM_AM
+        ArrayList = FORMULAR_FROMAM
+        Status_Liste = FORMULAR_PROTOKOLL
+        OFFER = Status_Liste
+        Druckjob1 = FORMULAR_AM_XML
+        Druckjob2 = FORMULAR_PRINT
+        SEND = Druckjob1
+        Publish = FORMULAR_PUBLISH
     End Enum
 
     Public Enum DB
@@ -269,6 +290,9 @@ Partial Public Module COMModuleGlobals
         EQUAL = 0
         CONTENTCHANGED = 1
         STRUCTURECHANGED = 2
+        ' DataTable_Compare: rows added change the row count, rows modified the contents.
+        ADDED = STRUCTURECHANGED
+        MODIFIED = CONTENTCHANGED
     End Enum
 
     ''' <summary>
@@ -309,6 +333,19 @@ Partial Public Module COMModuleGlobals
         UP = 2
         DOWN = 3
         TAB = 4
+        ' The directions of WinFormular.Field_Find (Key_GetMode returns the FN_ names).
+        PreviousChar = LEFT
+        NextChar = RIGHT
+        PreviousLine = UP
+        NextLine = DOWN
+        NextField = TAB
+        FN_LEFT = LEFT
+        FN_RIGHT = RIGHT
+        FN_UP = UP
+        FN_DOWN = DOWN
+        FN_NEXT = TAB
+        ' Moves into the open pick list.
+        LISTSEARCH = 5
     End Enum
 
 End Module

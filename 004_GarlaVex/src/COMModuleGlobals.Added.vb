@@ -113,6 +113,19 @@ Partial Public Module COMModuleGlobals
         Return If(ErrMsg = "", "Datei nicht geladen: " & ServerPath, ErrMsg)
     End Function
 
+    ''' <summary>Fetches ServerPath when the server's copy is newer than LocalPath; True when a new version was stored.</summary>
+    Public Function File_DownloadNewVersion(ByVal ServerHandle As Integer, ByVal ServerPath As String, ByVal LocalPath As String) As Boolean
+        Dim Angelegt, Geaendert As Date, AnzBytes As Long
+        If ServerHandle = 0 Then
+            If Not File_Exists(ServerPath) Then Return False
+            Geaendert = File.GetLastWriteTime(ServerPath)
+        Else
+            WebService_FileInfo(ServerHandle, ServerPath, Angelegt, Geaendert, AnzBytes)
+        End If
+        If File_Exists(LocalPath) AndAlso File.GetLastWriteTime(LocalPath) >= Geaendert Then Return False
+        Return File_DownLoad(ServerHandle, ServerPath, LocalPath) = ""
+    End Function
+
     Public Sub Diagnose_Write(ByVal Text As String)
         File_WriteAppend(Path.Combine(Application.StartupPath, "diagnose.txt"), Text)
     End Sub
@@ -215,6 +228,46 @@ Partial Public Module COMModuleGlobals
 
     Public Function OEM_COMFormPropsGet(ByVal FrmName As String, ByVal Index As Integer, ByVal FormDef As Type_FormDefine, ByVal RecDef() As Type_RecDefine, ByVal DocType As DATATYPE) As COMFormProps
         Return New COMFormProps(FrmName, Index, FormDef, RecDef, DocType)
+    End Function
+
+    ''' <summary>Folder of the const.xml that ImportSOVA loads (Const_LoadXML): the program's folder.</summary>
+    Public glb_CodelistenPath As String = AppDomain.CurrentDomain.BaseDirectory
+    ''' <summary>Folders of the server tasks (as GetOptsServerTasks makes them).</summary>
+    Public glb_ServerOpts As Type_OptsServerTasks
+    ''' <summary>Emergency mode: WinAESControl checks nothing.</summary>
+    Public glb_Notfall As Boolean
+    ''' <summary>Balance of the AES account (cents) as WinPay read it last.</summary>
+    Public glb_Kontostand As Long
+
+    ''' <summary>A string of "0" and "1" read as a binary number ("" is 0).</summary>
+    Public Function BinToInt(ByVal Bin As String) As Integer
+        Return If(CString(Bin).Trim = "", 0, Convert.ToInt32(CString(Bin).Trim, 2))
+    End Function
+
+    ''' <summary>Column FieldName of the first row of dt that fits Where ("" when none does).</summary>
+    Public Function DataTable_GetValue(ByVal dt As DataTable, ByVal FieldName As String, ByVal Where() As Type_FldVal) As String
+        Dim sel As DataTable = DataTable_Select(dt, Nothing, Where)
+        If DataTable_IsEmpty(sel) Then Return ""
+        Return CString(sel.Rows(0)(FieldName))
+    End Function
+
+    ''' <summary>The file the user picks to write (Filter as "CSV-Dateien|*.CSV"); Nothing when cancelled.</summary>
+    Public Function Path_GetFullName(ByVal Filter As String) As String
+        Using d As New SaveFileDialog With {.Filter = Filter}
+            Return If(d.ShowDialog = DialogResult.OK, d.FileName, Nothing)
+        End Using
+    End Function
+
+    ''' <summary>The existing file the user picks (Filter as "Key-Dateien|*.KEY"); Nothing when cancelled.</summary>
+    Public Function Path_GetFullNameOpen(ByVal Filter As String) As String
+        Using d As New OpenFileDialog With {.Filter = Filter}
+            Return If(d.ShowDialog = DialogResult.OK, d.FileName, Nothing)
+        End Using
+    End Function
+
+    ''' <summary>True when Address has the form name@domain.tld.</summary>
+    Public Function Check_MailAddress(ByVal Address As String) As Boolean
+        Return System.Text.RegularExpressions.Regex.IsMatch(CString(Address).Trim, "^[^@\s]+@[^@\s]+\.[^@\s]+$")
     End Function
 
     ''' <summary>Form FrmName of this machine's form database, with one new record of the data database.</summary>

@@ -59,10 +59,10 @@ Public Module ComCompliance
     End Structure
 
     ''' <summary>
-    ''' Returns two lines, "Liste: ..." and "Stand: dd.MM.yyyy", built from the list's first version
-    ''' row. Returns "" when the list has no version row.
+    ''' Returns "Liste: ..." and "Stand: dd.MM.yyyy", built from the list's first version row, on two lines
+    ''' or joined by Trenner. Returns "" when the list has no version row.
     ''' </summary>
-    Public Function Compliance_GetListName(conn As Type_Conn, ByVal List_Code As String) As String
+    Public Function Compliance_GetListName(conn As Type_Conn, ByVal List_Code As String, Optional ByVal Trenner As String = vbNewLine) As String
         Dim Param() As Type_FldVal = Nothing
         TypeFldVal_Set(Param, "List_Code", List_Code)
 
@@ -72,7 +72,7 @@ Public Module ComCompliance
         Dim ListenName As String = "Liste: " & CString(dt.Rows(0)(W(2007)))
         Dim VersionsDatum As String = "Stand: " & CDate(dt.Rows(0)("OffizielleVersionVom")).ToString("dd.MM.yyyy")
 
-        Return ListenName & vbNewLine & VersionsDatum
+        Return ListenName & Trenner & VersionsDatum
     End Function
 
     ''' <summary>
@@ -1190,6 +1190,49 @@ Public Module ComCompliance
 
     End Sub
 
+    ''' <summary>
+    ''' Adds to PDFItems the protocol (Compliance_GenerateProtokoll) of each saved check of IDList
+    ''' (Compliance_CheckList), made from its stored hits and their finds; with NurTreffer only hit
+    ''' HitID. Each hit's stored addresses go with its first find.
+    ''' </summary>
+    Public Sub Compliance_GenerateProtokollMulti(ByVal f As COMFormProps, ByVal ServerHandle As Integer, ByVal DBHandle As Integer, ByVal IDList As List(Of Object),
+                                                 ByVal HitID As String, ByRef PDFItems As List(Of Type_PDFObj), ByVal NurTreffer As Boolean)
+        Dim conn As New Type_Conn
+        Using DB_Open(DBHandle, ServerHandle, conn)
+            For Each ID As Object In IDList
+                Dim wh() As Type_FldVal = Nothing
+                TypeFldVal_Set(wh, W(2006), ID)
+                Dim cl As DataTable = Table_Select(conn, "Compliance_CheckList", False, Nothing, wh)
+                If DataTable_IsEmpty(cl) Then Continue For
+                wh = Nothing
+                TypeFldVal_Set(wh, W(2078), ID)
+                If NurTreffer Then TypeFldVal_Set(wh, W(2006), HitID)
+                Dim Erg As New List(Of Type_ComplianceSingleCheckErg)
+                For Each h As DataRow In If(Table_Select(conn, "Compliance_CheckListHits", False, Nothing, wh), New DataTable).Rows
+                    Dim e As New Type_ComplianceSingleCheckErg With {.Name = CString(h("Name")), .Art = CString(h("Art")), .Strasse = CString(h("Strasse")),
+                        .ZipCode = CString(h("ZipCode")), .Ort = CString(h("Ort")), .LandName = CString(h("Land")), .LandISO = CString(h("LandISO")), .RefNr = CString(h("Referenznummer"))}
+                    Dim whf() As Type_FldVal = Nothing
+                    TypeFldVal_Set(whf, W(2078), h(W(2006)))
+                    Dim names As DataTable = If(Table_Select(conn, "Compliance_CheckListHitsFindsName", False, Nothing, whf), New DataTable)
+                    Dim addr As DataTable = If(Table_Select(conn, "Compliance_CheckListHitsFindsAddress", False, Nothing, whf), New DataTable)
+                    e.BestFinds = names.Rows.Cast(Of DataRow).GroupBy(Function(r) CString(r("List_Code")) & vbTab & CString(r("Entity_ID"))).Select(
+                        Function(g) New Type_ComplianceMatches With {.Entity_Id = g.First()("Entity_ID"), .List_Code = CString(g.First()("List_Code")),
+                            .Names = g.Select(Function(r) New Type_ComplianceNameMatch With {.Name = CString(r("Name")), .Norm = CDouble(r("Norm"))}).ToArray}).ToArray
+                    If e.BestFinds.Length > 0 Then
+                        e.BestFinds(0).Addresses = addr.Rows.Cast(Of DataRow).Select(Function(r) New Type_ComplianceAddressMatch With {
+                            .Street = CString(r("Street")), .ZipCode = CString(r("ZipCode")), .City = CString(r("City")), .Country = CString(r("Country")),
+                            .ISOCountry = CString(r("ISOCountry")), .Norm_Street = CDouble(r("Norm_Street")), .Norm_ZipCode = CDouble(r("Norm_ZipCode")),
+                            .Norm_City = CDouble(r("Norm_City")), .Norm_Country = CDouble(r("Norm_Country")), .Norm_ISOCountry = CDouble(r("Norm_CountryISO"))}).ToArray
+                    End If
+                    Erg.Add(e)
+                Next
+                Dim c As DataRow = cl.Rows(0)
+                Compliance_GenerateProtokoll("", CInteger(c("Prüfart")), CInteger(c("Prüflisten")), CInteger(c("Prüfbereich")), CString(c("Prüfdaten")),
+                                             Erg.ToArray, CDouble(c("Schwellenwert")), PDFItems)
+            Next
+        End Using
+    End Sub
+
     Public Function Compliance_SaveSession(ByVal conn As Type_Conn, _
                                     ByVal CheckType As Integer, _
                                     ByVal PruefListen As Integer, _
@@ -1684,6 +1727,75 @@ Public Module ComCompliance
         Return COMPLIANCE_CHECKERG_NOTOK
 
     End Function
+
+    ''' <summary>Reads the settings of the unattended list check from compliance.config in Path; False when the file is missing.</summary>
+    Public Function Compliance_ReadConfig(ByVal Path As String, ByRef Firmennummer As String, ByRef Lizenznummer As String, ByRef UserKennung As String, _
+                                          ByRef SchemaName As String, ByRef DBHandle As Integer, ByRef ServerHandle As Integer, ByRef ProgVers As String) As Boolean
+        Dim FileName As String = IO.Path.Combine(CString(Path), "compliance.config")
+        If Not File_Exists(FileName) Then Return False
+        Dim c As XElement = XDocument.Load(FileName).Root
+        Firmennummer = c.Element("Firmennummer").Value
+        Lizenznummer = c.Element("Lizenznummer").Value
+        UserKennung = c.Element("UserKennung").Value
+        SchemaName = c.Element("SchemaName").Value
+        DBHandle = CInt(c.Element("DBHandle").Value)
+        ServerHandle = CInt(c.Element("ServerHandle").Value)
+        ProgVers = c.Element("ProgVers").Value
+        Return True
+    End Function
+
+    ''' <summary>The official date (OffizielleVersionVom) of each sanction list in Compliance_Versionen; "" for a list without one.</summary>
+    Public Sub Compliance_GetListsVersionDate(ByVal DBHandle As Integer, ByVal LocalHost As Boolean, ByRef EU_CFSP As String, ByRef GB_CLT As String, _
+                                              ByRef US_DPL As String, ByRef US_SDN As String, ByRef UN_1267 As String)
+        Dim conn As New Type_Conn
+        Using DB_Open(DBHandle, LocalHost, conn)
+            Dim dt As DataTable = Table_Select(conn, "Compliance_Versionen", False, Nothing, Nothing, Nothing, Nothing)
+            Dim Stand = Function(ListCode As String) As String
+                            If DataTable_IsEmpty(dt) Then Return ""
+                            Dim r() As DataRow = dt.Select("List_Code = '" & ListCode & "'")
+                            Return If(r.Length = 0, "", CString(r(0)("OffizielleVersionVom")))
+                        End Function
+            EU_CFSP = Stand("EU_CFSP") : GB_CLT = Stand("GB_CLT") : US_DPL = Stand("US_DPL") : US_SDN = Stand("US_SDN") : UN_1267 = Stand("UN_1267")
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Checks the rows of Data that Filter selects ("" = all; columns Name, Art, Strasse, ZipCode, Ort, Land, LandISO,
+    ''' Referenznummer where present) against every sanction list of database DBHandle (on this machine when
+    ''' ServerHandle is not 0), saves the run as one session of Compliance_CheckList with its hits, and returns the
+    ''' results of the rows with hits in Erg.
+    ''' </summary>
+    Public Sub Compliance_CheckEntityList(ByVal DBHandle As Integer, ByVal ServerHandle As Integer, ByVal Progress As ToolStripProgressBar, _
+                                          ByVal Data As DataTable, ByVal Algorithmus As Integer, ByVal DatenQuelle As String, ByVal SchemaName As String, _
+                                          ByVal Filter As String, ByVal BackupFiles As List(Of String), ByRef Erg As List(Of Type_ComplianceSingleCheckErg))
+        Const Schranke As Double = 0.225
+        Dim conn As New Type_Conn, connData As New Type_Conn
+        Erg = New List(Of Type_ComplianceSingleCheckErg)
+        Using DB_Open(DB_HDL_DATA, ServerHandle <> 0, connData)
+            Dim GoodGuys As DataTable = Compliance_GetGuys(connData, "Compliance_GoodGuys")
+            Dim BadGuys As DataTable = Compliance_GetGuys(connData, "Compliance_BadGuys")
+            Dim Rows() As DataRow = Data.Select(Filter)
+            If Progress IsNot Nothing Then Progress.Maximum = Rows.Length
+            Using DB_Open(DBHandle, ServerHandle <> 0, conn)
+                For i As Integer = 0 To Rows.Length - 1
+                    Dim r As DataRow = Rows(i)
+                    Dim Wert = Function(Spalte As String) If(Data.Columns.Contains(Spalte), CString(r(Spalte)).Trim, "")
+                    Dim Ergebnis As New Type_ComplianceSingleCheckErg
+                    Dim Status As Integer = Compliance_SingleCheck(conn, "Compliance_IndexName", Algorithmus, Wert("Referenznummer"), Wert("Name"), Wert("Art"), Nothing, _
+                        Wert("Strasse"), Wert("ZipCode"), Wert("Ort"), Wert("Land"), Wert("LandISO"), True, True, True, True, True, True, True, 100, Schranke, _
+                        Ergebnis, Nothing, GoodGuys, BadGuys)
+                    If Status = COMPLIANCE_CHECKERG_NOTOK Or Status = COMPLIANCE_CHECKERG_ISBADGUY Then Erg.Add(Ergebnis)
+                    If Progress IsNot Nothing Then Progress.Value = i + 1
+                Next
+            End Using
+            Dim PruefDaten As String = SchemaName & ": " & DatenQuelle & If(BackupFiles Is Nothing OrElse BackupFiles.Count = 0, "", " (" & String.Join(", ", BackupFiles) & ")")
+            Dim MainID As String = Compliance_SaveSession(connData, COMPLIANCE_CHECK_MULTI, COMPLIANCE_LIST_CSFP Or COMPLIANCE_LIST_DPL Or COMPLIANCE_LIST_SDN Or COMPLIANCE_LIST_CLT, _
+                                                          COMPLIANCE_CHECK_PERSON Or COMPLIANCE_CHECK_GROUP, PruefDaten, Erg.Count, 0)
+            For Each e As Type_ComplianceSingleCheckErg In Erg
+                Compliance_SaveHits(connData, e, MainID, 0)
+            Next
+        End Using
+    End Sub
 
     ''' <summary>
     ''' The first character is kept as given. Each later letter maps to a digit from 1 to 6, and all

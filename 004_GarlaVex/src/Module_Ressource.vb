@@ -603,6 +603,25 @@ Public Class COMRessource
         ReadRess(RessCode, wh, ord)
     End Sub
 
+    ''' <summary>As New(RessCode, wh, ord, TryOnline): read where the configuration says (the callers pass ServerHandle -1 for that).</summary>
+    Public Sub New(ByVal RessCode As String, ByVal wh() As Type_FldVal, ByVal ord() As Type_FldVal, ByVal TryOnline As Boolean, ByVal ServerHandle As Integer)
+        MyClass.New(RessCode, wh, ord, TryOnline)
+    End Sub
+
+    ''' <summary>
+    ''' A resource over the given rows dt, without configuration: titled Beschreibung, its search fields
+    ''' are dt's columns with the widths Breiten, and the row taken over fills FeldnameFormular from
+    ''' column FeldnameTabelle.
+    ''' </summary>
+    Public Sub New(ByVal Beschreibung As String, ByVal dt As DataTable, ByVal Breiten() As Integer, ByVal FeldnameFormular As String, ByVal FeldnameTabelle As String)
+        _description = Beschreibung
+        Me.dt = dt
+        _ressourcefields = {New Type_RessourceFelder With {.FeldnameFormular = FeldnameFormular, .FeldnameTabelle = FeldnameTabelle}}
+        _searchfields = dt.Columns.Cast(Of DataColumn).Select(Function(c, i) New Type_RessourceSuchfelder With {
+            .Nummer = i, .Suchfeld = c.ColumnName, .Beschreibung = c.ColumnName,
+            .FeldLaenge = If(Breiten IsNot Nothing AndAlso i < Breiten.Length, Breiten(i), 0)}).ToArray
+    End Sub
+
 End Class
 Friend Class RessourceException : Inherits System.Exception
 

@@ -275,6 +275,10 @@ Public Class MessengerUser
 End Class
 
 Public Class Messenger
+    ''' <summary>Priorities (Wichtigkeit) of the messages to load.</summary>
+    Public Enum eMessageType
+        mDefault = 0
+    End Enum
     Private ID As Long
     Private _User As MessengerUser
     Private _Prios() As Long

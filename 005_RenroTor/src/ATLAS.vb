@@ -51,7 +51,7 @@ Partial Public Module ATLAS
         frm.ShowHint = DockState.Document
         frm._Container = MDIContainer
         ' All columns are loaded with empty filter and order strings before the form is shown.
-        dt = frm.Execute(Conn, TableName, True, "*", "", "", DoQuery, OldPosition, OrderNr)
+        dt = frm.Execute(Conn, TableName, True, "*", "", "", DoQuery, OldPosition, OrderNr, False)
         frm.Show(MDIContainer)
     End Sub
 

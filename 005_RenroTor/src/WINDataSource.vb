@@ -25,6 +25,9 @@ Partial Public Class WINDataSource
     ''' set Config.Saved.
     ''' </summary>
     Public ConfigSave As COMModuleGlobals.Type_DataSourceConfig = Nothing
+    ''' <summary>The configuration being edited; Save writes it to the data sources (LIB_DataSource).</summary>
+    Public Config As COMModuleGlobals.Type_DataSourceConfig
+    Private Const LIB_DataSource As TBL = TBL.TBL_COM_CONFIG
 
     Private cmbDataSource As ComboBox
     Private cmbTableName As ComboBox
@@ -167,7 +170,7 @@ Partial Public Class WINDataSource
                         Config.ConnectionString = txtDataSourceOpenString.Text
                         Config.Type = cmbDataSource.Text
                         Config.TableName = cmbTableName.Text
-                        If DB_Open(Config.ConnectionString, COMModuleGlobals.DB_TYP.ACCESS, Config.conn) = COMModuleGlobals.ERR.OK Then
+                        If DB_Open(Config.ConnectionString, COMModuleGlobals.DB_TYP.ACCESS, Config.conn) = ERR_SUCCESS Then
                             Tables = Schema_GetTableNames(Config.conn)
 
                             ' If no table list comes back, the source counts as not open.

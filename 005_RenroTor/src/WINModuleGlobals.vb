@@ -220,7 +220,7 @@ Public Module WINModuleGlobals
 
 
     Public Function LoadPartnerLogoFromDatabase(ByVal partnerNr As String) As System.Drawing.Image
-        Dim wsp As de.sybelix.www.wsGetData
+        Dim wsp As GarlaVex.de.sybelix.www.wsGetData
         Dim bytes() As Byte
         Dim ms As IO.MemoryStream
 
@@ -1319,7 +1319,7 @@ Public Module WINModuleGlobals
         ' matched. Otherwise the password is encoded by the web service and compared in encoded
         ' form.
         If passWort <> "*" Then
-            Using ws As de.sybelix.www.wsGetData = ws_Get()
+            Using ws As GarlaVex.de.sybelix.www.wsGetData = ws_Get()
                 TypeFldVal_Set(dsf, W_FLD_PASSWORD, ws.GetEncodedPassword(passWort), W(7000))
             End Using
 
@@ -1418,7 +1418,7 @@ Public Module WINModuleGlobals
 
         ' Only the encoded password is stored. If the web service call fails, the exception comes
         ' before the insert and no user row is written.
-        Using ws As de.sybelix.www.wsGetData = ws_Get()
+        Using ws As GarlaVex.de.sybelix.www.wsGetData = ws_Get()
             TypeFldVal_Set(dsf, W_FLD_PASSWORD, ws.GetEncodedPassword(input.passWort), W(7000))
         End Using
 
@@ -1476,7 +1476,7 @@ Public Module WINModuleGlobals
         ' Liznznummer und PartnerNr und Testversion eintragen
         Table_RecInsert(connData, TBL.TBL_WAW_TELOSNETZ_LIZENZEN, dsf, False, False, Nothing)
 
-        rs.ProgrammStatus = eProgrammStatus.Normal
+        rs.ProgrammStatus = PROGSTATE.KEYOK
 
         GrenzDatum = DemoEnde.ToString()
         Call Message_GenerateNeueDemo(input.lizenzNummer, False, rs, TimeNow)

@@ -180,7 +180,7 @@ Partial Public Class WinAESAssist
             PathAusgelagert = PATH_DB & "\AES\Ausgelagert"
             Dir_Make(PathAusgelagert)
 
-            fileName = ATLAS.AES_GetPDFName(EditMode_New)
+            fileName = COMDataToServer.AES_GetPDFName(EditMode_New)
             dsAM.WriteXml(System.IO.Path.Combine(PathAusgelagert, fileName & ".XML"), XmlWriteMode.WriteSchema)
 
         End If

@@ -73,7 +73,7 @@ Partial Public Class WinAESAssist
             FeldName = ExtractItem(1, FeldName, ".", True)
         End If
 
-        rwsF = Chef.List_Fields.Select(W(2032) & " = '" & FeldName & "'")
+        rwsF = f.List_Fields.Select(W(2032) & " = '" & FeldName & "'")
 
         c.Left = xFld
         c.Top = y
@@ -315,7 +315,7 @@ Partial Public Class WinAESAssist
         Dim fld As TextBox
         Dim rwsF As DataRow()
 
-        rwsF = Chef.List_Fields.Select(W(2032) & " = '" & FeldName & "'")
+        rwsF = f.List_Fields.Select(W(2032) & " = '" & FeldName & "'")
 
         fld = New TextBox
 
@@ -528,7 +528,7 @@ Partial Public Class WinAESAssist
 
         Dim FeldName As String = dg.Columns(dg.CurrentCell.ColumnIndex).Name
         FeldNameAktGrid = FeldName
-        Dim rows As DataRow() = Chef.List_Fields.Select("Feldname = '" & FeldName & "'")
+        Dim rows As DataRow() = f.List_Fields.Select("Feldname = '" & FeldName & "'")
         ' Without a grid click, only the field name is recorded. The toolbar and help are left
         ' unchanged.
         If Not GridClicked Then Exit Sub
@@ -567,7 +567,7 @@ Partial Public Class WinAESAssist
             Dim CaptionID As String = CString(rows(0)(W(2077)))
             Dim NeedCaption As String = CString(rows(0)(W(2046)))
             Dim FldAttr As New Type_FieldAttr
-            Field_GetAttributes(Chef, FeldName, FldAttr)
+            Field_GetAttributes(f, FeldName, FldAttr)
             MaxLength_Akt = FldAttr.MaxLen
             ' Adds up the widths of the visible columns from the first shown column to the current
             ' one. The loop stops at the second-to-last column when no match is found.
@@ -627,7 +627,7 @@ Partial Public Class WinAESAssist
 
                             c.Text = GetBezeichnungFromCode(c, Value)
 
-                            Dim rws As DataRow() = Chef.List_Fields.Select(W(2032) & " = '" & c.Name & "'")
+                            Dim rws As DataRow() = f.List_Fields.Select(W(2032) & " = '" & c.Name & "'")
 
                             If rws.Length > 0 Then
                                 Dim VerwCheck As String = CString(rws(0)("GridVerweis"))
@@ -636,7 +636,7 @@ Partial Public Class WinAESAssist
                                 ' description.
                                 If VerwCheck = "" Then
                                     Dim Index As Integer = CInteger(rws(0)("FieldIndex"))
-                                    Chef.List_Fields.Rows(Index)("Text") = Value
+                                    f.List_Fields.Rows(Index)("Text") = Value
                                 End If
                                 ' EnableCheck turns back on just before the last filled field is
                                 ' checked. The party checks then run once, with every other field
@@ -765,6 +765,6 @@ Partial Public Class WinAESAssist
 
 
     Private Sub ClearTable(TblName As String)
-        Chef.List_Details.Tables(TblName).Rows.Clear()
+        f.List_Details.Tables(TblName).Rows.Clear()
     End Sub
 End Class

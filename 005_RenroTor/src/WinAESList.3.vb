@@ -121,7 +121,7 @@ Partial Public Class WinAESList
                 If dgvActive().SelectedRows.Count = 1 Then
                     MRN = CString(dgvActive().SelectedRows(0).Cells("MRN").Value)
                     Bezugsnummer = CString(dgvActive().SelectedRows(0).Cells("Bezugsnummer").Value)
-                    DocPath = ATLAS.AES_GetPDFName(CString(dgvActive().SelectedRows(0).Cells(W(2006)).Value))
+                    DocPath = COMDataToServer.AES_GetPDFName(CString(dgvActive().SelectedRows(0).Cells(W(2006)).Value))
                     Empfaenger = CString(dgvActive().SelectedRows(0).Cells("EmpfaengerName").Value)
                 End If
 

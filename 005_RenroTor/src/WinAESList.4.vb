@@ -202,7 +202,7 @@ Partial Public Class WinAESList
     ''' <summary>
     ''' AMArt &lt; 0 reloads every tab; otherwise only the tab whose constant matches is reloaded.
     ''' </summary>
-    Public Function SetAESLists(ByVal AMArt As Integer, ByVal IDs_marked_ext() As String) As Boolean
+    Public Function SetAESLists(ByVal AMArt As Integer, Optional ByVal IDs_marked_ext() As String = Nothing) As Boolean
         Dim TableName As String = COMModuleGlobals.W(1044) 'AMAESList
         Dim conn As COMModuleGlobals.Type_Conn = Nothing
         Dim bChanged As Boolean = False
@@ -409,7 +409,7 @@ Partial Public Class WinAESList
         Dim conn As COMModuleGlobals.Type_Conn = Nothing
         ' This always opens with False as the second argument, whatever LH() returns, and only
         ' downloads the statuses; it does not reload any grid.
-        Dim db As System.Data.Common.DbConnection = COMDB.DB_Open(False, False, conn)
+        Dim db As System.Data.Common.DbConnection = COMDB.DB_Open(0, False, conn)
         Using db
             Dim OldCursor As Cursor = Me.Cursor
 

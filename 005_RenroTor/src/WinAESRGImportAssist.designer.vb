@@ -991,7 +991,6 @@ Partial Class WinAESRGImportAssist
         'WsGetData1
         '
         Me.WsGetData1.Credentials = Nothing
-        Me.WsGetData1.Url = "http://203.0.113.10/wsGetData.asmx"
         Me.WsGetData1.UseDefaultCredentials = False
         '
         'EcSoNomenklaturWebServiceEndpoint1

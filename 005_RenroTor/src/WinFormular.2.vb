@@ -66,7 +66,7 @@ Partial Public Class WinFormular
                 Conn = New Type_Conn
                 Using cnt As DbConnection = DB_Open(0, True, Conn)
                     Select Case F.FormTyp
-                        Case DBFORMTYP.Standard, DBFORMTYP.Overlay
+                        Case FORMULARTYP.FORMULAR, FORMULARTYP.ENDLOSFORMULAR
                             ' KillAll deletes by each loaded record's IDRec instead of by this
                             ' instance's AutoSaveNr.
                             If KillAll Then
@@ -347,7 +347,7 @@ Partial Public Class WinFormular
         Me.TabText = GetTabText()
 
         ' The Form type is shown before its data loads. All other types are shown after loading.
-        If F.FormTyp = DBFORMTYP.Form Then Me.Form_Show(True)
+        If F.FormTyp = FORMULARTYP.TABELLE Then Me.Form_Show(True)
 
         If F.XMLPath <> "" Then
             Me.DataSet_Load(F.XMLPath, 0)
@@ -370,7 +370,7 @@ Partial Public Class WinFormular
                     End If
             End Select
         End If
-        If F.FormTyp = DBFORMTYP.Form Then
+        If F.FormTyp = FORMULARTYP.TABELLE Then
         Else
             Me.Form_Show(True)
         End If
@@ -407,7 +407,7 @@ Partial Public Class WinFormular
         Panel2.Controls.Add(Mnu.tools(0))
 
 
-        If F.FormTyp <> DBFORMTYP.Form Then
+        If F.FormTyp <> FORMULARTYP.TABELLE Then
             Mnu.Function_ToolStripItemsStatus(3335, MENUITEM_STATUS.Hide, "", "", Nothing)
             Mnu.Function_ToolStripItemsStatus(3334, MENUITEM_STATUS.Hide, "", "", Nothing)
         End If
@@ -501,15 +501,15 @@ Partial Public Class WinFormular
         RecPtr = F.RecPtr
 
         Select Case Func
-            Case FKT.Form_Anfang
+            Case FKT.DATASET_MOVEFIRST
                 F.RecPtr = 0
-            Case FKT.Form_Ende
+            Case FKT.DATASET_MOVELAST
                 F.RecPtr = Me.F.RecDef.Length - 1
-            Case FKT.Form_Zurueck
+            Case FKT.DATASET_MOVEPREV
                 F.RecPtr -= 1
-            Case FKT.Form_Vor
+            Case FKT.DATASET_MOVENEXT
                 F.RecPtr += 1
-            Case FKT.Form_Go
+            Case FKT.DATASET_MOVETO
                 ' For example, with 5 records, Par "9" goes to 4 and Par "-3" goes to 0. The local
                 ' RecPtr matters only in this branch.
                 RecPtr = CInteger(Par)

@@ -431,7 +431,7 @@ Partial Public Class WinFormular
         End If
 
         'Stammdaten sperren
-        If F.RecStatus = COMModuleGlobals.RECSTAT.Gesperrt Then
+        If F.RecStatus = COMModuleGlobals.RECSTAT.LOCKED Then
             Mnu.Function_ToolStripItemsStatus(4009, GarlaVex.COMModuleGlobals.MENUITEM_STATUS.Invisible, "", "", Nothing)
             Mnu.Function_ToolStripItemsStatus(4011, GarlaVex.COMModuleGlobals.MENUITEM_STATUS.Invisible, "", "", Nothing)
             Mnu.Function_ToolStripItemsStatus(4010, GarlaVex.COMModuleGlobals.MENUITEM_STATUS.Invisible, "", "", Nothing)

@@ -5,7 +5,6 @@ Imports Microsoft.VisualBasic.FileIO
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
-Imports System.Windows.Forms.Keys
 Imports RenroTor.WINModuleGlobals
 Imports RenroTor.WinFunctions
 Imports WeifenLuo.WinFormsUI.Docking
@@ -176,7 +175,7 @@ Partial Public Class WinFormular
         Dim DSZ As Integer
         Dat = F.List_Fields
         For DSZ = 0 To Dat.Rows.Count - 1
-            If (Form_ObjectToDraw(OBJTYP.Feld, Dat.Rows(DSZ), Ctr, F) = True) Then
+            If (Form_ObjectToDraw(OBJTYP.FORMFIELDS, Dat.Rows(DSZ), Ctr, F) = True) Then
                 Form_LoadField(g, Dat.Rows(DSZ), True)
             End If
         Next
@@ -215,7 +214,7 @@ Partial Public Class WinFormular
                 r = New Rectangle(wToPixX(x, g, F.Zoom, F.Einheit), wToPixX(y, g, F.Zoom, F.Einheit), wToPixX(w, g, F.Zoom, F.Einheit), wToPixX(h, g, F.Zoom, F.Einheit))
                 cbo.SetBounds(r.Left, r.Top, r.Width, r.Height)
                 Dfk.Name = GLB_FONTNAME
-                Dfk.Schnitt = E_SCHNITT.Regular
+                Dfk.Schnitt = FontStyle.Regular
                 If (Me.F.Fonts.ContainsKey(gName)) Then
                     ObjFont = F.Fonts.Item(gName)
                     Dfk = ObjFont
@@ -256,7 +255,7 @@ Partial Public Class WinFormular
             Exit Sub
         End If
         For DSZ = 0 To Dat.Rows.Count - 1
-            If (Form_ObjectToDraw(OBJTYP.Grid, Dat.Rows(DSZ), Ctr, F) = True) Then
+            If (Form_ObjectToDraw(OBJTYP.FORMGRIDS, Dat.Rows(DSZ), Ctr, F) = True) Then
                 dgv = dgv_Load(g, F, Dat.Rows(DSZ), DBName)
                 MenuItems = CInteger(Dat.Rows(DSZ)("MenuItems"))
                 PageNumber = CInteger(Dat.Rows(DSZ)("Seitennummer"))
@@ -440,7 +439,7 @@ Partial Public Class WinFormular
     ''----------- Datum                   : 12.7.2007 -00:00
     Private Sub WinFormular_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Dim Change As Boolean
-        If (e.KeyCode = Delete) Then
+        If (e.KeyCode = Keys.Delete) Then
             If (TypeOf (Me.ActiveControl) Is DataGridView) Then
                 If Not (Me.ActiveControl Is Nothing) Then
                     ' Accepts the pending detail changes before the related fields are cleared.
@@ -467,14 +466,14 @@ Partial Public Class WinFormular
     Private Sub Formular_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim dt As DataTable
 
-        dt = Options_Read(E_Options.Formularspeicherung, F.FrmName, False)
+        dt = Options_Read(OPTIONS.DRAWMODE, F.FrmName, False)
         IDDrawMode = -1
         F.DrawMode = E_FormDrawMode.DRAW
         ' Fields are shown for a record that still has its initial ID, for table forms, and
         ' (below) in FIELD_NEW mode.
         ShowFields = (F.RecDef(0).IDRec = ID_Init(F.IDType))
 
-        If F.FormTyp = E_FormTyp.TABELLE Then
+        If F.FormTyp = FORMULARTYP.TABELLE Then
             ShowFields = True
         End If
         ' Without stored options the draw mode is DRAW, raised by one if full print is allowed.

@@ -225,7 +225,7 @@ Partial Public Class WinFormular
 
     Private Sub Form_SetControlAttr(ByVal Ctr As Control, ByRef Status As RECSTAT)
         Dim ok As Boolean = False
-        If Status = RECSTAT.ModeEdit Then ok = True
+        If Status = RECSTAT.EDIT Then ok = True
 
         For Each s As Control In Ctr.Controls
             If s.Name.ToUpper <> "EDITCONTROL" Then

@@ -10,6 +10,7 @@ Partial Public Class WinQuery
   Private SQL As String
   Public _Container As Object
   Public TblName As String
+  Private conn As Type_Conn                             ' Verbindung der Tabelle (Execute)
   Private dt_optionen As DataTable                  ' Voreingestellte Optionen
 
   Dim OptionAktuellID As Integer = -1                         ' ID der aktuellen Verteiler-Definition

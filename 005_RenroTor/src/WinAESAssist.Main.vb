@@ -1,0 +1,492 @@
+Imports GarlaVex.COMModuleGlobals
+Imports GarlaVex.COMDB
+
+''' <summary>
+''' What no part of WinAESAssist held: the form definition f of the declaration "AM" and the two
+''' connections (set in Load), the error log, the topic pages of the tree and the position helpers
+''' the parts call.
+''' </summary>
+Partial Public Class WinAESAssist
+    ''' <summary>Definition and data of the export declaration (WinFunctions.Load_f("AM")).</summary>
+    Private f As COMFormProps
+    ''' <summary>Data (0) and object (1) database, open while the window is.</summary>
+    Private conn As Type_Conn
+    Private connobj As Type_Conn
+
+#Region "f"
+    Private Function List_Details() As DataSet
+        Return f.List_Details
+    End Function
+    Private Function List_Fields() As DataTable
+        Return f.List_Fields
+    End Function
+    Private Function FrmName() As String
+        Return f.FrmName
+    End Function
+    Private Function RessCodeCheck() As String
+        Return f.RessCodeCheck
+    End Function
+    Private Property ZuSpeichern As Boolean
+        Get
+            Return f.ZuSpeichern
+        End Get
+        Set(ByVal value As Boolean)
+            f.ZuSpeichern = value
+        End Set
+    End Property
+    Private Sub dsInputList_Add(ByVal Path As String)
+        f.dsInputList_Add(Path)
+    End Sub
+    Private Function Field_CheckValue(ByVal Val As String, ByVal r As DataRow, ByVal FieldListMode As Boolean, ByVal CheckRess As String, ByRef Ress() As COMRessource) As String
+        Return f.Field_CheckValue(Val, r, FieldListMode, CheckRess, Ress)
+    End Function
+#End Region
+
+#Region "Fehlerprotokoll"
+    ''' <summary>Logs an error of a field: Zeile is the position as "007", or "007/02" for a line of it; Code goes in as INT_DAT_code.</summary>
+    Private Sub Field_UpdateErrorProtokoll(ByVal TableName As String, ByVal FieldName As String, ByVal FeldInhalt As String, ByVal Position As Integer, ByVal UnterPosition As Integer, ByVal Code As String, ByVal Beschreibung As String)
+        If dtFehler Is Nothing Then Exit Sub
+        Dim Zeile As String = Position.ToString("000") & If(UnterPosition > 0, "/" & UnterPosition.ToString("00"), "")
+        Field_RemoveError(FieldName, Position, UnterPosition, Code)
+        Dim rows() As DataRow = f.List_Fields.Select(W(2032) & " = '" & FieldName.Replace("'", "''") & "'")
+        Dim Bez As String = If(rows.Length > 0, MakeFeldBezeichnung(FieldName, CString(rows(0)("FeldBeschreibung"))), FieldName)
+        If Beschreibung = "" Then Beschreibung = f.GetErrMessage(FeldInhalt, Code)
+        dtFehler.Rows.Add(TableName, FieldName, Zeile, "INT_DAT_" & Code, Beschreibung, "", Bez, Beschreibung)
+        ShowAnzError()
+    End Sub
+
+    ''' <summary>Removes the errors with this code, or of the fields of this group.</summary>
+    Private Sub Field_RemoveError(ByVal CodeOrGruppe As Long)
+        If dtFehler Is Nothing Then Exit Sub
+        For i As Integer = dtFehler.Rows.Count - 1 To 0 Step -1
+            Dim r() As DataRow = f.List_Fields.Select(W(2032) & " = '" & CString(dtFehler.Rows(i)("Feldname")).Replace("'", "''") & "'")
+            If CString(dtFehler.Rows(i)("Code")) = "INT_DAT_" & CodeOrGruppe.ToString OrElse (r.Length > 0 AndAlso CLong(CInteger(r(0)("Gruppennummer"))) = CodeOrGruppe) Then dtFehler.Rows.RemoveAt(i)
+        Next
+        ShowAnzError()
+    End Sub
+
+    ''' <summary>Removes the errors whose Zeile starts with this text ("007" all of position 7, "007/" its lines).</summary>
+    Private Sub Field_RemoveError(ByVal ZeileStart As String)
+        If dtFehler Is Nothing Then Exit Sub
+        For i As Integer = dtFehler.Rows.Count - 1 To 0 Step -1
+            If CString(dtFehler.Rows(i)("Zeile")).StartsWith(ZeileStart) Then dtFehler.Rows.RemoveAt(i)
+        Next
+        ShowAnzError()
+    End Sub
+
+    ''' <summary>Removes the errors of a field at this position and line; Code 0 removes all of its codes.</summary>
+    Private Sub Field_RemoveError(ByVal FieldName As String, ByVal Position As Integer, ByVal UnterPosition As Integer, ByVal Code As String)
+        If dtFehler Is Nothing Then Exit Sub
+        Dim Zeile As String = Position.ToString("000") & If(UnterPosition > 0, "/" & UnterPosition.ToString("00"), "")
+        For i As Integer = dtFehler.Rows.Count - 1 To 0 Step -1
+            With dtFehler.Rows(i)
+                If CString(.Item("Feldname")) = FieldName AndAlso CString(.Item("Zeile")) = Zeile AndAlso (Code = "0" OrElse CString(.Item("Code")) = "INT_DAT_" & Code) Then dtFehler.Rows.RemoveAt(i)
+            End With
+        Next
+    End Sub
+
+    ''' <summary>Removes the fatal errors (codes 8005, 8006, 8009, 8010, 8011).</summary>
+    Private Sub Field_RemoveFatalErrors()
+        For Each c As Long In New Long() {8005, 8006, 8009, 8010, 8011}
+            Field_RemoveError(CStr(c), 0, 0, "0")
+            If dtFehler IsNot Nothing Then
+                For i As Integer = dtFehler.Rows.Count - 1 To 0 Step -1
+                    If CString(dtFehler.Rows(i)("Code")) = "INT_DAT_" & c.ToString Then dtFehler.Rows.RemoveAt(i)
+                Next
+            End If
+        Next
+        ShowAnzError()
+    End Sub
+
+    ''' <summary>The errors of the positions after a deleted one move up by one.</summary>
+    Private Sub Field_DecPos(ByVal DelPos As Integer)
+        If dtFehler Is Nothing Then Exit Sub
+        For Each r As DataRow In dtFehler.Rows
+            Dim z As String = CString(r("Zeile"))
+            Dim p As Integer = CInteger(ExtractItem(0, z, "/", True))
+            If p > DelPos Then r("Zeile") = (p - 1).ToString("000") & z.Substring(3)
+        Next
+        ShowAnzError()
+    End Sub
+
+    Private Sub dsClearErrProt(ByVal ds As DataSet)
+        If ds.Tables.Contains("AMFehlerprotokoll") Then ds.Tables("AMFehlerprotokoll").Rows.Clear()
+    End Sub
+#End Region
+
+#Region "Checks"
+    ''' <summary>"0" when the value fits the field's definition, else the error code.</summary>
+    Private Function FieldCheck(ByVal FeldName As String, ByVal FeldInhalt As String) As String
+        Dim r() As DataRow = f.List_Fields.Select(W(2032) & " = '" & FeldName.Replace("'", "''") & "'")
+        If r.Length = 0 Then Return "0"
+        Return f.Field_CheckValue(FeldInhalt, r(0), False, "", Nothing)
+    End Function
+
+    ''' <summary>Checks the fields of the AM whose name starts with Art (e.g. "Anmelder"); True when all fit.</summary>
+    Private Function CheckBeteiligter(ByVal Art As String) As Boolean
+        If (AMLocked And Not ErgaenzendeAnmeldung) Or Not AMGeladen Or Not EnableCheck Then Return True
+        Dim res As Boolean = True
+        For Each r As DataRow In f.List_Fields.Select(W(2088) & " = 'AM' AND " & W(2032) & " LIKE '" & Art & "%'")
+            Dim fn As String = CString(r(W(2032)))
+            res = ErrMeld(fn, GetValue("AM", 0, fn), 0, 0) And res
+        Next
+        Return res
+    End Function
+
+    Private Function CheckAnmeldung() As Boolean
+        Return CheckGruppe(8)
+    End Function
+
+    Private Function CheckGeschaeftsvorgang() As Boolean
+        Return CheckGruppe(9)
+    End Function
+
+    ''' <summary>Checks the AM fields of a group of the field list (Gruppennummer).</summary>
+    Private Function CheckGruppe(ByVal Gruppe As Integer) As Boolean
+        If (AMLocked And Not ErgaenzendeAnmeldung) Or Not AMGeladen Or Not EnableCheck Then Return True
+        Dim res As Boolean = True
+        For Each r As DataRow In f.List_Fields.Select("Gruppennummer = " & Gruppe.ToString & " AND " & W(2088) & " = 'AM'")
+            Dim fn As String = CString(r(W(2032)))
+            res = ErrMeld(fn, GetValue("AM", 0, fn), 0, 0) And res
+        Next
+        Return res
+    End Function
+
+    ''' <summary>Delivery terms "XXX" take a free text instead of a place.</summary>
+    Private Function IncotermIsXXX(ByVal Incoterm As String) As Boolean
+        Return ExtractItem(0, Incoterm, "|", True).Trim.ToUpper = "XXX"
+    End Function
+
+    ''' <summary>Kind of the export declaration: CO for a destination inside the EU (special territories), else EX.</summary>
+    Private Function GetAnmeldeArt(ByVal Bestimmungsland As String) As String
+        Dim EU() As String = {"AT", "BE", "BG", "CY", "CZ", "DE", "DK", "EE", "ES", "FI", "FR", "GR", "HR", "HU", "IE", "IT", "LT", "LU", "LV", "MT", "NL", "PL", "PT", "RO", "SE", "SI", "SK"}
+        Return If(Array.IndexOf(EU, Bestimmungsland.Trim.ToUpper) >= 0, "CO", "EX")
+    End Function
+
+    ''' <summary>A declaration of low value needs no permit, place of loading or inland transport.</summary>
+    Private Sub ResetValuesAnmeldungGeringerwert()
+        For Each fn As String In New String() {"Bewilligung", "Ladeort", "Ladeort Ort", "Ladeort Zusatz", "Ladeort Strasse", "Ladeort PLZ", "Verkehrszweig Inland"}
+            SetValue("AM", 0, fn, DBNull.Value)
+        Next
+    End Sub
+
+    ''' <summary>The customs office of the eAM follows the export office while it has none of its own.</summary>
+    Private Sub SetAusfuhrZollstelleEAM(ByVal Zollstelle As String)
+        Dim Code As String = ExtractItem(0, Zollstelle, "|", True).Trim
+        If GetValue("AM", 0, "Ausfuhrzollstelle eAM") = "" Then SetValue("AM", 0, "Ausfuhrzollstelle eAM", Code)
+        ZollstGleichEAMZollst = (GetValue("AM", 0, "Ausfuhrzollstelle eAM") = Code)
+    End Sub
+
+    ''' <summary>Reads the customs status of the declaration and shows it when it changed.</summary>
+    Private Sub ControlAMZollStatus(ByVal ID As String)
+        If ID = "" Then Exit Sub
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, W(2006), ID)
+        Dim s As String = CString(Table_GetFieldValue(conn, glb_AMTblName, wh, "Zollstatus"))
+        If s <> "" AndAlso s <> aktZollstatus Then
+            aktZollstatus = s
+            DisplayZollStatus()
+        End If
+    End Sub
+#End Region
+
+#Region "Positionen"
+    ''' <summary>The next free ID of the position tables.</summary>
+    Private Function GetNextPosID() As Long
+        Dim m As Long = 0
+        For Each t As DataTable In f.List_Details.Tables
+            If t.TableName.StartsWith("AMPositionen") AndAlso t.Columns.Contains(W(2006)) Then
+                For Each r As DataRow In t.Rows
+                    If r.RowState <> DataRowState.Deleted Then m = Math.Max(m, CLng(Val(CString(r(W(2006))))))
+                Next
+            End If
+        Next
+        Return m + 1
+    End Function
+
+    Private Function PosID(ByVal Pos As Integer) As Long
+        Return CLng(f.List_Details.Tables("AMPositionen").Rows(Pos - 1).Item(W(2006)))
+    End Function
+
+    Private Sub ClearSubPos(ByVal dt As DataTable, ByVal Ref As Long)
+        For Each r As DataRow In dt.Select("ParentID = " & Ref.ToString)
+            dt.Rows.Remove(r)
+        Next
+    End Sub
+
+    ''' <summary>Copies the rows of Src as lines of the position with ID Ref into the sub table TblName.</summary>
+    Private Sub CopySubTable(ByVal TblName As String, ByVal Src As DataTable, ByVal Ref As Long)
+        Dim dt As DataTable = f.List_Details.Tables(TblName)
+        For Each s As DataRow In Src.Rows
+            Dim r As DataRow = dt.NewRow
+            For Each c As DataColumn In dt.Columns
+                If Src.Columns.Contains(c.ColumnName) Then r(c.ColumnName) = s(c.ColumnName)
+            Next
+            CopyRowToSubTable(TblName, r, Ref)
+        Next
+    End Sub
+
+    Private Sub CopyRowToSubTable(ByVal TblName As String, ByVal dr As DataRow, ByVal Ref As Long)
+        dr("ParentID") = Ref
+        dr(W(2006)) = GetNextPosID()
+        f.List_Details.Tables(TblName).Rows.Add(dr)
+    End Sub
+
+    Private Sub ClearSubPosVorpapier(ByVal Pos As Integer)
+        ClearSubPos(f.List_Details.Tables("AMPositionenVorpapier"), PosID(Pos))
+        If dtVorpapiere IsNot Nothing Then dtVorpapiere.Rows.Clear()
+    End Sub
+
+    ''' <summary>Reads the lines of a position into the tables its grids show.</summary>
+    Private Sub ReadPos(ByVal Pos As Integer)
+        dtPackstuecke = SubTable("AMPositionenPackstuecke", Pos)
+        dtUnterlagen = SubTable("AMPositionenUnterlagen", Pos)
+        dtVorpapiere = SubTable("AMPositionenVorpapier", Pos)
+        dtContainer = SubTable("AMPositionenContainer", Pos)
+        If dgvPackstuecke IsNot Nothing Then dgvPackstuecke.DataSource = dtPackstuecke
+        If dgvUnterlagen IsNot Nothing Then dgvUnterlagen.DataSource = dtUnterlagen
+        If dgvVorpapiere IsNot Nothing Then dgvVorpapiere.DataSource = dtVorpapiere
+        If dgvContainer IsNot Nothing Then dgvContainer.DataSource = dtContainer
+    End Sub
+
+    Private Function SubTable(ByVal TblName As String, ByVal Pos As Integer) As DataTable
+        Dim dt As DataTable = f.List_Details.Tables(TblName).Clone
+        If Pos > 0 AndAlso Pos <= f.List_Details.Tables("AMPositionen").Rows.Count Then
+            For Each r As DataRow In GetSubLines(TblName, Pos)
+                dt.ImportRow(r)
+            Next
+        End If
+        Return dt
+    End Function
+
+    ''' <summary>Writes the lines of a grid (named after its table) back as the lines of the position.</summary>
+    Private Sub SavePos(ByVal Pos As Integer, ByVal dgv As DataGridView)
+        If Pos < 1 OrElse dgv Is Nothing OrElse Not f.List_Details.Tables.Contains(dgv.Name) OrElse dgv.Name = "AMPositionen" Then Exit Sub
+        ClearSubPos(f.List_Details.Tables(dgv.Name), PosID(Pos))
+        CopySubTable(dgv.Name, CType(dgv.DataSource, DataTable), PosID(Pos))
+    End Sub
+#End Region
+
+#Region "Tree and pages"
+    Private Function AddThema(ByVal Nodes As TreeNodeCollection, ByVal Name As String, ByVal Text As String, ByVal Selected As Boolean) As TreeNode
+        Dim n As TreeNode = Nodes.Add(Name, Text)
+        If Selected Then
+            NodeSelectEnabled = False
+            TreeView1.SelectedNode = n
+            NodeSelectEnabled = True
+        End If
+        Return n
+    End Function
+
+    ''' <summary>Adds the node of a goods position under "Waren"; Neu adds its row too (a copy of position CopyPos when above 0).</summary>
+    Private Function AddWarenPos(ByVal Name As String, ByVal Neu As Boolean, ByVal CopyPos As Integer, ByVal Checken As Boolean) As TreeNode
+        If Neu Then
+            Dim dt As DataTable = f.List_Details.Tables("AMPositionen")
+            Dim r As DataRow = dt.NewRow
+            If CopyPos > 0 AndAlso CopyPos <= dt.Rows.Count Then r.ItemArray = dt.Rows(CopyPos - 1).ItemArray
+            r(W(2006)) = GetNextPosID()
+            If dt.Columns.Contains("Position") Then r("Position") = dt.Rows.Count + 1
+            dt.Rows.Add(r)
+            ZuSpeichern = True
+        End If
+        Dim p() As TreeNode = TreeView1.Nodes.Find("Waren", True)
+        Dim n As TreeNode = AddThema(If(p.Length > 0, p(0).Nodes, root.Nodes), Name, Name, False)
+        If Checken Then
+            Dim Pos As Integer = CInteger(ExtractItem(1, Name, " ", True))
+            If Pos <= f.List_Details.Tables("AMPositionen").Rows.Count Then RenameNodePosition2(Pos, CheckPos2(Pos, "AMPositionen", True))
+        End If
+        Return n
+    End Function
+
+    ''' <summary>Shows the page of a topic of the tree (by node name) and selects its node.</summary>
+    Private Sub NodeSelect(ByVal Name As String)
+        If Not NodeSelectEnabled Then Exit Sub
+        NodeSelectEnabled = False
+        Dim n() As TreeNode = TreeView1.Nodes.Find(Name, True)
+        If n.Length > 0 Then TreeView1.SelectedNode = n(0) : AktNode = n(0)
+        NodeSelectEnabled = True
+        AktThema = Array.IndexOf(Thema, Name)
+        If Name.StartsWith("Pos.") Then
+            SelectedPos = CInteger(ExtractItem(1, Name, " ", True))
+            AktPos = SelectedPos
+            ReadPos(SelectedPos)
+        End If
+        LoadThemaMenu(AktThema, True, False)
+        ControlMenuItems()
+    End Sub
+
+    ''' <summary>Moves Step topics on, over those the tree does not show.</summary>
+    Private Sub SelectNextThema(ByVal Von As Integer, ByVal Step_ As Integer)
+        Dim i As Integer = Von + Step_
+        Do While i >= 0 AndAlso i < Thema.Length AndAlso TreeView1.Nodes.Find(Thema(i), True).Length = 0
+            i += Math.Sign(Step_)
+        Loop
+        If i >= 0 AndAlso i < Thema.Length Then NodeSelect(Thema(i)) Else NodeSelect("Öffnen einer Ausfuhranmeldung")
+    End Sub
+
+    ''' <summary>
+    ''' Builds the page of topic ThemaNr: -1 the search for a declaration and for documents to import,
+    ''' else one field per row of the field list of the topic's group (positions: group 12).
+    ''' </summary>
+    Private Sub LoadThemaMenu(ByVal ThemaNr As Integer, ByVal Aufbauen As Boolean, ByVal Checken As Boolean)
+        If Not Aufbauen Then Exit Sub
+        RemoveControls()
+        Dim y As Integer = yTopField, ti As Integer = 0, lbl As Label = Nothing
+        If ThemaNr < 0 Then
+            lblSearchAM = InsertLabel(Pan, MSG_FILTERBEZUGSNR, 10, y - yAdd)
+            dgvSearchAM = InsertDataGrid(Pan, "SearchAM", FeldNamenSearch, FeldBezSearch, FeldWidSearch, 10, y, 820, 300, ti, dtSearch(), False, False, Color.LightGray, 20)
+            lblDokImport = InsertLabel(Pan, "Dokumente zum Übernehmen", 10, y + 310)
+            dgvDokImport = InsertDataGrid(Pan, "DokImport", FeldNamenDokImport, FeldBezDokImport, FeldWidDokImport, 10, y + 310 + yAdd, 820, 200, ti + 1, dtDokImport(), False, False, Color.LightGray, 20)
+            Exit Sub
+        End If
+        Dim Gruppe As Integer = If(Thema(ThemaNr).StartsWith("Pos."), 12, ThemaNr)
+        For Each r As DataRow In f.List_Fields.Select("Gruppennummer = " & Gruppe.ToString, "Taborder")
+            Dim fn As String = CString(r(W(2032)))
+            Dim Bez As String = MakeFeldBezeichnung(fn, CString(r("FeldBeschreibung")))
+            Dim Len As Integer = Math.Max(CInteger(r("Länge")), 1)
+            If CString(r("Ressourcecode")) <> "" Then
+                InsertComboBox(Pan, Bez, fn, 10, 220, y, Len, 400, ti, lbl, CString(r("KeyVerweise")), Nothing, "", False)
+            Else
+                InsertTextbox(Bez, fn, 10, 220, y, Len, 400, yAdd, False, ti, lbl)
+            End If
+            y += yAdd
+        Next
+    End Sub
+
+    ''' <summary>A grid of the columns FeldNamen (headers FeldBez, widths FeldWid; width 0 hides) on dt.</summary>
+    Private Function InsertDataGrid(ByVal Container As Control, ByVal Name As String, ByVal FeldNamen() As String, ByVal FeldBez() As String, ByVal FeldWid() As Integer,
+                                    ByVal x As Integer, ByVal y As Integer, ByVal wid As Integer, ByVal hgt As Integer, ByVal TabIndex As Integer, ByVal dt As DataTable,
+                                    ByVal Editierbar As Boolean, ByVal Zufuegen As Boolean, ByVal HeaderColor As Color, ByVal RowHeight As Integer) As DataGridView
+        Dim dgv As New DataGridView With {.Name = Name, .Left = x, .Top = y, .Width = wid, .Height = hgt, .TabIndex = TabIndex, .ReadOnly = Not Editierbar,
+            .AllowUserToAddRows = Zufuegen, .RowHeadersVisible = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .BackgroundColor = Color.White, .EnableHeadersVisualStyles = False}
+        dgv.ColumnHeadersDefaultCellStyle.BackColor = HeaderColor
+        dgv.RowTemplate.Height = RowHeight
+        Container.Controls.Add(dgv)
+        dgv.DataSource = dt
+        For i As Integer = 0 To FeldNamen.Length - 1
+            If dgv.Columns.Contains(FeldNamen(i)) Then
+                dgv.Columns(FeldNamen(i)).HeaderText = FeldBez(i)
+                dgv.Columns(FeldNamen(i)).Visible = FeldWid(i) > 0
+                If FeldWid(i) > 0 Then dgv.Columns(FeldNamen(i)).Width = FeldWid(i)
+            End If
+        Next
+        AddHandler dgv.CellClick, AddressOf DataGridView_CellClick
+        AddHandler dgv.DoubleClick, AddressOf DataGridView_DoubleClick
+        Return dgv
+    End Function
+
+    ''' <summary>The declarations of the user, filtered by the search texts.</summary>
+    Private Function dtSearch() As DataTable
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, "Bezugsnummer", SearchTextBezugsnummer & "%", W(7000), "LIKE")
+        TypeFldVal_Set(wh, "EmpfaengerName", SearchTextEmpfaengername & "%", W(7000), "LIKE")
+        TypeFldVal_Set(wh, "Username", SearchTextUsername & "%", W(7000), "LIKE")
+        dtSearchAM = Table_Select(conn, glb_AMTblName, False, Nothing, wh, Nothing, Nothing)
+        Return dtSearchAM
+    End Function
+
+    ''' <summary>The stored documents that can become a declaration, filtered by form, name and reference.</summary>
+    Private Function dtDokImport() As DataTable
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, "Maskenname", ImportFormularname & "%", W(7000), "LIKE")
+        TypeFldVal_Set(wh, "Satzname", ImportDokumentname & "%", W(7000), "LIKE")
+        TypeFldVal_Set(wh, "Bezugsnummer1", ImportBezugsnummer & "%", W(7000), "LIKE")
+        Return Table_Select(conn, TBL.DOCUMENT, False, Nothing, wh, Nothing, Nothing)
+    End Function
+
+    ''' <summary>The values of FeldName found in table Source (for the list of a combo box).</summary>
+    Private Function GetAllItems(ByVal Source As String, ByVal FeldName As String, ByVal WhereClause As String) As DataTable
+        If Source = "" Then Return Nothing
+        Dim sel() As Type_FldVal = Nothing
+        TypeFldVal_Set(sel, FeldName)
+        Dim dt As DataTable = Table_Select(conn, Source, False, sel, Nothing, sel, Nothing)
+        If dt IsNot Nothing AndAlso WhereClause <> "" Then dt = DataTable_Select(dt, Nothing, WhereClause, "", False)
+        Return dt
+    End Function
+
+    Private Sub SetFocus(ByVal ct As Control)
+        AktField = ct
+        ct.Focus()
+    End Sub
+
+    Private Sub Merkblatt()
+        If MerkBlattVorh Then WinFunctions.OEM_DisplayPDF(IO.Path.GetDirectoryName(MerkBlattPath), IO.Path.GetFileName(MerkBlattPath), _Container, "Merkblatt", "")
+    End Sub
+
+    Private Sub GetValidCodeField(ByVal ct As Control, ByVal All As Boolean, ByVal RessCodeExtern As String)
+        Dim r As DataRow = TryCast(ct.Tag, DataRow)
+        If r Is Nothing Then Exit Sub
+        Dim RessFelder() As Type_RessourceFelder = RessDialog(r, RessCodeExtern)
+        If RessFelder IsNot Nothing Then FillRessFields(ct, False, RessFelder)
+    End Sub
+
+    Private Sub GetValidCodeGrid()
+        If dgvAkt Is Nothing OrElse dgvAkt.CurrentCell Is Nothing Then Exit Sub
+        Dim FeldName As String = dgvAkt.Columns(dgvAkt.CurrentCell.ColumnIndex).Name
+        Dim r() As DataRow = f.List_Fields.Select(W(2032) & " = '" & FeldName.Replace("'", "''") & "'")
+        If r.Length = 0 Then Exit Sub
+        Dim RessFelder() As Type_RessourceFelder = RessDialog(r(0), Nothing)
+        If RessFelder Is Nothing Then Exit Sub
+        For Each rf As Type_RessourceFelder In RessFelder
+            Dim fn As String = If(rf.FeldnameFormular = "*", FeldName, rf.FeldnameFormular)
+            If dgvAkt.Columns.Contains(fn) Then dgvAkt.CurrentRow.Cells(fn).Value = rf.FeldInhalt
+        Next
+    End Sub
+
+    ''' <summary>The code dialog of the field's resources (or of RessCodeExtern, ";"-separated); Nothing when left otherwise than by OK.</summary>
+    Private Function RessDialog(ByVal r As DataRow, ByVal RessCodeExtern As String) As Type_RessourceFelder()
+        Dim a, b, c, d, e As Boolean
+        Dim RessCode As String = f.Field_GetRessCode(r, a, b, c, d, e, Nothing)
+        If RessCodeExtern IsNot Nothing Then RessCode = RessCodeExtern
+        If RessCode = "" Then Return Nothing
+        Dim Ress As New List(Of COMRessource)
+        For Each s As String In RessCode.Split(";"c)
+            Ress.Add(GetRessource(s, False))
+        Next
+        Dim dlg As New WinDialog
+        Dim RessFelder() As Type_RessourceFelder = dlg.dgv_Dialog(Ress.ToArray, "", False)
+        Return If(dlg.Result = 900, RessFelder, Nothing)
+    End Function
+#End Region
+
+#Region "Load and save"
+    ''' <summary>Loads declaration ID (or the XML file XMLPath) into f; False when nothing was found.</summary>
+    Private Function Load_AM(ByVal ID As String) As Boolean
+        Dim rd As New Type_RecDefine With {.MaskenName = "AM", .IDRec = ID, .LocalHost = ModeLocalHost, .DBHandle = 0}
+        f.Data_Load(rd, f.RecStatus, If(XMLPath, ""), 0)
+        AMGeladen = f.List_Details IsNot Nothing AndAlso f.List_Details.Tables.Contains("AM") AndAlso f.List_Details.Tables("AM").Rows.Count > 0
+        Return AMGeladen
+    End Function
+
+    ''' <summary>Asks whether to save; Yes saves (Send_AM(-1)), Cancel when saving failed.</summary>
+    Private Function NochSpeichern() As MsgBoxResult
+        Dim rc As MsgBoxResult = GetYesNoStorno("Die Anmeldung wurde noch nicht gespeichert", "jetzt speichern ?")
+        If rc = MsgBoxResult.Yes AndAlso Not Send_AM(-1) Then Return MsgBoxResult.Cancel
+        Return rc
+    End Function
+
+    ''' <summary>Starts a new, empty declaration.</summary>
+    Private Sub ClearMask()
+        For Each t As DataTable In f.List_Details.Tables
+            t.Rows.Clear()
+        Next
+        f.List_Details.Tables("AM").Rows.Add(f.List_Details.Tables("AM").NewRow)
+        If dtFehler IsNot Nothing Then dtFehler.Rows.Clear()
+        MainID = ""
+        AnzPos = 0
+        AMSearchMode = MODE.AM_NEW
+        ZuSpeichern = False
+        TreeView_Show(0, False)
+        NodeSelect(Thema(0))
+    End Sub
+
+    ''' <summary>Prints the protocol of the declaration (ATLAS.AES_AMProt) and shows it.</summary>
+    Private Sub Protokoll()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "AM_" & FileName_FromID(MainID) & ".PDF")
+        Dim Obj As New List(Of Type_PDFObj)
+        ATLAS.AES_AMProt(conn, f.List_Details, MainID, f, Path, True, Obj, False)
+        Dim pd As New BrabevexPrintDocument(Obj, 308.7, 217, True, Path)
+        WinFunctions.OEM_DisplayPDF(IO.Path.GetDirectoryName(Path), IO.Path.GetFileName(Path), _Container, "Protokoll", "")
+    End Sub
+#End Region
+End Class

@@ -404,7 +404,7 @@ Public Class SYRIROCodelisten
                         Visible = False
                 End Select
 
-                dgv_AddColumn(dgvSchema, Col, dtSchema.Columns(Ndx).ColumnName, HeaderText, , Width, , , Visible)
+                dgv_AddColumn(dgvSchema, Col, dtSchema.Columns(Ndx).ColumnName, HeaderText, "", Width, False, False, Visible, False, Nothing, Nothing)
             Next
             If ModeImport Then
                 dgvSchema.Columns("keyverweise").HeaderText = "Key-Felder"
@@ -413,11 +413,11 @@ Public Class SYRIROCodelisten
                 dtSchema.Columns.Add("keyverweise")
                 dtSchema.Columns.Add("Suchfeld")
                 Dim dgCol As New DataGridViewTextBoxColumn
-                dgv_AddColumn(dgvSchema, dgCol, "keyverweise", "Key-Felder", , 100, , , True)
+                dgv_AddColumn(dgvSchema, dgCol, "keyverweise", "Key-Felder", "", 100, False, False, True, False, Nothing, Nothing)
 
                 Dim dgCol2 As New DataGridViewTextBoxColumn
 
-                dgv_AddColumn(dgvSchema, dgCol2, "Suchfeld", "Suchen nach", , 300, , , True)
+                dgv_AddColumn(dgvSchema, dgCol2, "Suchfeld", "Suchen nach", "", 300, False, False, True, False, Nothing, Nothing)
 
             End If
             dgvSchema.DataSource = dtSchema

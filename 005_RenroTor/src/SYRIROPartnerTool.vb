@@ -1437,7 +1437,7 @@ Public Class SYRIROPartnerTool
         Next
         ' "?" marks a firm without partner, which gets no logo.
         If Not CString(PartnerNr) = "?" Then
-            PictureBox1.Image = WINModuleGlobals.LoadPartnerLogoFromDatabase(Me.ServerHandle, PartnerNr)
+            PictureBox1.Image = WINModuleGlobals.LoadPartnerLogoFromDatabase(PartnerNr)
         Else
             PictureBox1.Image = Nothing
         End If
@@ -1777,7 +1777,7 @@ Public Class SYRIROPartnerTool
         FirmenNr = ExtractItem(1, cmbKunden.Text, "|", True)
         PartnerNr = ExtractItem(2, cmbKunden.Text, "|", True)
         If Not CString(PartnerNr) = "?" Then
-            PictureBox1.Image = WINModuleGlobals.LoadPartnerLogoFromDatabase(Me.ServerHandle, PartnerNr)
+            PictureBox1.Image = WINModuleGlobals.LoadPartnerLogoFromDatabase(PartnerNr)
         Else
             PictureBox1.Image = Nothing
         End If

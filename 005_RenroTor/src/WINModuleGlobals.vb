@@ -417,7 +417,7 @@ Public Module WINModuleGlobals
 
     End Sub
 
-    Public Sub dgv_Config(ByVal dgv As DataGridView, ByVal bg_colalter As Color, ByVal bg_col As Color, ByVal SetFonts As Boolean, ByVal AutoSizeMode As Boolean)
+    Public Sub dgv_Config(ByVal dgv As DataGridView, Optional ByVal bg_colalter As Color = Nothing, Optional ByVal bg_col As Color = Nothing, Optional ByVal SetFonts As Boolean = True, Optional ByVal AutoSizeMode As Boolean = False)
 
         Dim OnlySingleUseGrids As Boolean = False
         If OnlySingleUseGrids = False Then

@@ -7,7 +7,7 @@ Imports GarlaVex.COMDB
 ''' the parts call.
 ''' </summary>
 Partial Public Class WinAESAssist
-    ''' <summary>Definition and data of the export declaration (WinFunctions.Load_f("AM")).</summary>
+    ''' <summary>Definition and data of the export declaration (Load_f("AM")).</summary>
     Private f As COMFormProps
     ''' <summary>Data (0) and object (1) database, open while the window is.</summary>
     Private conn As Type_Conn
@@ -60,7 +60,7 @@ Partial Public Class WinAESAssist
         If dtFehler Is Nothing Then Exit Sub
         For i As Integer = dtFehler.Rows.Count - 1 To 0 Step -1
             Dim r() As DataRow = f.List_Fields.Select(W(2032) & " = '" & CString(dtFehler.Rows(i)("Feldname")).Replace("'", "''") & "'")
-            If CString(dtFehler.Rows(i)("Code")) = "INT_DAT_" & CodeOrGruppe.ToString OrElse (r.Length > 0 AndAlso CLong(CInteger(r(0)("Gruppennummer"))) = CodeOrGruppe) Then dtFehler.Rows.RemoveAt(i)
+            If CString(dtFehler.Rows(i)("Code")) = "INT_DAT_" & CodeOrGruppe.ToString OrElse (r.Length > 0 AndAlso f.List_Fields.Columns.Contains("Gruppennummer") AndAlso CInteger(r(0)("Gruppennummer")) = CodeOrGruppe) Then dtFehler.Rows.RemoveAt(i)
         Next
         ShowAnzError()
     End Sub
@@ -88,14 +88,8 @@ Partial Public Class WinAESAssist
     ''' <summary>Removes the fatal errors (codes 8005, 8006, 8009, 8010, 8011).</summary>
     Private Sub Field_RemoveFatalErrors()
         For Each c As Long In New Long() {8005, 8006, 8009, 8010, 8011}
-            Field_RemoveError(CStr(c), 0, 0, "0")
-            If dtFehler IsNot Nothing Then
-                For i As Integer = dtFehler.Rows.Count - 1 To 0 Step -1
-                    If CString(dtFehler.Rows(i)("Code")) = "INT_DAT_" & c.ToString Then dtFehler.Rows.RemoveAt(i)
-                Next
-            End If
+            Field_RemoveError(c)
         Next
-        ShowAnzError()
     End Sub
 
     ''' <summary>The errors of the positions after a deleted one move up by one.</summary>
@@ -339,19 +333,82 @@ Partial Public Class WinAESAssist
             dgvDokImport = InsertDataGrid(Pan, "DokImport", FeldNamenDokImport, FeldBezDokImport, FeldWidDokImport, 10, y + 310 + yAdd, 820, 200, ti + 1, dtDokImport(), False, False, Color.LightGray, 20)
             Exit Sub
         End If
+        Select Case ThemaNr
+            Case 0
+                InsertRadioGroup("Ich möchte", {"eine neue Ausfuhranmeldung erstellen", "eine Ausfuhranmeldung bearbeiten", "eine Ausfuhranmeldung kopieren",
+                                                "die Daten eines Formulars übernehmen", "eine ergänzende Anmeldung abgeben", "eine ergänzende Anmeldung (außerhalb) abgeben"}, AMSearchMode, y)
+                Exit Sub
+            Case 1
+                y = InsertRadioGroup("Anmelder", {"Der Anmelder ist der Ausführer", "Der Ausführer ist ein anderer"}, AnmelderIstAusfuehrer, y).Bottom + 5
+                y = InsertRadioGroup("Vertreter", {"Der Anmelder handelt selbst", "Der Anmelder wird vertreten"}, AnmelderNichtVertreten, y).Bottom + 5
+                InsertRadioGroup("Subunternehmer", {"ohne Subunternehmer", "mit Subunternehmer"}, Subunternehmer, y)
+                Exit Sub
+            Case 2
+                y = InsertRadioGroup("Art des Verfahrens", {"Ausfuhranmeldung", "Ausfuhrbegleitdokument (keine Zollanmeldung)", "Anmeldung bei geringem Wert", "Zentrales Ausfuhrverfahren"}, ArtVerfahren, y).Bottom + 5
+                grpBoxArtAnmeldung = InsertRadioGroup("Art der Anmeldung", {"vollständige Anmeldung", "unvollständige Anmeldung"}, ArtAnmeldung, y)
+                grpBoxGestellung = InsertRadioGroup("Gestellung der Waren", {"bei der Ausfuhrzollstelle", "am Ort des Ausführers"}, ArtGestellung, grpBoxArtAnmeldung.Bottom + 5)
+                y = grpBoxGestellung.Bottom + 5
+                dtpGestellungVon = InsertDateTimePicker("Gestellung von", "Gestellung Anfang", 10, 220, y, 200, ti, lblGestellungVon)
+                dtpGestellungBis = InsertDateTimePicker("Gestellung bis", "Gestellung Ende", 10, 220, y + yAdd, 200, ti, lblGestellungBis)
+                grpBoxArtAnmeldung.Visible = ArtVerfahren <= 1
+                grpBoxGestellung.Visible = ArtVerfahren = 0
+                For Each c As Control In New Control() {dtpGestellungVon, dtpGestellungBis, lblGestellungVon, lblGestellungBis}
+                    c.Visible = (ArtUeberfuehrung = "c") Or (ArtUeberfuehrung = "d")
+                Next
+                Exit Sub
+        End Select
         Dim Gruppe As Integer = If(Thema(ThemaNr).StartsWith("Pos."), 12, ThemaNr)
         For Each r As DataRow In f.List_Fields.Select("Gruppennummer = " & Gruppe.ToString, "Taborder")
             Dim fn As String = CString(r(W(2032)))
             Dim Bez As String = MakeFeldBezeichnung(fn, CString(r("FeldBeschreibung")))
             Dim Len As Integer = Math.Max(CInteger(r("Länge")), 1)
-            If CString(r("Ressourcecode")) <> "" Then
+            Dim Typ As String = CString(r(W(2077))).ToUpper
+            If Typ = "DATE" Or Typ = "DATETIME" Then
+                InsertDateTimePicker(Bez, fn, 10, 220, y, 200, ti, lbl)
+            ElseIf CString(r("Ressourcecode")) <> "" Then
                 InsertComboBox(Pan, Bez, fn, 10, 220, y, Len, 400, ti, lbl, CString(r("KeyVerweise")), Nothing, "", False)
             Else
                 InsertTextbox(Bez, fn, 10, 220, y, Len, 400, yAdd, False, ti, lbl)
             End If
             y += yAdd
         Next
+        ' The goods overview lists the positions; a position shows its lines (packages, documents,
+        ' previous documents, containers) below its fields.
+        If Thema(ThemaNr) = "Waren" Then dgvPositionen = TableGrid("AMPositionen", f.List_Details.Tables("AMPositionen"), y, ti)
+        If Gruppe = 12 Then
+            dgvPackstuecke = TableGrid("AMPositionenPackstuecke", dtPackstuecke, y, ti) : y += 130
+            dgvUnterlagen = TableGrid("AMPositionenUnterlagen", dtUnterlagen, y, ti) : y += 130
+            dgvVorpapiere = TableGrid("AMPositionenVorpapier", dtVorpapiere, y, ti) : y += 130
+            dgvContainer = TableGrid("AMPositionenContainer", dtContainer, y, ti)
+        End If
     End Sub
+
+    ''' <summary>A group of radio buttons named "Titel_n", button Wert checked (RadioButton_CheckedChanged takes the choice).</summary>
+    Private Function InsertRadioGroup(ByVal Titel As String, ByVal Texte() As String, ByVal Wert As Integer, ByVal y As Integer) As GroupBox
+        Dim g As New GroupBox With {.Text = Titel, .Left = 10, .Top = y, .Width = 600, .Height = 25 + Texte.Length * yAdd, .Enabled = Not AMLocked}
+        For i As Integer = 0 To Texte.Length - 1
+            Dim rb As New RadioButton With {.Name = Titel & "_" & i.ToString, .Text = Texte(i), .Left = 15, .Top = 20 + i * yAdd, .AutoSize = True, .Checked = (i = Wert)}
+            AddHandler rb.CheckedChanged, AddressOf RadioButton_CheckedChanged
+            g.Controls.Add(rb)
+        Next
+        Pan.Controls.Add(g)
+        Return g
+    End Function
+
+    ''' <summary>An editable grid (named after its table) of the columns of dt other than the keys.</summary>
+    Private Function TableGrid(ByVal Name As String, ByVal dt As DataTable, ByVal y As Integer, ByRef ti As Integer) As DataGridView
+        If dt Is Nothing Then dt = f.List_Details.Tables(Name).Clone
+        Dim Spalten As New List(Of String)
+        For Each c As DataColumn In dt.Columns
+            If Array.IndexOf(New String() {W(2006), W(2078), W(2065), "PartnerNr", "Mandantennummer", "Firmennummer"}, c.ColumnName) < 0 Then Spalten.Add(c.ColumnName)
+        Next
+        Dim Breiten(Spalten.Count - 1) As Integer
+        For i As Integer = 0 To Breiten.Length - 1
+            Breiten(i) = 100
+        Next
+        ti += 1
+        Return InsertDataGrid(Pan, Name, Spalten.ToArray, Spalten.ToArray, Breiten, 10, y, 820, 120, ti, dt, Not AMLocked, Not AMLocked, Color.LightGray, 20)
+    End Function
 
     ''' <summary>A grid of the columns FeldNamen (headers FeldBez, widths FeldWid; width 0 hides) on dt.</summary>
     Private Function InsertDataGrid(ByVal Container As Control, ByVal Name As String, ByVal FeldNamen() As String, ByVal FeldBez() As String, ByVal FeldWid() As Integer,
@@ -371,6 +428,7 @@ Partial Public Class WinAESAssist
             End If
         Next
         AddHandler dgv.CellClick, AddressOf DataGridView_CellClick
+        AddHandler dgv.CellEnter, AddressOf DataGridView_CellEnter
         AddHandler dgv.DoubleClick, AddressOf DataGridView_DoubleClick
         Return dgv
     End Function

@@ -395,7 +395,7 @@ Partial Public Class WinAESAssist
         WinFunctions.OEM_MakeTable(conn, "AESBeteiligte")
         WinFunctions.OEM_MakeTable(conn, "AESEmpfaenger")
         WinFunctions.OEM_MakeTable(conn, "AESArtikel")
-        f = WinFunctions.Load_f("AM")
+        f = Load_f("AM")
 
         FieldLoadedList = New ArrayList()
         Pan.Width = 900

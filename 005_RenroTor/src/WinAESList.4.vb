@@ -207,7 +207,7 @@ Partial Public Class WinAESList
         Dim conn As COMModuleGlobals.Type_Conn = Nothing
         Dim bChanged As Boolean = False
 
-        Dim db As System.Data.Common.DbConnection = COMDB.DB_Open(False, LH(), conn)
+        Dim db As System.Data.Common.DbConnection = COMDB.DB_Open(0, LH(), conn)
         Using db
 
             ' The event log loads only when LH() is True, over a fixed window of today plus the

@@ -996,7 +996,6 @@ Partial Class WinAESRGImportAssist
         'EcSoNomenklaturWebServiceEndpoint1
         '
         Me.EcSoNomenklaturWebServiceEndpoint1.Credentials = Nothing
-        Me.EcSoNomenklaturWebServiceEndpoint1.Url = "https://z3.tia.com/Z3-ECS-WebApp-WS/ECS-oNomenklatur-WebService-Endpoint"
         Me.EcSoNomenklaturWebServiceEndpoint1.UseDefaultCredentials = False
         '
         'WinAESRGImportAssist

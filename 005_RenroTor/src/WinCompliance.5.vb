@@ -31,7 +31,7 @@ Partial Public Class WinCompliance
         End If
 
         'Find-Klasse laden
-        f = WinFunctions.Load_f("Compliance_CheckList")
+        f = Load_f("Compliance_CheckList")
 
         'ImageList erstellen
         IL = WinFunctions.GetImageList(False)

@@ -117,6 +117,9 @@ Partial Public Class WinFormular
 
     ''' <summary>Writes the draft of the shown records: to Path as XML, or to the database under AutoSaveNr.</summary>
     Private Sub Formular_Speichern(ByVal Path As String, ByVal AutoSaveNr As Long, ByVal Func As FKT)
-        If glb_Par.ModeAutoSave = AUTOSAVEMODE.DB2XML Then F.Form_WriteXML(Path) Else F.DB_Save(True)
+        If glb_Par.ModeAutoSave = AUTOSAVEMODE.DB2XML Then F.Form_WriteXML(Path) : Exit Sub
+        Dim rd As Type_RecDefine = F.RecDef(F.RecPtr), conn As New Type_Conn, Prot As List(Of Type_Error) = Nothing, ErrNumber As Long, ErrNr As String = "", ErrRead As Boolean
+        rd.IDRec = AutoSaveNr
+        F.Data_SaveRecord(Func, rd, F.RecPtr, F.RecDef.Length, True, 0, ErrRead, False, Prot, ErrNumber, ErrNr, Nothing, Nothing, Nothing, Path, False, conn, False)
     End Sub
 End Class

@@ -8,8 +8,9 @@ Public Class WinInput
     ''' Returns True only when confirmed. Txt is overwritten even on cancel, and comes back Nothing
     ''' if the text never changed.
     ''' </summary>
-    Public Function Ok(ByVal Bez As String, ByVal pwmode As Boolean, ByRef Txt As String, ByVal MaxLen As Integer) As Boolean
+    Public Function Ok(ByVal Bez As String, ByVal pwmode As Boolean, ByRef Txt As String, ByVal MaxLen As Integer, Optional ByVal MultiLine As Boolean = False) As Boolean
         Label1.Text = Bez
+        TextBox1.Multiline = MultiLine
         TextBox1.Text = Txt
         ' Zero or less keeps the textbox's default length limit.
         If MaxLen > 0 Then TextBox1.MaxLength = MaxLen

@@ -60,4 +60,18 @@ Public Class GarlaVexTests
         Assert.ThrowsAny(Of Exception)(Function() COMCrypto.Decrypt(c, "falsch"))
     End Sub
 
+    <Fact>
+    Public Sub BinToInt_DataTableGetValue_MailAddress()
+        Assert.Equal(10, BinToInt("1010"))
+        Assert.Equal(0, BinToInt(""))
+        Dim dt As New DataTable
+        dt.Columns.Add("Belegnummer") : dt.Columns.Add("Geschaeftsart")
+        dt.Rows.Add("R1", "11") : dt.Rows.Add("R2", "21")
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, "Belegnummer", "R2")
+        Assert.Equal("21", DataTable_GetValue(dt, "Geschaeftsart", wh))
+        Assert.True(Check_MailAddress("info@beispiel.example"))
+        Assert.False(Check_MailAddress("info.beispiel.example"))
+    End Sub
+
 End Class

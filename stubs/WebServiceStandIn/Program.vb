@@ -157,7 +157,7 @@ Public Module Program
                 R(Sel(Tr(P("sql"))))
             Case "WsExecuteNonQuery", "ExecuteNonQuery"
                 Exec(Tr(P("sql")))
-                R(0)
+                R(4000) ' the program's ERR_SUCCESS, which its Table_ExecuteNonQuery hands on to the callers
                 Outs.Add({"msg", P("msg"), Nothing})
             Case "WsExecuteScalar", "ExecuteScalar"
                 R(Scal(Tr(P("sql"))), GetType(Object))

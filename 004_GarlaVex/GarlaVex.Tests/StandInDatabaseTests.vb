@@ -1,0 +1,96 @@
+' Issue 6: COMDB against the SQL Server stand-in that build.sh starts (127.0.0.1,14330; connection strings in App.config).
+' The tests share the module's texts (W) with the other classes, so the assembly's tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class StandInDatabaseTests
+
+    Private ReadOnly Made As New Date(2024, 2, 29, 13, 45, 10)
+
+    Public Sub New()
+        Prepare()
+    End Sub
+
+    ' A new Document record of company 05000 with its own ID, written through Table_RecInsert.
+    Private Function NewDocument(ByRef conn As Type_Conn) As String
+        Dim id As String = Guid.NewGuid.ToString("N"), fl() As Type_FldVal = Nothing
+        TypeFldVal_Set(fl, W(DBF_ID), id)
+        TypeFldVal_Set(fl, W(DBF_FIRMENNUMMER), "05000")
+        TypeFldVal_Set(fl, W(DBF_MASKENNAME), "AES")
+        TypeFldVal_Set(fl, W(DBF_ZEIT_ANGELEGT), Made, W(7006))
+        Assert.Equal(id, Table_RecInsert(conn, TBL.DOCUMENT, fl, False))
+        Return id
+    End Function
+
+    Private Function Where(ByVal ParamArray nameValue() As Object) As Type_FldVal()
+        Dim wh() As Type_FldVal = Nothing
+        For i = 0 To nameValue.Length - 1 Step 2
+            TypeFldVal_Set(wh, CStr(nameValue(i)), nameValue(i + 1), If(TypeOf nameValue(i + 1) Is Date, W(7006), W(7000)))
+        Next
+        Return wh
+    End Function
+
+    <Theory>
+    <InlineData(DB_HDL_DATA)>
+    <InlineData(DB_HDL_OBJECTS)>
+    <InlineData(DB_HDL_COMPLIANCE)>
+    <InlineData(DB_HDL_DATASQL)>
+    <InlineData(DB_HDL_CUSTOMS)>
+    <InlineData(DB_HDL_ADMIN)>
+    Public Sub DBOpen_OpensEachConfiguredDatabase(handle As Integer)
+        Dim conn As New Type_Conn
+        Using c = DB_Open(handle, True, conn)
+            Assert.Equal(System.Data.ConnectionState.Open, c.State)
+            Assert.Equal(DB_SQLSERVER, conn.DBType)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConstLoad_ReadsTextsAndPaths()
+        Assert.Equal("ID", W(DBF_ID))
+        Assert.Equal("DATETIME", W(7006))
+        Assert.Equal("Document", Table_NameFromHandle(TBL.DOCUMENT))
+        Assert.Equal("Archiv", W(8000))
+    End Sub
+
+    <Fact>
+    Public Sub TableSelect_MatchesAllFieldsOfTheWhere()
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Dim id = NewDocument(conn)
+            Assert.Equal(1, Table_Select(conn, TBL.DOCUMENT, False, Nothing, Where("ID", id, "Firmennummer", "05000", "Maskenname", "AES")).Rows.Count)
+            Assert.Equal(0, Table_Select(conn, TBL.DOCUMENT, False, Nothing, Where("ID", id, "Firmennummer", "05000", "Maskenname", "ZOLL")).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TableRecUpdate_ChangesOnlyTheRecordsOfTheWhere()
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Dim a = NewDocument(conn), b = NewDocument(conn), fl() As Type_FldVal = Nothing
+            TypeFldVal_Set(fl, W(DBF_SATZNAME), "O'Neill")
+            Assert.Equal(ERR_SUCCESS, Table_RecUpdate(conn, TBL.DOCUMENT, fl, Where("ID", a)))
+            Assert.Equal("O'Neill", Table_Select(conn, TBL.DOCUMENT, False, Nothing, Where("ID", a)).Rows(0)("Satzname"))
+            Assert.Equal(DBNull.Value, Table_Select(conn, TBL.DOCUMENT, False, Nothing, Where("ID", b)).Rows(0)("Satzname"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DateColumn_IsWrittenAndReadBack()
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Dim id = NewDocument(conn)
+            Dim dt = Table_Select(conn, TBL.DOCUMENT, False, Nothing, Where("ID", id, W(DBF_ZEIT_ANGELEGT), Made))
+            Assert.Equal(Made, dt.Rows(0)(W(DBF_ZEIT_ANGELEGT)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WrongTableName_GivesNothingAndTheServersMessage()
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Assert.Null(Table_Select(conn, "Dokumentx", False, Nothing, Where("ID", "1")))
+            Assert.Contains("Dokumentx", conn.ErrorMessage)
+        End Using
+    End Sub
+
+End Class

@@ -2009,7 +2009,7 @@ Public Class COMBrabevexDataTransfer
             End If
         Next
     End Sub
-    Public Shared Sub DocIDListAdd(ByVal DokMaske As String, ByVal DokName As String, ByVal DokID As Long, ByVal FormDef As Type_FormDefine, ByRef DokList As ArrayList)
+    Public Shared Sub DocIDListAdd(ByVal DokMaske As String, ByVal DokName As String, ByVal DokID As Object, ByVal FormDef As Type_FormDefine, ByRef DokList As ArrayList)
         Dim s As String
         Dim LocHostMaske As Integer
         Dim LocHostData As Integer
@@ -2032,10 +2032,10 @@ Public Class COMBrabevexDataTransfer
         End If
 
         ' LSet and RSet both pad or truncate to the given width. The mask name takes 100
-        ' characters and every number 10, right-aligned (DokID 42 gives eight spaces and "42").
-        ' The name follows the last ";".
+        ' characters and every number 10, right-aligned (DokID 42 gives eight spaces and "42"); a longer (text) ID keeps
+        ' its length. The name follows the last ";".
         s = LSet(DokMaske, 100) & ";" & _
-            RSet(DokID.ToString, 10) & ";" & _
+            RSet(DokID.ToString, Math.Max(10, DokID.ToString.Length)) & ";" & _
             RSet(FormDef.DBHandle_Maske.ToString, 10) & ";" & _
             RSet(LocHostMaske.ToString, 10) & ";" & _
             RSet(FormDef.DBType_Maske.ToString, 10) & ";" & _
@@ -2134,7 +2134,7 @@ Public Class COMBrabevexDataTransfer
         Dim AnzDok As Integer = 0
         Dim p3 As Long = -1
         Dim p4 As Long = -1
-        Dim DocID As Long = -1
+        Dim DocID As Object = -1
 
         Dim irec As Integer
         Dim lret As Integer

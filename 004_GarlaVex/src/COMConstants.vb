@@ -59,15 +59,16 @@ Partial Public Module COMModuleGlobals
     Public Const TYP_BOOLEAN As String = "BOOLEAN"
     Public Const TYP_HTMLFILE As String = "HTMLFILE"
 
-    ' Column names of the options table and of the form field lists.
+    ' Column names of the options table (the ones Options_Write fills: the options text, and the standard values of
+    ' Table_RecInsert for client, company and user) and of the form field lists.
     Public Const FNam_ID As String = "ID"
     Public Const FNam_Typ As String = "Typ"
     Public Const FNam_Bereich As String = "Bereich"
     Public Const FNam_Beschreibung As String = "Beschreibung"
-    Public Const FNam_ListDef As String = "ListDef"
-    Public Const FNam_MandantNr As String = "MandantenNr"
-    Public Const FNam_FirmenNummer As String = "FirmenNummer"
-    Public Const FNam_UserNummer As String = "UserNummer"
+    Public Const FNam_ListDef As String = "Optionen"
+    Public Const FNam_MandantNr As String = "Mandantennummer"
+    Public Const FNam_FirmenNummer As String = "Firmennummer"
+    Public Const FNam_UserNummer As String = "User_angelegt"
     Public Const FNam_Tabellenname As String = "Tabellenname"
     Public Const FNam_FeldTyp As String = "Feldtyp"
     Public Const FNam_Formatierung As String = "Formatierung"

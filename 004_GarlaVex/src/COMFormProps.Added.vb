@@ -85,19 +85,26 @@ Partial Public Class COMFormProps
             List_Fields = Table_Select(conn, TBL.FORMULARFELDER, False, Nothing, fv)
             List_Formulas = Table_Select(conn, TBL.FORMULARFORMELN, False, Nothing, fv)
             List_FormGrids = Table_Select(conn, TBL.FORMULARGRIDS, False, Nothing, fv)
+            ' A grid row naming the form itself gives the ID type of the main table (the export declaration's text IDs).
+            If List_FormGrids IsNot Nothing AndAlso List_FormGrids.Columns.Contains("IDTyp") Then
+                For Each g As DataRow In List_FormGrids.Select(W(FLD.TABELLENNAME) & " = '" & FrmName.Replace("'", "''") & "'") : IDType = CType(CInteger(g("IDTyp")), IDS) : Next
+            End If
             ' Tab controls and pages in the column order VBNETForm_ToFormProps adds its rows in.
             List_TabControls = LoadList(Table_Select(conn, TBL.FORMULARTABCONTROLS, False, Nothing, fv), "Formularname", "Objektnummer", "Seitennummer", "X1", "Y1", "Länge", "Höhe", "ID")
             List_TabPages = LoadList(Table_Select(conn, TBL.FORMULARTABPAGES, False, Nothing, fv), "Formularname", "TabID", "Objektnummer", "Beschriftung", "ImageID", "ID")
-            ' The columns the windows keep per field: check result, format change, previous format group, changed.
+            ' The columns the windows keep per field: check result, format change, previous format group, changed, checked, blocked
+            ' spacing set, and the field's row index.
             If List_Fields IsNot Nothing Then
                 For Each c As DataColumn In {New DataColumn("ok", GetType(Boolean)) With {.DefaultValue = True}, New DataColumn("FormatAendern", GetType(Integer)) With {.DefaultValue = 0},
-                                             New DataColumn("Format_vorh") With {.DefaultValue = ""}, New DataColumn("Changed", GetType(Integer)) With {.DefaultValue = 0}, New DataColumn("Feldart") With {.DefaultValue = ""}}
+                                             New DataColumn("Format_vorh") With {.DefaultValue = ""}, New DataColumn("Changed", GetType(Integer)) With {.DefaultValue = 0}, New DataColumn("Feldart") With {.DefaultValue = ""},
+                                             New DataColumn("Checked", GetType(Boolean)) With {.DefaultValue = False}, New DataColumn("SperrschriftGesetzt", GetType(Integer)) With {.DefaultValue = 0}, New DataColumn("FieldIndex", GetType(Integer)), New DataColumn("Fehlerhinweis") With {.DefaultValue = ""}}
                     If Not List_Fields.Columns.Contains(c.ColumnName) Then List_Fields.Columns.Add(c)
                 Next
+                For i As Integer = 0 To List_Fields.Rows.Count - 1 : List_Fields.Rows(i)("FieldIndex") = i : Next
             End If
             If Not DataTable_IsEmpty(hdr) Then
                 Dim h As DataRow = hdr.Rows(0)
-                Beschreibung = CString(h(W(FLD.BESCHREIBUNG)))
+                Beschreibung = CString(h(W(FLD.BESCHREIBUNG))) : FormTyp = CInteger(h(FNam_Typ))
                 Wid = CSng(CDouble(h("Breite"))) : Hgt = CSng(CDouble(h("Höhe")))
                 If CString(h("Einheit")) <> "" Then Einheit = CString(h("Einheit"))
                 maxPage = Math.Max(1, CInteger(h("Seiten")))
@@ -144,13 +151,8 @@ Partial Public Class COMFormProps
         Next
     End Sub
 
-    ''' <summary>Name of the record's main table: the grid without parent table, else the form name.</summary>
+    ''' <summary>Name of the record's main table: the form's name (its grids name it as their parent table).</summary>
     Private Function MainTableName() As String
-        If Not DataTable_IsEmpty(List_FormGrids) Then
-            For Each r As DataRow In List_FormGrids.Rows
-                If CString(r(W(FLD.PARENTTBL))) = "" Then Return CString(r(W(FLD.TABELLENNAME)))
-            Next
-        End If
         Return FrmName
     End Function
 
@@ -175,7 +177,7 @@ Partial Public Class COMFormProps
                 TypeFldVal_Set(ord, W(FLD.POSITION))
                 For Each g As DataRow In If(List_FormGrids, New DataTable).Rows
                     Dim tn As String = CString(g(W(FLD.TABELLENNAME)))
-                    If tn = "" OrElse List_Details.Tables.Contains(tn) Then Continue For
+                    If tn = "" OrElse List_Details.Tables.Contains(tn) OrElse {"SEARCH", "ERROR", "DETAILS"}.Contains(tn.ToUpper) Then Continue For
                     Dim dt As DataTable = Table_Select(conn, tn, False, Nothing, wh, ord)
                     dt.TableName = tn
                     List_Details.Tables.Add(dt)
@@ -184,8 +186,9 @@ Partial Public Class COMFormProps
             For Each g As DataRow In If(List_FormGrids, New DataTable).Rows
                 Dim tn As String = CString(g(W(FLD.TABELLENNAME))), pt As String = CString(g(W(FLD.PARENTTBL)))
                 If pt = "" OrElse Not List_Details.Tables.Contains(pt) OrElse Not List_Details.Tables.Contains(tn) Then Continue For
+                ' With its constraint the relation hands the new ID a parent row gets on saving (Data_SaveRow) on to its lines.
                 If List_Details.Tables(tn).Columns.Contains(W(FLD.PARENTID)) Then
-                    List_Details.Relations.Add(pt & "_" & tn, List_Details.Tables(pt).Columns(W(DBF_ID)), List_Details.Tables(tn).Columns(W(FLD.PARENTID)), False)
+                    List_Details.Relations.Add(pt & "_" & tn, List_Details.Tables(pt).Columns(W(DBF_ID)), List_Details.Tables(tn).Columns(W(FLD.PARENTID)), True)
                 End If
             Next
         End If
@@ -194,7 +197,15 @@ Partial Public Class COMFormProps
 
     Public Sub Data_Load(ByVal RecDef As Type_RecDefine, ByVal Status As RECSTAT, Optional ByVal XMLPath As String = "", Optional ByVal AutoSaveID As Long = 0)
         RecStatus = Status
-        Data_LoadRecord(RecDef, Nothing, XMLPath)
+        Dim main As DataTable = Nothing
+        Data_LoadRecord(RecDef, main, XMLPath)
+        If main Is Nothing Then Return
+        ' A new record gets an empty row to take the input; the fields of the main table show the record's values.
+        If main.Rows.Count = 0 Then main.Rows.Add(main.NewRow)
+        For Each r As DataRow In If(List_Fields, New DataTable).Rows
+            Dim fn As String = CString(r(W(DBF_FELDNAME))), tn As String = CString(r(W(FLD.TABELLENNAME)))
+            If (tn = "" OrElse tn.ToUpper = FrmName.ToUpper) AndAlso main.Columns.Contains(fn) Then r("Text") = CString(main.Rows(0)(fn))
+        Next
     End Sub
 
     ''' <summary>Saves List_Details as record MainID: the main table first, then each grid table row by row (Data_SaveRow).</summary>
@@ -202,14 +213,22 @@ Partial Public Class COMFormProps
         If NewIDs Then MainID = Nothing
         Dim ParID As Object = Nothing
         Dim mt As String = MainTableName()
+        ' The lines first take IDs no stored row has (the relations carry them on to their own lines), so that none of those
+        ' the database gives them on saving is still held by another.
+        List_Details.EnforceConstraints = False
+        For Each t As DataTable In List_Details.Tables
+            If t.TableName = mt OrElse Not t.Columns.Contains(W(DBF_ID)) Then Continue For
+            For i As Integer = 0 To t.Rows.Count - 1 : t.Rows(i)(W(DBF_ID)) = -(i + 1) : Next
+        Next
         For Each dt As DataTable In List_Details.Tables.Cast(Of DataTable).OrderBy(Function(t) If(t.TableName = mt, 0, 1)).ToList
             Dim Position As Integer = 0
-            Dim ParVorh As Object = Nothing
+            Dim ParVorh As Object = "" ' no parent before the first row (Objects_Equal takes no Nothing)
             For i As Integer = 0 To dt.Rows.Count - 1
                 Data_SaveRow(conn, FrmName, dt.TableName = mt, i, Position, dt, MainID, ParID, ParVorh, StandardValues, AnzErrSemantik)
                 ParVorh = ParID
             Next
         Next
+        List_Details.EnforceConstraints = True
         Return MainID
     End Function
 

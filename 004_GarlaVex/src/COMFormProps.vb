@@ -20,8 +20,8 @@ Partial Public Class COMFormProps
 
     Public RessCodeCheck As String
 
-    Public dsInputList As List(Of String)
-    Public dsInputListPtr As Integer
+    Public dsInputList As New List(Of String)
+    Public dsInputListPtr As Integer = -1
 
 #End Region
 

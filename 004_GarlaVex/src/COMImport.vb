@@ -291,10 +291,10 @@ Public Class COMImport
 
     Private _dtPack As DataTable
 
-    ''' <summary>As the constructor below, for callers that pass UserOffMode as a flag (and a progress item it does not use).</summary>
+    ''' <summary>As the constructor below, only reading the data (files stay where they are), for callers that pass UserOffMode as a flag (and a progress item it does not use).</summary>
     Public Sub New(ByVal NameSchema As String, ByVal Path As String, ByVal Lesen As Boolean, ByVal MnuItemProgress As System.Windows.Forms.ToolStripItem,
                    ByVal DirektErsetzen As Boolean, ByVal UserOffMode As Boolean, ByVal FirmenNr As String)
-        MyClass.New(NameSchema, False, Path, Lesen, DirektErsetzen, If(UserOffMode, 1, 0), FirmenNr, 0, Nothing)
+        MyClass.New(NameSchema, True, Path, Lesen, DirektErsetzen, If(UserOffMode, 1, 0), FirmenNr, 0, Nothing)
     End Sub
 
     ''' <summary>
@@ -1054,7 +1054,7 @@ Public Class COMImport
 
         IDList = New List(Of Object)
 
-        Using dbconn = DB_Open(0, 0, conn)
+        Using dbconn = DB_Open(0, True, conn)
             Dim KeyVal As String = ""
             Dim KeyValVorh As String = "***"
 
@@ -1096,7 +1096,7 @@ Public Class COMImport
         If Not Exists Then
         Else
             Dim connobj As New Type_Conn
-            Using DBConn As DbConnection = DB_Open(1, 0, connobj)
+            Using DBConn As DbConnection = DB_Open(1, True, connobj)
                 For i = 0 To ImportDef.Length - 1
                     ' The XML export runs before the database write and renames columns of the
                     ' same table that is then imported.
@@ -1363,7 +1363,7 @@ Public Class COMImport
         Try
             Dim AnzFlds As Integer = 0
             Dim Path() As String
-            Path = ImportDef(Idx).DatenVerweis.Split("\"c)
+            Path = ImportDef(Idx).DatenVerweis.Split("\"c, "/"c)
             For ipath = 0 To Path.GetUpperBound(0) - 1
                 Ausgabe += Path(ipath) + "\"
             Next

@@ -577,7 +577,7 @@ Partial Public Module COMModuleGlobals
     ''' only blanks writes nothing.
     ''' </summary>
     Public Sub Document_WriteField(ByVal conndata As Type_Conn, ByVal connobj As Type_Conn, ByVal Spec As String, ByVal Daten As System.Data.DataTable, _
-            ByVal Index As Integer, ByVal ID As Long, ByVal IDType As IDS, ByVal Pos As Integer, ByVal IsMainForm As Boolean, _
+            ByVal Index As Integer, ByVal ID As Object, ByVal IDType As IDS, ByVal Pos As Integer, ByVal IsMainForm As Boolean, _
             ByVal FormName As String, ByVal FeldNameImFormular As String, ByVal FeldInhaltDefault As String, _
             ByVal PageCount As Integer, ByVal PageAnz As Integer)
 

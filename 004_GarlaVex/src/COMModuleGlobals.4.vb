@@ -19,7 +19,7 @@ Partial Public Module COMModuleGlobals
 #End Region
 
 #Region "Methods to manage the Document_Positions (auch serienbriieftauglich)"
-    Public Sub Document_WritePos(ByVal conndata As Type_Conn, ByVal connobj As Type_Conn, ByVal dtconf As DataTable, ByVal Daten As DataTable, ByVal Index As Integer, ByVal ID As Long, ByVal IDType As COMModuleGlobals.IDS, ByVal Pos As Integer, ByVal IsMainForm As Boolean, ByVal FormName As String, ByVal PageCount As Integer, ByVal PageAnz As Integer)
+    Public Sub Document_WritePos(ByVal conndata As Type_Conn, ByVal connobj As Type_Conn, ByVal dtconf As DataTable, ByVal Daten As DataTable, ByVal Index As Integer, ByVal ID As Object, ByVal IDType As COMModuleGlobals.IDS, ByVal Pos As Integer, ByVal IsMainForm As Boolean, ByVal FormName As String, ByVal PageCount As Integer, ByVal PageAnz As Integer)
         Dim j As Integer
         Dim FieldName As String
         Dim Options As String

@@ -436,8 +436,9 @@ Partial Public Module COMModuleGlobals
         Dim i As Integer
 
         Erg = Nothing
-        ' Without search words the result is 1, meaning no match, and Erg stays Nothing.
-        If Suchwoerter.Length = 0 Then Return 1
+        ' Without search words (none or Nothing, e.g. a text of digits only) the result is 1, meaning no
+        ' match, and Erg stays Nothing.
+        If Suchwoerter Is Nothing OrElse Suchwoerter.Length = 0 Then Return 1
 
         ReDim Erg(Suchwoerter.Length - 1)
 
@@ -701,6 +702,8 @@ Partial Public Module COMModuleGlobals
 
         TypeFldVal_Set(FldCond, FNam_ListDef, xmlstr, FTYP_TEXT)
 
+        ' The record's times, as the other writers of the standard values set them.
+        COMModuleGlobals.glb_Par.RecMarkDefault.UserTimeInsert = GetSystemTime() : COMModuleGlobals.glb_Par.RecMarkDefault.UserTimeLastChange = GetSystemTime()
         Options_Write = CInteger(Table_RecInsert(Conn, TBL.OPTIONEN, FldCond, InsertMode, True, COMModuleGlobals.glb_Par.RecMarkDefault))
         DB_Close(Conn)
     End Function

@@ -10,7 +10,10 @@ Partial Public Module COMModuleGlobals
     End Sub
 
     Public Sub Dir_Make(ByVal Path As String)
-        File_MakeDirectory(Path)
+
+        If My.Computer.FileSystem.DirectoryExists(Path) Then Exit Sub
+        My.Computer.FileSystem.CreateDirectory(Path)
+
     End Sub
 
     Public Function Dir_Exists(ByVal Path As String) As Boolean
@@ -124,6 +127,13 @@ Partial Public Module COMModuleGlobals
         End If
         If File_Exists(LocalPath) AndAlso File.GetLastWriteTime(LocalPath) >= Geaendert Then Return False
         Return File_DownLoad(ServerHandle, ServerPath, LocalPath) = ""
+    End Function
+
+    ''' <summary>Hands the status check of the declarations (ds; Nothing at program start) for table glb_AMTblName to the server; returns its answer.</summary>
+    Public Function SetStatusCheck(ByVal ds As DataSet) As String
+        Using ws As de.sybelix.www.wsGetData = ws_Get()
+            Return ws.wsSetStatusCheck(ds, glb_AMTblName)
+        End Using
     End Function
 
     Public Sub Diagnose_Write(ByVal Text As String)
@@ -279,22 +289,22 @@ Partial Public Module COMModuleGlobals
     End Function
 
     ''' <summary>
-    ''' The import definitions (table ImportConfig) named NameSchema for company FirmenNr, else the
+    ''' The import definitions (the data sources TBL_COM_CONFIG, VorgangsID) named NameSchema for company FirmenNr, else the
     ''' general ones; CfgIdx is 0 for the company's own, 1 for the general definitions.
     ''' </summary>
     Public Function GetFormImportData(ByVal NameSchema As String, ByVal UserOff As Boolean, ByVal FirmenNr As String, Optional ByRef CfgIdx As Integer = 0) As DataTable
         Dim conn As New Type_Conn
-        Using DB_Open(DB_HDL_OBJECTS, True, conn)
+        Using DB_Open(DB_HDL_DATA, True, conn)
             Dim wh() As Type_FldVal = Nothing
-            TypeFldVal_Set(wh, W(FLD.NAME), NameSchema)
+            TypeFldVal_Set(wh, "VorgangsID", NameSchema)
             Dim whF() As Type_FldVal = wh.Clone
             TypeFldVal_Set(whF, W(DBF_FIRMENNUMMER), FirmenNr)
             If UserOff Then TypeFldVal_Set(whF, "User", glb_Par.User)
-            Dim dt As DataTable = Table_Select(conn, "ImportConfig", False, Nothing, whF)
+            Dim dt As DataTable = Table_Select(conn, TBL.TBL_COM_CONFIG, False, Nothing, whF)
             CfgIdx = 0
             If Not DataTable_IsEmpty(dt) Then Return dt
             CfgIdx = 1
-            Return Table_Select(conn, "ImportConfig", False, Nothing, wh)
+            Return Table_Select(conn, TBL.TBL_COM_CONFIG, False, Nothing, wh)
         End Using
     End Function
 

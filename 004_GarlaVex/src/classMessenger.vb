@@ -175,6 +175,10 @@ Public Class MessengerMessage
                 FldVal = Nothing
                 TypeFldVal_Set(FldVal, "ItemID", _ID)
                 TypeFldVal_Set(FldVal, "UserID", ListUser(i), W(7001))
+                TypeFldVal_Set(FldVal, W(2006), Nothing, W(7001))
+                TypeFldVal_Set(FldVal, "Wichtigkeit", Prioritaet, W(7001)) : TypeFldVal_Set(FldVal, W(2082), Status, W(7001))
+                TypeFldVal_Set(FldVal, "Zeitpunkt", GetSystemTime(), W(7006))
+                Table_RecInsert(Conn, "ASP_MessengerMessagesPublished", FldVal, True, False)
             Next
             Dim OrderBy() As Type_FldVal
             TypeFldVal_Set(OrderBy, W(2006))

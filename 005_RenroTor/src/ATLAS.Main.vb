@@ -88,11 +88,12 @@ Partial Public Module ATLAS
         End Using
     End Function
 
-    ''' <summary>One row per position with the fields of the AM beside its own (the data of the forms).</summary>
+    ''' <summary>One row per position with the fields of the AM beside its own (the data of the forms); the position keeps its own where both have one.</summary>
     Private Function AM_Flach(ByVal ds As DataSet) As DataTable
         Dim dt As DataTable = ds.Tables("AMPositionen").Copy
         For Each c As DataColumn In ds.Tables("AM").Columns
-            If Not dt.Columns.Contains(c.ColumnName) Then dt.Columns.Add(c.ColumnName, c.DataType)
+            If dt.Columns.Contains(c.ColumnName) Then Continue For
+            dt.Columns.Add(c.ColumnName, c.DataType)
             For Each r As DataRow In dt.Rows
                 r(c.ColumnName) = ds.Tables("AM").Rows(0)(c.ColumnName)
             Next
@@ -109,7 +110,7 @@ Partial Public Module ATLAS
         Dim DocList As New ArrayList
         Using c1 = DB_Open(1, True, conn), c2 = DB_Open(0, True, connlsg)
             Dim LokDocFormDef As New GarlaVex.COMFormProps(Spec, 0, FormDef, Nothing, DATATYPE.FORMULAR_EXTERN)
-            Dim DocID As Long = CLng(GarlaVex.COMBrabevexDataTransfer.Document_Open(connlsg, Spec, DocumentBasename, Bezugsnummer1, Bezugsnummer2, "Standardformate", FremdID, FormDef.IDType))
+            Dim DocID As Object = GarlaVex.COMBrabevexDataTransfer.Document_Open(connlsg, Spec, DocumentBasename, Bezugsnummer1, Bezugsnummer2, "Standardformate", FremdID, FormDef.IDType)
             Dim Adresse As Func(Of String, String) = Function(b) FormelWerte(Daten, 0, "%[" & b & "Name]\[" & b & "Strasse]\[" & b & "Land]{-}[" & b & "PLZ]{ }[" & b & "Ort]%")
             Dim Ausfuehrer As String = Adresse("Ausfuehrer"), Empfaenger As String = Adresse("Empfaenger")
             Dim Bestimmung As String = FormelWerte(Daten, 0, "=1|Länder|[Bezeichnung]|ISO([Bestimmungsland];'),Default(1)")
@@ -208,7 +209,7 @@ Partial Public Module ATLAS
                 Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
                 TypeFldVal_Set(wh, W(2006), ID)
                 Using DB_Open(ConnType_enm.GLOBAL, glb_Server, conn)
-                    Dim b As Object = Table_GetFieldValue(conn, "ASP_AES_TIA", wh, Spalte)
+                    Dim b As Object = Table_GetFieldValue(conn, TblName, wh, Spalte)
                     If TypeOf b Is Byte() Then
                         Datei = IO.Path.Combine(Dir, COMDataToServer.AES_GetPDFName(ID) & "_" & Spalte & ".PDF")
                         IO.File.WriteAllBytes(Datei, CType(b, Byte()))
@@ -222,24 +223,42 @@ Partial Public Module ATLAS
         End If
     End Sub
 
-    ''' <summary>Takes the customs status of the user's declarations from the server into the local table; ANr counts the changed ones.</summary>
-    Public Sub AES_DownLoadServer(ByVal conn As Type_Conn, ByVal StatusListe() As String, ByVal Progress As ToolStripItem, ByVal Container As Object, ByRef ANr As Long)
-        Dim srv As New Type_Conn, wh() As Type_FldVal = Nothing
+    ''' <summary>
+    ''' Takes the customs answers to the company's declarations whose status on the server (srv, table glb_AMTblName) is in
+    ''' StatusListe into the local declarations (table AM): status, MRN, process number, status text; ANr counts the changed ones.
+    ''' </summary>
+    Public Sub AES_DownLoadServer(ByVal srv As Type_Conn, ByVal StatusListe() As String, ByVal Progress As ToolStripItem, ByVal Container As Object, ByRef ANr As Long)
+        Dim wh() As Type_FldVal = Nothing
         TypeFldVal_Set(wh, W(2058), glb_Par.Firmen_Nummer)
-        Dim dt As DataTable
-        Using DB_Open(ConnType_enm.GLOBAL, glb_Server, srv)
-            dt = Table_Select(srv, "ASP_AES_TIA", False, Nothing, wh, Nothing, Nothing)
-        End Using
+        If StatusListe IsNot Nothing Then TypeFldVal_Set(wh, "Zollstatus", StatusListe)
+        Dim dt As DataTable = Table_Select(srv, glb_AMTblName, False, Nothing, wh, Nothing, Nothing)
         If dt Is Nothing Then Exit Sub
-        For Each r As DataRow In dt.Rows
-            If StatusListe IsNot Nothing AndAlso Array.IndexOf(StatusListe, CString(r("Zollstatus"))) < 0 Then Continue For
-            Dim k() As Type_FldVal = Nothing, v() As Type_FldVal = Nothing
-            TypeFldVal_Set(k, W(2006), r("ID"))
-            TypeFldVal_Set(v, "Zollstatus", r("Zollstatus"))
-            TypeFldVal_Set(v, "MRN", r("MRN"))
-            If Table_RecUpdate(conn, glb_AMTblName, v, k) > 0 Then ANr += 1
-        Next
+        Dim conn As New Type_Conn
+        Using DB_Open(0, True, conn)
+            For Each r As DataRow In dt.Rows
+                Dim k() As Type_FldVal = Nothing, v() As Type_FldVal = Nothing
+                TypeFldVal_Set(k, W(2006), CString(r(W(2006))))
+                If CString(Table_GetFieldValue(conn, W(1044), k, "Zollstatus")) = CString(r("Zollstatus")) Then Continue For
+                For Each c As String In {"Zollstatus", "MRN", "Statustext"}
+                    TypeFldVal_Set(v, c, CString(r(c)))
+                Next
+                TypeFldVal_Set(v, "Vorgangsnummer", CLng(r("Vorgangsnummer")), W(7001))
+                If Table_RecUpdate(conn, W(1044), v, k) = ERR_SUCCESS Then ANr += 1
+            Next
+        End Using
     End Sub
+
+    ''' <summary>
+    ''' At program start: takes the server's customs status of the signed-in company's (FirmenNr) declarations whose
+    ''' status is in StatusListe into the local table (AES_DownLoadServer); returns how many changed.
+    ''' </summary>
+    Public Function AES_SynchronisiereAES(ByVal FirmenNr As String, ByVal Progress As ToolStripItem, ByVal conn As Type_Conn, ByVal StatusListe() As String, ByVal Container As Object) As Long
+        Dim ANr As Long = 0
+        Using DB_Open(0, False, conn)
+            AES_DownLoadServer(conn, StatusListe, Progress, Container, ANr)
+        End Using
+        Return ANr
+    End Function
 
     ''' <summary>Name of the office (Info) and its note (Oeff) from ZollstellenInfo; red when the code is unknown or, for EXT, no exit office.</summary>
     Public Sub Customs_GetInfo(ByVal Art As String, ByVal Code As String, ByRef Info As String, ByRef Oeff As String, ByRef OeffColor As Color)
@@ -347,12 +366,12 @@ Partial Public Module ATLAS
         pdfImportItemText(Items, x, y + 2, "Anzahl Anmeldungen: " & dtPosition.Rows.Count.ToString, "Arial", 9, 1, True)
     End Sub
 
-    ''' <summary>Balance in cents of the company's prepaid account (ASP_AboKonto); Sperre when it is locked.</summary>
+    ''' <summary>Balance in cents of the company's prepaid account (ASP_Firmen.Kontostand); Sperre when it is locked or the company unknown.</summary>
     Public Function AES_AboKontostand(ByRef Sperre As Boolean) As Long
         Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
         TypeFldVal_Set(wh, W(2058), glb_Par.Firmen_Nummer)
         Using DB_Open(ConnType_enm.GLOBAL, glb_Server, conn)
-            Dim dt As DataTable = Table_Select(conn, "ASP_AboKonto", False, Nothing, wh, Nothing, Nothing)
+            Dim dt As DataTable = Table_Select(conn, TBL.ASP_FIRMEN, False, Nothing, wh, Nothing, Nothing)
             If DataTable_IsEmpty(dt) Then Sperre = True : Return 0
             Sperre = CBoolean(dt.Rows(0)("Gesperrt"))
             Return CLng(dt.Rows(0)("Kontostand"))
@@ -364,7 +383,7 @@ Partial Public Module ATLAS
         Dim wh() As Type_FldVal = Nothing, v() As Type_FldVal = Nothing
         TypeFldVal_Set(wh, W(2058), glb_Par.Firmen_Nummer)
         TypeFldVal_Set(v, "Kontostand", KontostandNeu)
-        If Table_RecUpdate(conn, "ASP_AboKonto", v, wh) <= 0 Then Return False
+        If Table_RecUpdate(conn, TBL.ASP_FIRMEN, v, wh) <> ERR_SUCCESS Then Return False
         If Protokoll Then
             Dim b() As Type_FldVal = Nothing
             TypeFldVal_Set(b, W(2058), glb_Par.Firmen_Nummer)
@@ -422,9 +441,9 @@ Partial Public Module ATLAS
         End Using
     End Function
 
-    ''' <summary>Opens the list of all declarations (table glb_AMTblName) in Container.</summary>
+    ''' <summary>Opens the list of all declarations (table AM) in Container.</summary>
     Public Sub AM_AlleAnmeldungen(ByVal Titel As String, ByVal Container As Object, ByVal Progress As ToolStripItem)
-        SucheDatensatz(glb_AMTblName, True, False, Titel, True, Container)
+        SucheDatensatz(W(1044), True, False, Titel, True, Container)
     End Sub
 
     ''' <summary>First and last month with declarations of the company.</summary>
@@ -450,7 +469,7 @@ Partial Public Module ATLAS
         Using DB_Open(0, True, conn)
             Dim wh() As Type_FldVal = Nothing
             TypeFldVal_Set(wh, W(2058), FirmenNr)
-            Dim am As DataTable = Table_Select(conn, glb_AMTblName, False, Nothing, wh, Nothing, Nothing)
+            Dim am As DataTable = Table_Select(conn, W(1044), False, Nothing, wh, Nothing, Nothing)
             If Not DataTable_IsEmpty(am) Then
                 For Each r As DataRow In am.Rows
                     If CString(r("Bestimmungsland")) <> "" Then Ld.Add(CString(r("Bestimmungsland")))
@@ -478,7 +497,7 @@ Partial Public Module ATLAS
         Dim l As New List(Of String), conn As New Type_Conn, wh() As Type_FldVal = Nothing
         TypeFldVal_Set(wh, W(2058), FirmenNr)
         Using DB_Open(0, True, conn)
-            Dim dt As DataTable = Table_Select(conn, glb_AMTblName, False, Nothing, wh, Nothing, Nothing)
+            Dim dt As DataTable = Table_Select(conn, W(1044), False, Nothing, wh, Nothing, Nothing)
             If dt IsNot Nothing Then
                 For Each r As DataRow In dt.Rows
                     Dim t As String = CString(r("AnmelderTIN")).Trim

@@ -22,11 +22,12 @@ Public Enum DBError
     E_OK = COMModuleGlobals.ERRCODE.DB_OK
 End Enum
 
-''' <summary>Field types (Type_FldVal.Typ) by the conversion the value had.</summary>
+''' <summary>Field types (Type_FldVal.Typ) by the conversion the value had; CLng marks both numbers and the time stamps
+''' (ssgtk, ssgte) of ASP_Firmen, so it leaves the type open and the value goes in as it stands.</summary>
 Public NotInheritable Class DBDataType
     Public Shared ReadOnly Property [CLng] As String
         Get
-            Return W(COMModuleGlobals.CON.TLONG)
+            Return Nothing
         End Get
     End Property
 End Class

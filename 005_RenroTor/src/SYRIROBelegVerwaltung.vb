@@ -632,7 +632,8 @@ Public Class SYRIROBelegVerwaltung
         End If
 
         txtBestellNr.Text = Bestellnummer
-        txtBestellDatum.Text = Bestelldatum
+        ' Mono's DateTimePicker parses Text only in its display format, so the dates go in as values.
+        If Bestelldatum <> "" Then txtBestellDatum.Value = CDate(Bestelldatum)
 
         txtPartner.Text = PartnerNr
         txtFirmenNummer.Text = FirmenNr
@@ -644,7 +645,7 @@ Public Class SYRIROBelegVerwaltung
         txtOrt.Text = Ort
         ' Load runs on Show at the end of this method, so it replaces this date and the document
         ' date with Now.
-        txtLieferDatum.Text = Now.ToString
+        txtLieferDatum.Value = Now
         txtEMail.Text = EMail
         txtAnsprechPartnerName.Text = AnsprechPartner
         cmbAnrede.Text = Anrede
@@ -714,8 +715,11 @@ Public Class SYRIROBelegVerwaltung
     ''' Fires for every cell change, including the amount cells that Berechnung writes itself.
     ''' </summary>
     Private Sub dgv_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgv.CellValueChanged
-        Berechnung()
+        ' Mono raises the event for every assignment, also of an equal value, so Berechnung does not run inside itself.
+        If InBerechnung Then Exit Sub
+        InBerechnung = True : Berechnung() : InBerechnung = False
     End Sub
+    Private InBerechnung As Boolean
 
     Private AddImpressumToMailBody As Boolean = True
     Private Sub txtBelegNr_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBelegNr.TextChanged

@@ -328,8 +328,9 @@ Public Class SYRIROCodelisten
                     Dim dgCol As New DataGridViewTextBoxColumn
                     dgCol.Name = dt.Columns(Ndx).ColumnName
                     dgCol.DataPropertyName = dt.Columns(Ndx).ColumnName
-                    dgCol.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                     dgv.Columns.Add(dgCol)
+                    ' Set once the column is in the grid: Mono fails to add an AllCells column to a grid that has rows.
+                    dgCol.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                 Next
 
             End If

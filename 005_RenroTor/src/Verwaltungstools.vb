@@ -85,17 +85,19 @@ Public Module Verwaltungstools
             TypeFldVal_Set(f, "Status", Status, W(7001))
             TypeFldVal_Set(f, "Betrag", Netto, W(7007))
             TypeFldVal_Set(f, "BetragBrutto", Brutto, W(7007))
-            Dim ID As String = CString(Table_RecInsert(conn, Tbl, f, True, True, glb_Par.RecMarkDefault))
+            Dim ID As String = CString(Table_RecInsert(conn, Tbl, f, True, False))
             If dtPos IsNot Nothing Then
+                Dim n As Integer = 0
                 For i As Integer = 0 To dtPos.Rows.Count - 1
-                    f = Nothing
+                    If dtPos.Columns.Contains("Beschreibung") AndAlso CString(dtPos.Rows(i)("Beschreibung")).Trim = "" Then Continue For ' the grid's new row
+                    f = Nothing : n += 1
                     TypeFldVal_Set(f, W(2006), Nothing, W(7000))
                     TypeFldVal_Set(f, "IDMain", ID)
-                    TypeFldVal_Set(f, W(2071), i + 1, W(7001))
+                    TypeFldVal_Set(f, W(2071), n, W(7001))
                     For Each s As String In PosSpalten
                         If dtPos.Columns.Contains(s) Then TypeFldVal_Set(f, s, CString(dtPos.Rows(i)(s)))
                     Next
-                    Table_RecInsert(conn, Tbl & "Positionen", f, True, True, glb_Par.RecMarkDefault)
+                    Table_RecInsert(conn, Tbl & "Positionen", f, True, False)
                 Next
             End If
             If Belegart = "Rechnung" Then
@@ -103,7 +105,7 @@ Public Module Verwaltungstools
                 TypeFldVal_Set(f, W(2006), Nothing, W(7000))
                 TypeFldVal_Set(f, "RGNr", BelegNr) : TypeFldVal_Set(f, W(2058), FirmenNr) : TypeFldVal_Set(f, "Firma", Firma)
                 TypeFldVal_Set(f, "Datum", BelegDatum) : TypeFldVal_Set(f, "BetragBrutto", Brutto, W(7007))
-                Table_RecInsert(conn, "ASP_OffenePosten", f, True, True, glb_Par.RecMarkDefault)
+                Table_RecInsert(conn, "ASP_OffenePosten", f, True, False)
             End If
         End Using
     End Sub
@@ -288,18 +290,22 @@ Public Module Verwaltungstools
     ''' "'A','B'") as CSV; Modus 1 takes only companies that want the newsletter.
     ''' </summary>
     Public Sub OEM_WriteMailList(ByVal Partners As String, ByVal Pfad As String, ByVal Modus As Integer)
-        Dim conn As New Type_Conn, p As New Specialized.NameValueCollection, Namen As New List(Of String)
-        For Each s As String In Partners.Split(","c)
-            Namen.Add("@p" & p.Count) : p.Add("@p" & p.Count, s.Trim.Trim("'"c))
-        Next
-        Dim sql As String = "SELECT ASP_Firmen.Firmennummer, ASP_Firmen.Firma, ASP_Personen.Anrede, ASP_Personen.Vorname, ASP_Personen.Name, ASP_Personen.EMail " &
-            "FROM ASP_Firmen INNER JOIN ASP_Personen ON ASP_Firmen.Firmennummer = ASP_Personen.FANr " &
-            "WHERE ASP_Personen.EMail LIKE '%@%' AND ASP_Firmen.PartnerNr IN (" & String.Join(",", Namen) & ")" & If(Modus = 1, " AND ASP_Firmen.Newsletter <> 0", "")
-        Dim dt As DataTable
+        Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing, Firmen As DataTable, Personen As DataTable
+        TypeFldVal_Set(wh, W(2095), Partners.Split(","c).Select(Function(s) s.Trim.Trim("'"c)).ToArray, W(7000))
+        If Modus = 1 Then TypeFldVal_Set(wh, "Newsletter", 0, W(7001), "<>")
         Using DB_Open(0, False, conn)
-            dt = Table_Select(conn, sql, p)
+            Firmen = Table_Select(conn, "ASP_Firmen", False, Nothing, wh)
+            wh = Nothing : TypeFldVal_Set(wh, "EMail", "%@%", W(7000), "LIKE")
+            Personen = Table_Select(conn, "ASP_Personen", False, Nothing, wh)
         End Using
-        If dt Is Nothing Then Exit Sub
+        If Firmen Is Nothing OrElse Personen Is Nothing Then Exit Sub
+        Dim dt As New DataTable
+        For Each c As String In {W(2058), "Firma", "Anrede", "Vorname", "Name", "EMail"} : dt.Columns.Add(c) : Next
+        For Each f As DataRow In Firmen.Rows
+            For Each p As DataRow In Personen.Select("FANr = '" & CString(f(W(2058))).Replace("'", "''") & "'")
+                dt.Rows.Add(f(W(2058)), f("Firma"), p("Anrede"), p("Vorname"), p("Name"), p("EMail"))
+            Next
+        Next
         Dir_Make(IO.Path.GetDirectoryName(Pfad))
         OEM_RecsExportCSV(Pfad, dt, ";", "")
     End Sub

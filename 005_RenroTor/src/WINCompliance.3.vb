@@ -207,7 +207,7 @@ Partial Public Class WinCompliance
                                 If dt.Columns.Contains("Firmenname") Then Entity = CString(dt.Rows(i)!Firmenname)
                                 If dt.Columns.Contains("Zusatz") Then Zusatz = CString(dt.Rows(i)!Zusatz)
 
-                                If dt.Columns.Contains("Strasse") Then Strasse = CString(dt.Rows(i)!Straße)
+                                If dt.Columns.Contains("Straße") Then Strasse = CString(dt.Rows(i)!Straße)
                                 If dt.Columns.Contains("Zip-Code") Then Zipcode = CString(dt.Rows(i)("Zip-Code"))
                                 If dt.Columns.Contains("Ort") Then Ort = CString(dt.Rows(i)!Ort)
                                 If dt.Columns.Contains("Land") Then Land = CString(dt.Rows(i)!Land)

@@ -97,13 +97,11 @@ Partial Public Class WINDataSource
 
             ConfigLine = Config.ConnectionString
 
-            ' The stored line is the local-host flag, then the table name for database types (Typ
-            ' 2 or 3), then the connection string, separated by "|". Example: local host, table
-            ' Kunden, Access string gives "1|Kunden|Provider=...". DataSource_LoadControls reads
-            ' it back by these positions.
-            If Config.Typ >= 2 Then
-                ConfigLine = Config.TableName & "|" & ConfigLine
-            End If
+            ' The stored line is the local-host flag, then the table name (empty for files), then
+            ' the connection string, separated by "|". Example: local host, table Kunden, Access
+            ' string gives "1|Kunden|Provider=...". DataSource_LoadControls reads it back by these
+            ' positions.
+            ConfigLine = Config.TableName & "|" & ConfigLine
 
             If Config.LocalHost Then
                 ConfigLine = "1|" & ConfigLine
@@ -190,6 +188,12 @@ Partial Public Class WINDataSource
                     Catch ex As Exception
                     End Try
                 Case DATASOURCE_CSV
+                    ' A CSV file is open when it exists; its fields are then mapped to column positions.
+                    Config.ConnectionString = txtDataSourceOpenString.Text
+                    Config.Type = cmbDataSource.Text
+                    Config.IsOpen = File_Exists(Config.ConnectionString)
+                    If Config.IsOpen Then OptionDataSourceInit(dgvDataSource, Config.Type, Nothing) : dgvDataSource.Visible = True : SetGroupBoxHeight()
+                    Config.Saved = ConfToString(ConfigSave) = ConfToString(Config)
             End Select
         End If
 
@@ -198,7 +202,9 @@ Partial Public Class WINDataSource
 #End Region
 
 #Region "Save DataSource Configuration"
+    ''' <summary>"Feldname(Position)" items joined by ";" for the rows with a position (dgvDataSourceFill parses this format).</summary>
     Private Function MakeCSVFieldString() As String
+        Return String.Join(";", dgvDataSource.Rows.Cast(Of DataGridViewRow).Where(Function(r) CString(r.Cells("Position").Value).Trim <> "").Select(Function(r) CString(r.Cells("Feldname").Value) & "(" & CString(r.Cells("Position").Value).Trim & ")"))
     End Function
 
     Private Function MakeASCIIFieldString() As String
@@ -405,6 +411,7 @@ Partial Public Class WINDataSource
                 If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     ' Setting Text raises TextChanged, which opens the chosen file.
                     txtDataSourceOpenString.Text = MakeACCESSOpenString(dlg.FileName)
+                    If Not Config.IsOpen Then WINModuleGlobals.ShowMessage("Die ACCESS-Datenbank lässt sich nicht öffnen: auf diesem Rechner ist kein ACCESS-Datenbankmodul (Jet/OLE DB) vorhanden.")
                 End If
             Case DATASOURCE_CSV
         End Select
@@ -757,7 +764,7 @@ Partial Public Class WINDataSource
 
             ' Columns can only be read, and the stored mappings applied, when opening succeeded.
             If Config.IsOpen Then
-                fnames = Schema_GetColumnNames(Config.conn, cmbTableName.Text)
+                fnames = If(Config.Typ >= 2, Schema_GetColumnNames(Config.conn, cmbTableName.Text), Nothing)
                 OptionDataSourceInit(dgvDataSource, cmbDataSource.Text, fnames)
                 dgvDataSourceFill(dgvDataSource, Config.Typ, Config.FieldConfigString)
             End If

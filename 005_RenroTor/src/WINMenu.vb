@@ -147,7 +147,7 @@ Public Class WINMenu
                 If Text <> "" Then it.Text = Text : it.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText
                 If Par <> "" Then it.ToolTipText = Par
             End If
-            If Farbe IsNot Nothing Then it.ForeColor = CType(Farbe, Color)
+            If TypeOf Farbe Is Color Then it.ForeColor = CType(Farbe, Color) Else If Farbe IsNot Nothing Then it.ImageIndex = CInt(Farbe) ' a number: the image
         Next
         Busy = False
     End Sub

@@ -405,15 +405,16 @@ Public Module WINModuleGlobals
         If Not Format Is Nothing Then
             t.DefaultCellStyle.Format = CString(Format)
         End If
-        If _AutoSizeMode Then
-            t.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-        End If
         If TypeOf t Is DataGridViewComboBoxColumn Then
             CType(t, DataGridViewComboBoxColumn).FlatStyle = FlatStyle.Flat
         End If
 
 
         dgv.Columns.Add(t)
+        ' Set once the column is in the grid: Mono fails to add an AllCells column to a grid that has rows.
+        If _AutoSizeMode Then
+            t.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+        End If
 
     End Sub
 
@@ -1171,13 +1172,7 @@ Public Module WINModuleGlobals
 #End Region
 
 
-    'Dir_Make
-    Public Sub Dir_Make(ByVal Path As String)
-
-        If My.Computer.FileSystem.DirectoryExists(Path) Then Exit Sub
-        My.Computer.FileSystem.CreateDirectory(Path)
-
-    End Sub
+    'Dir_Make: GarlaVex.COMModuleGlobals.Dir_Make (moved there, GarlaVex calls it too)
 
     Public Function Config_Get(ByVal ConfigName As String) As String
 

@@ -279,7 +279,7 @@ Partial Public Class WinAESAssist
         End If
 
         ' The control name is put in quotes in the filter, so it must not contain a single quote.
-        Dim DR() As DataRow = f.List_Fields.Select("FIELDNAME = '" + ct.Name + "'")
+        Dim DR() As DataRow = f.List_Fields.Select("Feldname = '" + ct.Name + "'")
         ' Without field metadata AktField keeps the previous control, although LastFieldName
         ' already names this one.
         If DR.Length = 0 Then Exit Sub
@@ -291,7 +291,7 @@ Partial Public Class WinAESAssist
 
         If Not RessTool Is Nothing Then RessTool.Visible = (hasShortHelp <> "")
 
-        Fldtype = CString(DR(0)("FieldType")).ToUpper
+        Fldtype = CString(DR(0)("FeldTyp")).ToUpper
         ' Date fields always show the tool, even without short help.
         If (Fldtype = "DATE" Or Fldtype = "DATETIME") AndAlso Not RessTool Is Nothing Then RessTool.Visible = True
 
@@ -417,6 +417,8 @@ Partial Public Class WinAESAssist
             End If
         Next
 
+        ' Under Mono no node stays selected once the selected one is removed; the position before it takes its place.
+        If TreeView1.SelectedNode Is Nothing Then TreeView1.SelectedNode = TreeView1.Nodes.Find("Pos. " & Math.Max(1, DelPos - 1).ToString, True)(0)
         AktThema = Array.IndexOf(Thema, TreeView1.SelectedNode.Name)
         LoadThemaMenu(AktThema, True, False)
         SelectedPos = CInteger(ExtractItem(1, TreeView1.SelectedNode.Name, " ", True))

@@ -113,18 +113,12 @@ Partial Public Class WinAESAssist
     Private Function FieldCheck(ByVal FeldName As String, ByVal FeldInhalt As String) As String
         Dim r() As DataRow = f.List_Fields.Select(W(2032) & " = '" & FeldName.Replace("'", "''") & "'")
         If r.Length = 0 Then Return "0"
-        Return f.Field_CheckValue(FeldInhalt, r(0), False, "", Nothing)
+        Return f.Field_CheckValue(FeldInhalt, r(0), False, True, Nothing)
     End Function
 
-    ''' <summary>Checks the fields of the AM whose name starts with Art (e.g. "Anmelder"); True when all fit.</summary>
+    ''' <summary>Checks the fields of a party's topic (Anmelder, AnmelderVertreter, Ausfuehrer, Subunternehmer, Empfaenger: groups 3 to 7); True when all fit.</summary>
     Private Function CheckBeteiligter(ByVal Art As String) As Boolean
-        If (AMLocked And Not ErgaenzendeAnmeldung) Or Not AMGeladen Or Not EnableCheck Then Return True
-        Dim res As Boolean = True
-        For Each r As DataRow In f.List_Fields.Select(W(2088) & " = 'AM' AND " & W(2032) & " LIKE '" & Art & "%'")
-            Dim fn As String = CString(r(W(2032)))
-            res = ErrMeld(fn, GetValue("AM", 0, fn), 0, 0) And res
-        Next
-        Return res
+        Return CheckGruppe(3 + Array.IndexOf({"ANMELDER", "ANMELDERVERTRETER", "AUSFUEHRER", "SUBUNTERNEHMER", "EMPFAENGER"}, Art.ToUpper))
     End Function
 
     Private Function CheckAnmeldung() As Boolean
@@ -171,12 +165,15 @@ Partial Public Class WinAESAssist
         ZollstGleichEAMZollst = (GetValue("AM", 0, "Ausfuhrzollstelle eAM") = Code)
     End Sub
 
-    ''' <summary>Reads the customs status of the declaration and shows it when it changed.</summary>
+    ''' <summary>Reads the customs status of the sent declaration on the server (table glb_AMTblName) and shows it when it changed.</summary>
     Private Sub ControlAMZollStatus(ByVal ID As String)
         If ID = "" Then Exit Sub
-        Dim wh() As Type_FldVal = Nothing
+        Dim wh() As Type_FldVal = Nothing, srv As New Type_Conn
         TypeFldVal_Set(wh, W(2006), ID)
-        Dim s As String = CString(Table_GetFieldValue(conn, glb_AMTblName, wh, "Zollstatus"))
+        Dim s As String
+        Using DB_Open(0, False, srv)
+            s = CString(Table_GetFieldValue(srv, glb_AMTblName, wh, "Zollstatus"))
+        End Using
         If s <> "" AndAlso s <> aktZollstatus Then
             aktZollstatus = s
             DisplayZollStatus()
@@ -272,23 +269,26 @@ Partial Public Class WinAESAssist
         Return n
     End Function
 
-    ''' <summary>Adds the node of a goods position under "Waren"; Neu adds its row too (a copy of position CopyPos when above 0).</summary>
+    ''' <summary>
+    ''' Adds the node of goods position Name ("Pos. n") under "Waren" (none before the tree is built) and, while the table has
+    ''' fewer rows, its row: a copy of position CopyPos when above 0. Neu marks the declaration as changed.
+    ''' </summary>
     Private Function AddWarenPos(ByVal Name As String, ByVal Neu As Boolean, ByVal CopyPos As Integer, ByVal Checken As Boolean) As TreeNode
-        If Neu Then
-            Dim dt As DataTable = f.List_Details.Tables("AMPositionen")
+        Dim Pos As Integer = CInteger(ExtractItem(1, Name, " ", True))
+        Dim dt As DataTable = f.List_Details.Tables("AMPositionen")
+        Do While dt.Rows.Count < Pos
             Dim r As DataRow = dt.NewRow
             If CopyPos > 0 AndAlso CopyPos <= dt.Rows.Count Then r.ItemArray = dt.Rows(CopyPos - 1).ItemArray
             r(W(2006)) = GetNextPosID()
             If dt.Columns.Contains("Position") Then r("Position") = dt.Rows.Count + 1
             dt.Rows.Add(r)
-            ZuSpeichern = True
-        End If
+            Festwerte_Load("AMPositionen", dt.Rows.Count)
+            If Neu Then ZuSpeichern = True
+        Loop
+        If root Is Nothing Then Return Nothing
         Dim p() As TreeNode = TreeView1.Nodes.Find("Waren", True)
         Dim n As TreeNode = AddThema(If(p.Length > 0, p(0).Nodes, root.Nodes), Name, Name, False)
-        If Checken Then
-            Dim Pos As Integer = CInteger(ExtractItem(1, Name, " ", True))
-            If Pos <= f.List_Details.Tables("AMPositionen").Rows.Count Then RenameNodePosition2(Pos, CheckPos2(Pos, "AMPositionen", True))
-        End If
+        If Checken Then RenameNodePosition2(Pos, CheckPos2(Pos, "AMPositionen", True))
         Return n
     End Function
 
@@ -299,7 +299,8 @@ Partial Public Class WinAESAssist
         Dim n() As TreeNode = TreeView1.Nodes.Find(Name, True)
         If n.Length > 0 Then TreeView1.SelectedNode = n(0) : AktNode = n(0)
         NodeSelectEnabled = True
-        AktThema = Array.IndexOf(Thema, Name)
+        ' The root node ("Öffnen einer Ausfuhranmeldung") is the start page, topic 0.
+        AktThema = Math.Max(0, Array.IndexOf(Thema, Name))
         If Name.StartsWith("Pos.") Then
             SelectedPos = CInteger(ExtractItem(1, Name, " ", True))
             AktPos = SelectedPos
@@ -309,10 +310,12 @@ Partial Public Class WinAESAssist
         ControlMenuItems()
     End Sub
 
-    ''' <summary>Moves Step topics on, over those the tree does not show.</summary>
+    ''' <summary>Moves Step topics on, over those the tree does not show; going on past the last topic shown (a new declaration) shows the next.</summary>
     Private Sub SelectNextThema(ByVal Von As Integer, ByVal Step_ As Integer)
         Dim i As Integer = Von + Step_
-        Do While i >= 0 AndAlso i < Thema.Length AndAlso TreeView1.Nodes.Find(Thema(i), True).Length = 0
+        Do While i >= 0 AndAlso i < Thema.Length
+            If Step_ > 0 AndAlso i > MaxThema Then MaxThema = i : TreeView_Show(i, False)
+            If TreeView1.Nodes.Find(Thema(i), True).Length > 0 Then Exit Do
             i += Math.Sign(Step_)
         Loop
         If i >= 0 AndAlso i < Thema.Length Then NodeSelect(Thema(i)) Else NodeSelect("Öffnen einer Ausfuhranmeldung")
@@ -380,6 +383,7 @@ Partial Public Class WinAESAssist
             dgvUnterlagen = TableGrid("AMPositionenUnterlagen", dtUnterlagen, y, ti) : y += 130
             dgvVorpapiere = TableGrid("AMPositionenVorpapier", dtVorpapiere, y, ti) : y += 130
             dgvContainer = TableGrid("AMPositionenContainer", dtContainer, y, ti)
+            txtRohmasse = TryCast(FindField("Rohmasse"), TextBox)
         End If
     End Sub
 
@@ -439,7 +443,7 @@ Partial Public Class WinAESAssist
         TypeFldVal_Set(wh, "Bezugsnummer", SearchTextBezugsnummer & "%", W(7000), "LIKE")
         TypeFldVal_Set(wh, "EmpfaengerName", SearchTextEmpfaengername & "%", W(7000), "LIKE")
         TypeFldVal_Set(wh, "Username", SearchTextUsername & "%", W(7000), "LIKE")
-        dtSearchAM = Table_Select(conn, glb_AMTblName, False, Nothing, wh, Nothing, Nothing)
+        dtSearchAM = Table_Select(conn, W(1044), False, Nothing, wh, Nothing, Nothing)
         Return dtSearchAM
     End Function
 
@@ -508,12 +512,36 @@ Partial Public Class WinAESAssist
 #End Region
 
 #Region "Load and save"
-    ''' <summary>Loads declaration ID (or the XML file XMLPath) into f; False when nothing was found.</summary>
+    ''' <summary>
+    ''' Loads declaration ID (or the XML file XMLPath) into f; False when nothing was found. A new one takes the fixed values;
+    ''' the choices of the pages "Konstellation" and "Art der Überführung" and the total masses follow the data loaded.
+    ''' </summary>
     Private Function Load_AM(ByVal ID As String) As Boolean
-        Dim rd As New Type_RecDefine With {.MaskenName = "AM", .IDRec = ID, .LocalHost = ModeLocalHost, .DBHandle = 0}
+        Dim rd As New Type_RecDefine With {.MaskenName = "AM", .IDRec = If(ID = "", ID_Init(IDS.TEXTSET), ID), .LocalHost = True, .DBHandle = 0} ' "" would select all
+        If Not ModeLocalHost Then
+            ' An external process: the declaration as it was sent to the server (its XML), found by the process number ID.
+            Dim srv As New Type_Conn, wh() As Type_FldVal = Nothing
+            TypeFldVal_Set(wh, "Vorgangsnummer", CLng(Val(ID)), W(7001))
+            Using DB_Open(0, False, srv)
+                Dim Xml As String = CString(Table_GetFieldValue(srv, glb_AMTblName, wh, "XML"))
+                If Xml = "" Then Return False
+                XMLPath = IO.Path.Combine(IO.Path.GetTempPath(), "AM_" & FileName_FromID(ID) & ".XML")
+                IO.File.WriteAllText(XMLPath, Xml)
+            End Using
+        End If
         f.Data_Load(rd, f.RecStatus, If(XMLPath, ""), 0)
         AMGeladen = f.List_Details IsNot Nothing AndAlso f.List_Details.Tables.Contains("AM") AndAlso f.List_Details.Tables("AM").Rows.Count > 0
-        Return AMGeladen
+        If Not AMGeladen Then Return False
+        Festwerte_Load("AM", 0)
+        Konstellation = GetValue("AM", 0, "Konstellation").PadRight(4, "0"c)
+        AnmelderIstAusfuehrer = Val(Konstellation(0)) : AnmelderNichtVertreten = Val(Konstellation(1)) : Subunternehmer = Val(Konstellation(2))
+        ShowAusfuehrer = AnmelderIstAusfuehrer = 1 : ShowAnmelderVerteter = AnmelderNichtVertreten = 1 : ShowSubunternehmer = Subunternehmer = 1
+        ArtUeberfuehrung = GetValue("AM", 0, "Anmeldeart Ueberfuehrung")
+        Dim k As Integer = Math.Max(0, "acbdefgi".IndexOf(ArtUeberfuehrung))
+        ArtVerfahren = {0, 0, 0, 0, 1, 1, 2, 3}(k) : ArtAnmeldung = {0, 0, 1, 1, 0, 1, 0, 0}(k) : ArtGestellung = {0, 1, 0, 1, 0, 0, 0, 0}(k)
+        VollstAnmeldung = "acegi".Contains(ArtUeberfuehrung) : AnmeldungGeringerWert = ArtVerfahren >= 2
+        SetzeGesamtSummen()
+        Return True
     End Function
 
     ''' <summary>Asks whether to save; Yes saves (Send_AM(-1)), Cancel when saving failed.</summary>
@@ -525,9 +553,7 @@ Partial Public Class WinAESAssist
 
     ''' <summary>Starts a new, empty declaration.</summary>
     Private Sub ClearMask()
-        For Each t As DataTable In f.List_Details.Tables
-            t.Rows.Clear()
-        Next
+        f.List_Details.Clear()
         f.List_Details.Tables("AM").Rows.Add(f.List_Details.Tables("AM").NewRow)
         If dtFehler IsNot Nothing Then dtFehler.Rows.Clear()
         MainID = ""

@@ -373,9 +373,9 @@ Partial Public Class WinAESList
                     dgv.Columns(col).Width = 150
                 Case "meldung"
                     ' With dgvProtokoll 800 wide this gives 800 - 60 - 150 - 150 - 120 - 60 = 260.
-                    ' All four named columns must exist, and their widths are only final if they
-                    ' come before "meldung" in column order.
-                    dgv.Columns(col).Width = dgvProtokoll.Width - dgv.Columns("vorgangsnummer").Width - dgv.Columns("bezugsnummer").Width - dgv.Columns("empfänger").Width - dgv.Columns("zeit_geaendert").Width - 60
+                    ' All four named columns must exist (Mono finds a column by its name's exact case), and their widths
+                    ' are only final if they come before "meldung" in column order.
+                    dgv.Columns(col).Width = dgvProtokoll.Width - dgv.Columns("Vorgangsnummer").Width - dgv.Columns("Bezugsnummer").Width - dgv.Columns("Empfänger").Width - dgv.Columns("Zeit_geaendert").Width - 60
                 Case Else
                     dgv.Columns(col).Visible = False
             End Select

@@ -41,8 +41,8 @@ Partial Public Class WinAESList
             dgv.Columns(I).Frozen = True
         Next
         ' The loop starts at index 5 and never reaches PlausiStatus at index 0, so it is hidden
-        ' here.
-        dgv.Columns("plausistatus").Visible = False
+        ' here (by the name's exact case, which Mono needs).
+        dgv.Columns("PlausiStatus").Visible = False
     End Sub
 
     Private Function SetAESList(ByVal conn As COMModuleGlobals.Type_Conn, ByVal AMArt As Integer, ByVal TableName As String, ByVal sel() As COMModuleGlobals.Type_FldVal, _

@@ -127,7 +127,7 @@ Partial Public Class WinCompliance
     End Sub
 
     Private Sub ConnectDataSource(ByVal SchemaName As String)
-        Dim imp As New COMImport(SchemaName, "", True, Nothing, False, False, Nothing)
+        Dim imp As New COMImport(SchemaName, GarlaVex.COMModuleGlobals.ExtractItem(2, conf_datasource.ConnectionString, "|", True), True, Nothing, False, False, Nothing)
         dgvDataSource.DataSource = imp.ImportDef(0).data
         WINModuleGlobals.dgv_SetAutoSizeMode(dgvDataSource)
     End Sub
@@ -140,10 +140,11 @@ Partial Public Class WinCompliance
         If Not GarlaVex.COMModuleGlobals.glb_ComplianceFreigeschaltet Then
             Return False
         End If
-        Dim DBFile As String = IO.Path.Combine(Application.StartupPath, "compliance.mdb")
-        ' An existing database is kept as it is. The package is unpacked only when the database
-        ' file is missing.
-        If GarlaVex.COMModuleGlobals.File_Exists(DBFile) Then
+        Dim Ok As Boolean
+        ' An existing database (or one on the configured SQL Server, path "") is kept as it is. The
+        ' package is unpacked only when the database file is missing.
+        Dim DBFile As String = GarlaVex.COMDB.DB_GetDBPath(Application.StartupPath, GarlaVex.COMModuleGlobals.DB_HDL_COMPLIANCE, True, Ok)
+        If DBFile = "" OrElse Ok Then
             Return True
         End If
         Dim PacFile As String = IO.Path.Combine(Application.StartupPath, "CDB.pac")
@@ -178,7 +179,7 @@ Partial Public Class WinCompliance
         PDFName = GarlaVex.COMDB.FileName_Auto(Now, "PDF")
         PDFPath = GarlaVex.COMModuleGlobals.PATH_DB & "\COMPLIANCE\Protokoll\" & PDFName
         ' The folder must exist before the record is written into it.
-        WINModuleGlobals.Dir_Make(GarlaVex.COMModuleGlobals.PATH_DB & "\COMPLIANCE\Protokoll")
+        GarlaVex.COMModuleGlobals.Dir_Make(GarlaVex.COMModuleGlobals.PATH_DB & "\COMPLIANCE\Protokoll")
         GarlaVex.ComCompliance.Compliance_GenerateProtokoll(DatenQuelle, CheckType, PruefListen, PruefBereich, PruefDaten, Erg, Schwellenwert, PDFObjects)
         PrintDoc = New BrabevexPrintDocument(PDFObjects, 217, 308.7, True, PDFPath)
         ' The record is opened by folder and name, which must match the path built for PrintDoc

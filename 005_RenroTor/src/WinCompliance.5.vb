@@ -656,7 +656,7 @@ Partial Public Class WinCompliance
                             "Zip-Code",
                             "Ort",
                             "Land",
-                            "Land (ISO-Code)"
+                            "ISO-Code"
             }
             Dim i As Integer
             For i = 0 To Sanktionsfelder.Length - 1

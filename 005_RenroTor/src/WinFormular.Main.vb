@@ -51,7 +51,18 @@ Partial Public Class WinFormular
         Select Case CType(FktID, FKT)
             Case FKT.DATASET_MOVEFIRST, FKT.DATASET_MOVEPREV, FKT.DATASET_MOVENEXT, FKT.DATASET_MOVELAST, FKT.DATASET_MOVETO
                 DataSet_Navigate(CType(FktID, FKT), Par)
+            Case FKT.FORMULAR_NEU : Formular_Neu()
+            Case FKT.FORMULAR_AENDERN : FieldMode = E_FieldMode.FIELD_NEW : Form_SetFieldMode(False) : ControlMenuItemsStatus()
             Case FKT.FORMULAR_SPEICHERN : Formular_Save(FKT.FORMULAR_SPEICHERN)
+            Case FKT.MDI_DOKUMENT_LOESCHEN : Formular_Loeschen()
+            Case FKT.FORMULAR_FILTERN
+                ' Search: the emptied fields take patterns (LoadFilteredRecord); a second click ends it.
+                FilterMode = Not FilterMode
+                If FilterMode Then
+                    For Each r As DataRow In F.List_Fields.Rows : r("Text") = "" : Next
+                    Form_BindMain(False) : ShowAllRecords()
+                End If
+                Form_SetFieldMode(False) : ControlMenuItemsStatus()
             Case FKT.FORMULAR_SPEICHERNALSXML : Form_SaveAsXML("")
             Case FKT.FORMULAR_FELDERLEEREN, FKT.FORMULAR_ALLEFELDERLEEREN : Form_Clear(Me, FktID = FKT.FORMULAR_ALLEFELDERLEEREN)
             Case FKT.RESSOURCE_ALLENTRIES : Call_GetValidCodeField(True, Nothing)
@@ -76,9 +87,15 @@ Partial Public Class WinFormular
         Return Names IsNot Nothing AndAlso Array.IndexOf(Names, dgv.Name.ToUpper) >= 0
     End Function
 
-    ''' <summary>All records of the form's table for the search grid; widths and headers stay the grid's own.</summary>
+    ''' <summary>All records of the form's table for the search grid, kept for the search (whose patterns start anew); widths and headers stay the grid's own.</summary>
     Private Function LoadAllRecords(ByRef colWidth() As Integer, ByRef HeaderTextArr() As String) As DataTable
-        Return FilterRecords(True, True, Nothing)
+        ReDim SearchVarsTextBox(F.List_Fields.Rows.Count - 1)
+        Dim conn As New Type_Conn
+        Using DB_Open(0, True, conn)
+            dtAlleRecs = Table_Select(conn, "SELECT * FROM " & F.FrmName)
+        End Using
+        CountRecs = If(dtAlleRecs Is Nothing, 0, dtAlleRecs.Rows.Count) : FilteredRecs = CountRecs
+        Return dtAlleRecs
     End Function
 
     Private Sub Form_ClearFields()
@@ -105,15 +122,39 @@ Partial Public Class WinFormular
         If OEM_WinInfoCount(_Container, InfoWin) > 0 Then InfoFenster = InfoWin
     End Sub
 
-    ''' <summary>Saves the shown records; False when saving failed.</summary>
+    ''' <summary>Saves the shown records and lists them anew; False (with the faults shown) when a field's check or saving failed.</summary>
     Private Function Formular_Save(ByVal Func As FKT) As Boolean
+        Dim ErrList As New List(Of Type_Error)
+        CheckBedingungen(ErrList)
+        If ErrList.Count > 0 Then ShowMessage(String.Join(vbCrLf, ErrList.Select(Function(e) e.FieldName & ": " & F.GetErrMessage(e.FeldInhalt, e.Code)))) : Return False
         If Not F.DB_Save(False) Then Return False
         Form_AutoSaveKill(False)
         F.ZuSpeichern = False
         dsStringVorher = DataSet_ToString(F.List_Details)
+        FieldMode = E_FieldMode.FIELD_SHOW : Form_SetFieldMode(False)
+        ShowAllRecords()
         ControlMenuItemsStatus()
         Return True
     End Function
+
+    ''' <summary>An empty record to be filled in (pending changes are offered for saving first).</summary>
+    Private Sub Formular_Neu()
+        If F.ZuSpeichern AndAlso NochSpeichern() = MsgBoxResult.Cancel Then Exit Sub
+        F.ZuSpeichern = False : FilterMode = False : FormularNeuClicked = True
+        ReDim F.RecDef(0) : F.RecDef(0) = RecDefDefault
+        FieldMode = E_FieldMode.FIELD_SHOW : DataSet_Navigate(FKT.DATASET_MOVEFIRST, "")
+        FieldMode = E_FieldMode.FIELD_NEW : Form_SetFieldMode(False) : ControlMenuItemsStatus()
+    End Sub
+
+    ''' <summary>Deletes the shown record after confirmation and starts an empty one.</summary>
+    Private Sub Formular_Loeschen()
+        Dim rd As Type_RecDefine = F.RecDef(F.RecPtr)
+        If Not ID_IsValid(rd.IDRec) OrElse GetYesNoStorno(W(6000), CString(rd.IDRec)) <> MsgBoxResult.Yes Then Exit Sub
+        Data_DeleteRecord(rd.DBHandle, F.FrmName, rd.LocalHost, rd.IDRec)
+        F.ZuSpeichern = False
+        Formular_Neu()
+        ShowAllRecords()
+    End Sub
 
     ''' <summary>Writes the draft of the shown records: to Path as XML, or to the database under AutoSaveNr.</summary>
     Private Sub Formular_Speichern(ByVal Path As String, ByVal AutoSaveNr As Long, ByVal Func As FKT)

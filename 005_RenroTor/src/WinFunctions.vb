@@ -127,10 +127,10 @@ Public Module WinFunctions
 
     Private Sub ShowTable(ByVal Titel As String, ByVal Container As Object, ByVal DBHandle As Integer, ByVal TblName As String, ByVal Filter As String)
         Dim conn As New Type_Conn, q As New WinQuery With {._Container = Container}
-        Using DB_Open(DBHandle, True, conn)
-            q.Execute(conn, TblName, True, "*", Filter, "", "", -1, Nothing, False)
-            ShowDoc(q, Titel, Container)
-        End Using
+        ' The query window keeps the connection for its filters and closes it with itself.
+        DB_Open(DBHandle, True, conn)
+        q.Execute(conn, TblName, True, "*", Filter, "", "", -1, Nothing, False)
+        ShowDoc(q, Titel, Container)
     End Sub
 
     ''' <summary>Database configuration: the configuration table (paths) of the data database in the query window.</summary>
@@ -174,13 +174,13 @@ Public Module WinFunctions
 #End Region
 
 #Region "PDF"
-    ''' <summary>Shows PATH_DB\Dir\File; closing offers to archive it under FormName unless Gespeichert.</summary>
+    ''' <summary>Shows PATH_DB\Dir\File; closing offers to archive it under FormName unless Gespeichert (the archive keeps Dir\File, below PATH_DB).</summary>
     Public Sub OEM_ShowPDF(ByVal Dir As String, ByVal File As String, ByVal Container As Object, ByVal Titel As String,
                            Optional ByVal DokumentName As String = "", Optional ByVal Gespeichert As Boolean = False, Optional ByVal FormName As String = "",
                            Optional ByVal Bezugsnummer1 As String = "", Optional ByVal Bezugsnummer2 As String = "", Optional ByVal Bezugsnummer As String = "",
                            Optional ByVal VorlagenName As String = "")
         Dim p As String = IO.Path.Combine(PATH_DB, Dir)
-        ShowDoc(New WinPDF With {.PathName = p, .FileName = File, .FullPath = IO.Path.Combine(p, File), ._Container = Container, .DokumentName = DokumentName,
+        ShowDoc(New WinPDF With {.PathName = Dir, .FileName = File, .FullPath = IO.Path.Combine(p, File), ._Container = Container, .DokumentName = DokumentName,
                 .Gespeichert = Gespeichert, .FormName = If(FormName = "", Titel, FormName), .Bezugsnummer1 = Bezugsnummer1, .Bezugsnummer2 = Bezugsnummer2,
                 .Bezugsnummer = Bezugsnummer, .VorlagenName = VorlagenName}, Titel, Container)
     End Sub
@@ -196,13 +196,13 @@ Public Module WinFunctions
     Public Sub OEM_RecsExportCSV(ByVal FileName As String, ByVal Daten As Object, ByVal Sep As String, ByVal Quote As String, Optional ByVal Progress As ToolStripItem = Nothing)
         Dim dt As DataTable = If(TypeOf Daten Is DataGridView, DataTable_FromDataGridView(CType(Daten, DataGridView), False), CType(Daten, DataTable))
         If dt Is Nothing Then Exit Sub
-        If Not IO.Path.IsPathRooted(FileName) Then
+        If IO.Path.GetFileName(FileName) = FileName Then ' a bare name (Mono roots no "c:\...")
             Using d As New SaveFileDialog With {.FileName = FileName, .Filter = "CSV-Dateien|*.csv"}
                 If d.ShowDialog <> DialogResult.OK Then Exit Sub
                 FileName = d.FileName
             End Using
         End If
-        Dim q = Function(o As Object) Quote & CString(o).Replace(Quote, Quote & Quote) & Quote
+        Dim q = Function(o As Object) If(Quote = "", CString(o), Quote & CString(o).Replace(Quote, Quote & Quote) & Quote)
         Dim sb As New Text.StringBuilder
         sb.AppendLine(String.Join(Sep, dt.Columns.Cast(Of DataColumn).Select(Function(c) q(c.ColumnName))))
         For Each r As DataRow In dt.Rows
@@ -318,8 +318,8 @@ Public Module WinFunctions
 
     Private Function FormDefine(ByVal MaskenName As String) As Type_FormDefine
         Return New Type_FormDefine With {.FirmenNr = glb_Par.Firmen_Nummer, .User = glb_Par.User, .MaskenName = MaskenName,
-            .DBHandle_Maske = glb_connform.DBHandle, .LocalHost_Maske = glb_connform.LocalHost, .DBType_Maske = glb_connform.DBType,
-            .DBHandle_Daten = 0, .LocalHost_Daten = True, .DBType_Daten = glb_connform.DBType, .DocType = DATATYPE.FORMULAR_NORMAL}
+            .DBHandle_Maske = DB_HDL_OBJECTS, .LocalHost_Maske = True, .DBType_Maske = glb_connform.DBType,
+            .DBHandle_Daten = 0, .LocalHost_Daten = True, .DBType_Daten = glb_connform.DBType, .DocType = DATATYPE.FORMULAR_NORMAL, .IDType = IDS.TEXTSET}
     End Function
 
     ''' <summary>Opens a new (empty) document of the form in the container.</summary>
@@ -336,7 +336,7 @@ Public Module WinFunctions
         FormDef.MaskenName = FormName : FormDef.DocType = DocType
         If aRecs Is Nothing Then
             aRecs = {New Type_RecDefine With {.LocalHost = FormDef.LocalHost_Daten, .DBHandle = FormDef.DBHandle_Daten, .DBType = FormDef.DBType_Daten,
-                     .MaskenName = FormName, .DokumentName = CString(DokumentName), .IDRec = ID, .Gespeichert = Not ID_IsValid(ID)}}
+                     .MaskenName = FormName, .DokumentName = CString(DokumentName), .IDRec = If(ID, ID_Init(FormDef.IDType)), .Gespeichert = Not ID_IsValid(ID)}}
         End If
         Dim f As COMFormProps = OEM_COMFormPropsGet(FormName, 0, FormDef, aRecs, DocType)
         If f Is Nothing Then Exit Sub
@@ -450,7 +450,9 @@ Public Module WinFunctions
                 End If
                 Dim conn As New Type_Conn
                 Using DB_Open(0, LocalHost, conn)
-                    p.ID = f.Data_SaveDataSet(conn, Nothing, True, glb_Par.RecMarkDefault, 0)
+                    Dim std As Type_DBStandardValues = glb_Par.RecMarkDefault
+                    std.UserTimeInsert = GetSystemTime() : std.UserTimeLastChange = std.UserTimeInsert
+                    p.ID = f.Data_SaveDataSet(conn, Nothing, True, std, 0)
                 End Using
             Catch ex As Exception
                 p.Message = ex.Message
@@ -550,35 +552,53 @@ Public Module WinFunctions
 #End Region
 
 #Region "AES"
-    ''' <summary>Stores a checked declaration (its tables) on the server; returns its ID as stored and the process number.</summary>
+    ''' <summary>
+    ''' Hands a checked declaration to the server: its head and the declaration as XML become a row of the server's table
+    ''' glb_AMTblName with the next process number (Vorgangsnummer) and status "01" (sent). Returns its ID, "" when that failed.
+    ''' </summary>
     Public Function OEM_SendAMasXML(ByVal ds As DataSet, ByVal Xml As String, ByRef Vorgangsnummer As Long) As String
-        Dim conn As New Type_Conn, ID As String = CString(ds.Tables("AM").Rows(0)(W(2006)))
-        Using DB_Open(0, False, conn)
-            For Each t As DataTable In ds.Tables
-                Dim Name As String = If(t.TableName.StartsWith("AM"), glb_AMTblName & t.TableName.Substring(2), t.TableName)
-                If Not Table_InsertDS(conn, "SELECT * FROM " & Name, t) Then Return ""
+        Dim srv As New Type_Conn, am As DataRow = ds.Tables("AM").Rows(0), ID As String = CString(am(W(2006)))
+        Using DB_Open(0, False, srv)
+            Vorgangsnummer = CLng(Field_GetNextRecID(srv, glb_AMTblName, "Vorgangsnummer", IDS.LONGSET, 1, 0))
+            Dim fl() As Type_FldVal = Nothing
+            TypeFldVal_Set(fl, W(2006), ID)
+            TypeFldVal_Set(fl, "Vorgangsnummer", Vorgangsnummer, W(7001))
+            For Each c As String In {"Username", "Bezugsnummer", "EmpfaengerName", "AnmelderName"}
+                TypeFldVal_Set(fl, c, CString(am(c)))
             Next
-            Dim wh() As Type_FldVal = Nothing
-            TypeFldVal_Set(wh, W(2006), ID)
-            Dim dt As DataTable = Table_Select(conn, glb_AMTblName, False, Nothing, wh, Nothing, Nothing)
-            If DataTable_IsEmpty(dt) Then Return ""
-            Vorgangsnummer = CLong(dt.Rows(0)("Vorgangsnummer"))
+            TypeFldVal_Set(fl, "Zollstatus", "01")
+            TypeFldVal_Set(fl, "Positionen", ds.Tables("AMPositionen").Rows.Count, W(7001))
+            TypeFldVal_Set(fl, "XML", Xml)
+            Dim std As Type_DBStandardValues = glb_Par.RecMarkDefault
+            std.FirmenNummer = glb_Par.Firmen_Nummer : std.UserTimeInsert = GetSystemTime() : std.UserTimeLastChange = std.UserTimeInsert
+            If CString(Table_RecInsert(srv, glb_AMTblName, fl, False, True, std)) <> ID Then Return ""
         End Using
         Return ID
     End Function
 
-    ''' <summary>Writes one line per entry into the send protocol (ASP_Sendungsprotokoll); Typ 1 sent, 2 failed.</summary>
+    ''' <summary>Writes one line per entry into the send protocol of the declarations (AMProtokoll, the list's protocol): green when sent, red when not.</summary>
     Public Sub OEM_SendungsProtokollUpdate(ByVal Prot As List(Of Type_SaveProt), ByVal LocalHost As Boolean, ByVal Ok As Boolean)
         If Prot Is Nothing Then Exit Sub
         Dim conn As New Type_Conn
         Using DB_Open(0, LocalHost, conn)
             For Each p As Type_SaveProt In Prot
-                Dim f() As Type_FldVal = Nothing
-                TypeFldVal_Set(f, W(2006), Nothing, W(7000))
-                TypeFldVal_Set(f, W(2058), glb_Par.Firmen_Nummer) : TypeFldVal_Set(f, "Username", glb_Par.UserKennung)
-                TypeFldVal_Set(f, "Tabelle", glb_AMTblName) : TypeFldVal_Set(f, "Typ", If(Ok AndAlso p.Ok, 1, 2), W(7001))
-                TypeFldVal_Set(f, "Meldung", (CString(p.ID) & " " & CString(p.Message)).Trim)
-                Table_RecInsert(conn, "ASP_Sendungsprotokoll", f, True, True, glb_Par.RecMarkDefault)
+                Dim wh() As Type_FldVal = Nothing, f() As Type_FldVal = Nothing
+                TypeFldVal_Set(wh, W(2006), p.ID)
+                Dim am As DataTable = Table_Select(conn, W(1044), False, Nothing, wh, Nothing, Nothing)
+                TypeFldVal_Set(f, W(2078), CString(p.ID))
+                If Not DataTable_IsEmpty(am) Then
+                    TypeFldVal_Set(f, "Vorgangsnummer", CLng(am.Rows(0)("Vorgangsnummer")), W(7001))
+                    For Each c As String In {"Bezugsnummer", "MRN", "Zollstatus", "EmpfaengerName", "AnmelderName"}
+                        TypeFldVal_Set(f, c, CString(am.Rows(0)(c)))
+                    Next
+                    TypeFldVal_Set(f, "Empfänger", CString(am.Rows(0)("EmpfaengerName")))
+                End If
+                TypeFldVal_Set(f, "Username", glb_Par.UserKennung)
+                TypeFldVal_Set(f, "Meldung", (If(Ok AndAlso p.Ok, "Die Anmeldung wurde versendet.", "Die Anmeldung konnte nicht versendet werden.") & " " & CString(p.Message)).Trim)
+                TypeFldVal_Set(f, W(2099), If(Ok AndAlso p.Ok, MELDUNG_GREEN, MELDUNG_RED), W(7001))
+                Dim std As Type_DBStandardValues = glb_Par.RecMarkDefault
+                std.UserTimeInsert = GetSystemTime() : std.UserTimeLastChange = std.UserTimeInsert
+                Table_RecInsert(conn, "AMProtokoll", f, False, True, std)
             Next
         End Using
     End Sub

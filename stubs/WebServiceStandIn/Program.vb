@@ -2,7 +2,8 @@
 ' the calls the program's proxies make (document/literal, http://tempuri.org/, and the TIA ECS services) and does the work
 ' on this machine: SQL runs against its own SQLite database (made from server.sql), file calls work in its folder files\,
 ' code tables, forms and schemas come from files there, mail is queued into its database, the TIA answers come from
-' files\tia\wn.xml. It holds no licence, no customer and no user, and refuses to create one.
+' files\tia\wn.xml. It holds no licence, no login user and no partner (the serial numbers' prefixes), and refuses to create
+' one; the vendor's administration data (customers, prospects, their contacts and users) are data like any other.
 ' Start: mono WebServiceStandIn.exe [port, default 8088] [folder with server.sql and files\, default the program's folder]
 Imports System.IO
 Imports System.Net
@@ -42,8 +43,9 @@ End Class
 Public Module Program
     Const TiaNs = "http://endpoint.ws.ecs.server.tia/"
     Const AppEx = "C:\Inetpub\Www_root\App_Executables\"
-    ' Licence, customer and user tables: nothing sent to the stand-in writes or reshapes them.
-    ReadOnly Guard As New Regex("(^|;)\s*(INSERT(\s+OR\s+\w+)?(\s+INTO)?|REPLACE\s+INTO|UPDATE|(DROP|ALTER|CREATE)\s+TABLE(\s+IF(\s+NOT)?\s+EXISTS)?)\s+([\[""]?\w+[\]""]?\.)?[\[""]?(ASP_USER|ASP_Anwender|ASP_Lizenzen|ASP_LizenzModule|ASP_Lizenzwechsel|ASP_Firmen|ASP_Interessent|GARANT|GARANT_Programmmodule)\b", RegexOptions.IgnoreCase)
+    ' What the login finds (licences, modules, login users, the partners its serial check needs): a statement that names one of
+    ' these tables (or the schema) and writes anything is refused, whatever its form (quotes, triggers, views, CTEs, temp tables).
+    ReadOnly Guard As New Regex("^(?=.*\b(INSERT|UPDATE|REPLACE(?!\s*\()|ALTER|DROP|CREATE)\b)(?=.*(ASP_USER|ASP_Lizenz|ASP_PARTNER|GARANT|sqlite_master|sqlite_schema))", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
     ReadOnly Sers As New Dictionary(Of String, XmlSerializer)
     Dim Root As String, Db As SqliteConnection, Req As XElement, Op As String, Outs As List(Of Object())
 
@@ -153,6 +155,8 @@ Public Module Program
         Select Case Op
             Case "wsNow"
                 R(Now)
+            Case "wsSetStatusCheck" ' the program calls it only at its start, without declarations: nothing to check
+                R("OK")
             Case "WsExecuteSelect", "ExecuteSelect"
                 R(Sel(Tr(P("sql"))))
             Case "WsExecuteNonQuery", "ExecuteNonQuery"
@@ -310,14 +314,18 @@ Public Module Program
         End Select
     End Sub
 
-    ' The SQL Server forms the code writes that SQLite lacks: CONVERT(DATETIME, '...', 102) and 'yyyyMMdd HH:mm:ss' dates.
+    ' The SQL Server forms the code writes that SQLite lacks: CONVERT(DATETIME, '...', 102), 'yyyyMMdd HH:mm:ss' dates, LIKE '[0-9]...',
+    ' YEAR/MONTH/DAY(column) and a number run into a following AND/OR ("= 2026AND").
     Function Tr(s As String) As String
+        s = Regex.Replace(s, "\b(\d+)(AND|OR)\b", "$1 $2", RegexOptions.IgnoreCase)
+        s = Regex.Replace(s, "\b(YEAR|MONTH|DAY)\s*\(\s*([\w.\[\]]+)\s*\)", Function(m) "CAST(strftime('%" & "Ymd"("YMD".IndexOf(Char.ToUpper(m.Value(0)))) & "', " & m.Groups(2).Value & ") AS INTEGER)", RegexOptions.IgnoreCase)
         s = Regex.Replace(s, "CONVERT\s*\(\s*DATETIME\s*,\s*('[^']*')\s*,\s*\d+\s*\)", "$1", RegexOptions.IgnoreCase)
+        s = Regex.Replace(s, "\bLIKE\s+'([^']*\[[^']*)'", Function(m) "GLOB '" & m.Groups(1).Value.Replace("%", "*").Replace("_", "?") & "'", RegexOptions.IgnoreCase)
         Return Regex.Replace(s, "'(\d{4})(\d{2})(\d{2}) (\d{2}:\d{2}:\d{2})'", "'$1-$2-$3 $4'")
     End Function
 
     Function Sql(s As String, ParamArray ps() As Object) As SqliteCommand
-        If Guard.IsMatch(s) Then Throw New UnauthorizedAccessException("Der Server legt keine Lizenz, keinen Kunden und keinen Anwender an.")
+        If Guard.IsMatch(s) Then Throw New UnauthorizedAccessException("Der Server legt keine Lizenz, keinen Anwender und keinen Partner an.")
         Dim c As New SqliteCommand(s, Db)
         For i = 0 To ps.Length - 1
             c.Parameters.AddWithValue("@p" & i, If(ps(i), DBNull.Value))

@@ -38,8 +38,9 @@ Public Class DockContent
         Return [GetType]().ToString()
     End Function
 
+    ''' <summary>A content the panel already shows keeps its state (e.g. from LoadFromXml); ShowHint places a new one.</summary>
     Public Overloads Sub Show(panel As DockPanel)
-        Show(panel, ShowHint)
+        Show(panel, If(MdiParent IsNot Nothing, State, ShowHint))
     End Sub
 
     Public Overloads Sub Show(panel As DockPanel, dock As DockState)

@@ -1,0 +1,240 @@
+' Issue 9: the jobs of the export declarations (WinAESAssist, WinAESList) behind the login, on the stand-ins.
+Public Class AESTests
+    Implements IDisposable
+
+    Private Shared Meldungen As New List(Of String), Fehler As New List(Of Exception), Panel As WeifenLuo.WinFormsUI.DockPanel, Antwort As String
+    Private ReadOnly Bezug As String = "T9-" & Guid.NewGuid.ToString("N").Substring(0, 10)
+
+    Public Sub New()
+        Prepare()
+        ' What the login and the main window set: user, company, licence number (the IDs of the declarations start with it),
+        ' licensed state, server time, record marks, the table of the sent declarations, the autosave folder, the forms.
+        glb_Par.User = "1" : glb_Par.UserKennung = "TEST" : glb_Par.Firmen_Nummer = "05000" : glb_Par.LizenzNummer = "L0123456" : glb_Par.ProgrammStatus = 0
+        glb_Par.Systemzeit = Now : glb_Par.RecMarkDefault.UserInsert = glb_Par.User
+        glb_AMTblName = "AES" : glb_AutoSaveDir = IO.Path.Combine(IO.Path.GetTempPath, "AESTests") : WinFunctions.GetForms()
+        Meldungen.Clear() : Fehler.Clear() : Antwort = "No"
+        If Panel IsNot Nothing Then Return
+        AddHandler Application.ThreadException, Sub(s, e) Fehler.Add(e.Exception)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, AddressOf Antworten
+        t.Start()
+        Dim frm As New Form With {.IsMdiContainer = True, .Width = 1200, .Height = 900}
+        Panel = New WeifenLuo.WinFormsUI.DockPanel
+        frm.Controls.Add(Panel)
+        frm.Show()
+    End Sub
+
+    ''' <summary>Answers each modal dialog with Antwort (or closes it) and keeps its text: the code's messages are MsgBoxes.</summary>
+    Private Shared Sub Antworten(ByVal s As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+            Dim m = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) ' Mono's MessageBox
+            Meldungen.Add(If(m Is Nothing, f.Text, CStr(m.GetValue(f))))
+            Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(k) k.Text.Replace("&", "").StartsWith(Antwort))
+            If b IsNot Nothing Then b.PerformClick() Else f.Close()
+        Next
+    End Sub
+
+    Private Shared Function Feld(ByVal o As Object, ByVal Name As String) As Object
+        Const B As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public
+        Return If(o.GetType.GetField(Name, B), o.GetType.GetField("_" & Name, B)).GetValue(o) ' WithEvents fields have a "_" backing field
+    End Function
+
+    Private Shared Function Daten(ByVal w As WinAESAssist) As DataSet
+        Return CType(Feld(w, "f"), COMFormProps).List_Details
+    End Function
+
+    ''' <summary>The rows of table Tbl (data database, local or on the server) whose field Name holds Wert.</summary>
+    Private Shared Function Db(ByVal LocalHost As Boolean, ByVal Tbl As String, ByVal Name As String, ByVal Wert As String) As DataTable
+        Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, Name, Wert)
+        Using DB_Open(0, LocalHost, conn)
+            Return If(Table_Select(conn, Tbl, False, Nothing, wh), New DataTable)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' The assistant as menu 105 opens it, on a new declaration: "Weiter" (60201) on the start page, then through the topics
+    ''' until "Weiter" on the first position adds the second.
+    ''' </summary>
+    Private Function Neu() As WinAESAssist
+        WinFunctions.OEM_AESAssistent("Anmeldungsassistent", Panel, Nothing, Nothing, Nothing, True, False)
+        Dim w = Panel.Documents.OfType(Of WinAESAssist).Last
+        For i As Integer = 1 To 15
+            w.Call_Fkt(60201, "")
+            If Daten(w).Tables("AMPositionen").Rows.Count = 2 Then Return w
+        Next
+        Throw New Xunit.Sdk.XunitException("Der Assistent kam nicht bis zur zweiten Position.")
+    End Function
+
+    ''' <summary>A complete declaration of two positions with one package each; Ohne leaves a field empty.</summary>
+    Private Sub Ausfuellen(ByVal w As WinAESAssist, Optional ByVal Ohne As String = "")
+        Dim ds = Daten(w), am = ds.Tables("AM").Rows(0)
+        For Each kv In {"Bezugsnummer=" & Bezug, "AnmelderTIN=DE1234567", "AnmelderName=Muster GmbH", "AnmelderStrasse=Hauptstr. 1", "AnmelderPLZ=10115", "AnmelderOrt=Berlin",
+                        "AnmelderLand=DE", "EmpfaengerName=Acme Inc.", "EmpfaengerOrt=New York", "EmpfaengerLand=US", "Bestimmungsland=US", "Ausfuhrzollstelle=DE004500",
+                        "Ausgangszollstelle=DE004501", "Verkehrszweig Grenze=4", "Verkehrszweig Inland=3", "Art Befoerderungsmittel=41", "Nationalitaet Befoerderungsmittel=DE"}
+            am(kv.Split("="c)(0)) = If(kv.StartsWith(Ohne & "="), CObj(DBNull.Value), kv.Split("="c)(1))
+        Next
+        For Each p As DataRow In ds.Tables("AMPositionen").Rows
+            p("Warennummer") = "84713000" : p("Warenbezeichnung") = "Notebook" : p("Verfahren 1") = "1000" : p("Ursprungsbundesland") = "11" : p("Ursprungsland") = "DE"
+            p("Rohmasse") = 3.5 : p("Eigenmasse") = 2.5 : p("Statistischer Wert") = 1200 : p("Statistische Menge") = 1 : p("Vorpapierart") = "OHNE"
+            Dim k = ds.Tables("AMPositionenPackstuecke").NewRow
+            k("ID") = -CLng(p("ID")) : k("ParentID") = p("ID") : k("Anzahl") = 1 : k("Packstückart") = "CT" : k("Zeichen") = "ACME"
+            ds.Tables("AMPositionenPackstuecke").Rows.Add(k)
+        Next
+        GetType(WinAESAssist).GetMethod("SetzeGesamtSummen", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, Nothing) ' as leaving a mass field does
+    End Sub
+
+    Private Shared Function Fehlerliste(ByVal w As WinAESAssist) As IEnumerable(Of String)
+        Return CType(Feld(w, "dtFehler"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Feldname")) & ": " & CStr(r("Fehlerbeschreibung")))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each d In Panel.Documents : d.Close() : Next
+    End Sub
+
+    <Fact>
+    Public Sub Assistent_SpeichertAnmeldungUndLaedtSieWieder()
+        Dim w = Neu()
+        Ausfuellen(w)
+        w.Call_Fkt(60007, "")
+        Dim ID As String = CStr(Daten(w).Tables("AM").Rows(0)("ID"))
+        Assert.StartsWith("L0123456/", ID)
+        ' Opened again as the list opens it, then saved once more over the stored one.
+        WinFunctions.OEM_AESAssistent("Ausfuhranmeldung", Panel, ID, Nothing, Nothing, True, False)
+        Dim w2 = Panel.Documents.OfType(Of WinAESAssist).Last
+        w2.Call_Fkt(60007, "")
+        Dim ds = Daten(w2)
+        Assert.Equal(Bezug, ds.Tables("AM").Rows(0)("Bezugsnummer"))
+        Assert.Equal("0000", ds.Tables("AM").Rows(0)("Konstellation"))
+        Assert.Equal({"84713000", "84713000"}, ds.Tables("AMPositionen").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Warennummer"))))
+        Dim Pos = Db(True, "AMPositionen", "IDMain", ID).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ID"))).OrderBy(Function(x) x).ToList
+        Assert.Equal(2, Pos.Count)
+        Assert.Equal(Pos, Db(True, "AMPositionenPackstuecke", "IDMain", ID).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ParentID"))).OrderBy(Function(x) x))
+        Assert.Empty(Fehler)
+    End Sub
+
+    <Fact>
+    Public Sub SendAM_SendetAnDenServerUndSchreibtDasProtokoll()
+        Dim w = Neu()
+        Ausfuellen(w)
+        w.Call_Fkt(60006, "")
+        Dim ID As String = CStr(Daten(w).Tables("AM").Rows(0)("ID"))
+        Assert.Empty(Fehlerliste(w))
+        Dim srv = Db(False, "AES", "ID", ID)
+        Assert.Equal({"01", "2"}, {CString(srv.Rows(0)("Zollstatus")), CString(srv.Rows(0)("Positionen"))})
+        Assert.True(CLng(srv.Rows(0)("Vorgangsnummer")) > 0)
+        Dim prot = Db(True, "AMProtokoll", "IDMain", ID)
+        Assert.Equal("Die Anmeldung wurde versendet.", prot.Rows(0)("Meldung"))
+        Assert.Equal(MELDUNG_GREEN, CInteger(prot.Rows(0)("Art")))
+        ' "Externer Vorgang" (menu 106) shows it by its process number as the server holds it.
+        Dim Nr As String = CString(srv.Rows(0)("Vorgangsnummer"))
+        WinFunctions.OEM_AESAssistent("Externer Vorgang " & Nr, Panel, Nr, Nothing, Nothing, False, True)
+        Dim ds = Daten(Panel.Documents.OfType(Of WinAESAssist).Last)
+        Assert.Equal({Bezug, "2"}, {CString(ds.Tables("AM").Rows(0)("Bezugsnummer")), ds.Tables("AMPositionen").Rows.Count.ToString})
+    End Sub
+
+    <Fact>
+    Public Sub SendAM_VerweigertUnvollstaendigeUndUnlizenzierte()
+        Dim w = Neu()
+        Ausfuellen(w, Ohne:="EmpfaengerName")
+        w.Call_Fkt(60006, "")
+        Assert.Contains("EmpfaengerName: Pflichtfeld ist nicht ausgefüllt", Fehlerliste(w))
+        Assert.Empty(Db(False, "AES", "Bezugsnummer", Bezug).Rows)
+        ' A user without licence can neither save nor send.
+        Meldungen.Clear()
+        glb_Par.ProgrammStatus = 3
+        Dim w2 = Neu()
+        Ausfuellen(w2)
+        w2.Call_Fkt(60007, "")
+        Assert.Contains("Speichern und Senden zum Zollserver ist nur für lizenzierte User möglich.", Meldungen)
+        Assert.Empty(Db(True, "AM", "Bezugsnummer", Bezug).Rows)
+    End Sub
+
+    <Fact>
+    Public Sub Liste_FiltertUndHoltDenStatusVomServer()
+        Dim a = Neu()
+        Ausfuellen(a)
+        a.Call_Fkt(60006, "")
+        Dim b = Neu()
+        Ausfuellen(b)
+        Daten(b).Tables("AM").Rows(0)("EmpfaengerName") = "Zenit Ltd."
+        b.Call_Fkt(60007, "")
+        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
+        Dim l = Panel.Documents.OfType(Of WinAESList).Last
+        Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
+        Do While bw.IsBusy : Application.DoEvents() : Loop
+        Dim Zeilen = Function(g As String) CType(Feld(l, g), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("EmpfaengerName").Value)).ToList
+        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
+        l.SetAESLists(-1)
+        ' The sent one has the status "01" from the server (the list's download at its start), the other is not sent.
+        Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListInBearbeitung"))
+        Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListHistorie"))
+        Assert.Equal({"Zenit Ltd."}, Zeilen("dgvAESListUnversendet"))
+        CType(Feld(l, "cmbEmpfaenger"), ComboBox).Text = "cme"
+        l.SetAESLists(-1)
+        Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListInBearbeitung"))
+        Assert.Empty(Zeilen("dgvAESListUnversendet"))
+        ' Copying (3502) the sent one gives a new, unsent declaration with its positions.
+        CType(Feld(l, "dgvAESListHistorie"), DataGridView).Rows(0).Selected = True
+        Antwort = "Yes"
+        l.Call_Fkt(3502)
+        Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListUnversendet"))
+        Dim Kopie = Db(True, "AM", "Bezugsnummer", Bezug).Select("Zollstatus = '--' AND EmpfaengerName = 'Acme Inc.'").Single
+        Assert.Equal(2, Db(True, "AMPositionen", "IDMain", CStr(Kopie("ID"))).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Formulare_ProtokollPdfUnd0733_0734()
+        Dim w = Neu()
+        Ausfuellen(w)
+        w.Call_Fkt(60007, "")
+        Dim ID As String = CStr(Daten(w).Tables("AM").Rows(0)("ID"))
+        w.Call_Fkt(60004, "")
+        Dim pdf = IO.Path.Combine(IO.Path.GetTempPath(), "AM_" & FileName_FromID(ID) & ".PDF")
+        Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(pdf), 0, 4))
+        w.Call_Fkt(60020, "")
+        Dim Doks = Db(True, "Document", "IDFremd", ID).Rows.Cast(Of DataRow)
+        Dim Wert = Function(m As String, f As String) Doks.Where(Function(r) CStr(r("Maskenname")) = m).SelectMany(Function(r) Db(True, "DocumentDetails", "IDMain", CStr(r("ID"))).Rows.Cast(Of DataRow)) _
+                                                        .Where(Function(r) CStr(r("Feldname")) = f).Select(Function(r) CStr(r("Feldinhalt"))).FirstOrDefault
+        Assert.Equal(Bezug, Wert("0733", "7 Bezugsnummer"))
+        Assert.Equal("84713000", Wert("0733", "33 Warennummer"))
+        Assert.Equal("2", Wert("0734", "32 Position#1"))
+        Assert.StartsWith("Acme Inc.", Wert("0733", "8 Empfänger"))
+    End Sub
+    <Fact>
+    Public Sub ExploreList()
+        Dim a = Neu()
+        Ausfuellen(a)
+        a.Call_Fkt(60006, "")
+        Dim b = Neu()
+        Ausfuellen(b)
+        b.Call_Fkt(60007, "")
+        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
+        Dim l = Panel.Documents.OfType(Of WinAESList).Last
+        Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
+        Do While bw.IsBusy : Application.DoEvents() : Loop
+        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
+        l.SetAESLists(-1)
+        Dim tc = CType(Feld(l, "TabControl1"), TabControl)
+        For Each f In {3510, 3506, 3509, 3500, 3511, 3531, 3555, 3508, 3503, 3550, 3505}
+            Meldungen.Add("== " & f)
+            tc.SelectedIndex = If(f = 3503, 3, 4)
+            Feld(l, "AMArt").GetType()
+            l.GetType.GetField("AMArt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(l, tc.SelectedIndex)
+            l.SetAESLists(-1)
+            Dim g = CType(Feld(l, If(f = 3503, "dgvAESListUnversendet", "dgvAESListHistorie")), DataGridView)
+            If g.Rows.Count > 0 Then g.Rows(0).Selected = True
+            If f = 3555 Then For Each r As DataGridViewRow In CType(Feld(l, "dgvAESListHistorie"), DataGridView).Rows : r.Selected = True : Next
+            Antwort = If(f = 3505, "Yes", "No")
+            Try
+                l.Call_Fkt(f)
+                Application.DoEvents()
+            Catch ex As Exception
+                Meldungen.Add(ex.ToString.Substring(0, Math.Min(900, ex.ToString.Length)))
+            End Try
+            Meldungen.AddRange(Fehler.Select(Function(x) x.ToString.Substring(0, Math.Min(900, x.ToString.Length)))) : Fehler.Clear()
+            Meldungen.Add("Docs: " & String.Join(",", Panel.Documents.Select(Function(d) d.GetType.Name)))
+        Next
+        IO.File.WriteAllLines("/tmp/aes/msgs.txt", Meldungen)
+    End Sub
+End Class

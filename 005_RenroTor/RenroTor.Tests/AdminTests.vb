@@ -1,0 +1,159 @@
+' Issue 12: the administration's jobs (customers, receipts, code lists, authentication code) behind the login, on the stand-ins.
+Public Class AdminTests
+    Implements IDisposable
+
+    ''' <summary>The program reads its date texts (dd.MM.yyyy) as a German installation does.</summary>
+    Private ReadOnly Kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+    Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Prepare()
+        glb_Par.User = "1" : glb_Par.UserKennung = "TEST" : glb_Par.Firmen_Nummer = "05000" : glb_Par.ProgrammStatus = 0 : glb_Par.Systemzeit = Now
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = Kultur
+    End Sub
+
+    Private Shared Function C(Of T As Control)(ByVal f As Control, ByVal Name As String) As T
+        Return CType(f.Controls.Find(Name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub Customer_SavedAndFoundAgain()
+        Dim k As New SYRIROKundensuche With {.TableName = "ASP_Firmen"}
+        k.Show()
+        k.Call_Fkt(4210)
+        C(Of CheckBox)(k, "chkSuchmodus").Checked = False
+        Dim Firma = "Test " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim Nr = C(Of Label)(k, "lblNaechsteFirma").Text
+        C(Of TextBox)(k, "txtFirmenNummer").Text = Nr
+        C(Of TextBox)(k, "txtFirma").Text = Firma
+        C(Of TextBox)(k, "txtOrt").Text = "Teststadt"
+        C(Of TextBox)(k, "txtRabatt").Text = "0"
+        k.Call_Fkt(6503)
+        k.Call_Fkt(4210)
+        C(Of TextBox)(k, "txtFirma").Text = Firma
+        Assert.Equal(Nr, C(Of TextBox)(k, "txtFirmenNummer").Text)
+        Assert.Equal("Teststadt", C(Of TextBox)(k, "txtOrt").Text)
+        Dim p = C(Of DataGridView)(k, "dgvPersonen")
+        Dim dt = CType(p.DataSource, DataTable)
+        dt.Rows.Add(Nothing, "Frau", "Neu", "Nina", "0123", "", "nina.neu@example.com")
+        p.DataSource = Nothing : p.DataSource = dt ' Mono's grid shows no row added to its table
+        p.Rows(0).Cells("zu tun").Value = "hinzufügen"
+        k.Call_Fkt(6503)
+        k.Call_Fkt(4210)
+        C(Of TextBox)(k, "txtFirma").Text = Firma
+        Assert.Equal("nina.neu@example.com", p.Rows(0).Cells("EMail").Value)
+        k.Close()
+    End Sub
+
+    Private Shared Function Beleg(ByVal Art As String, ByVal Nr As String, ByVal AusAngebot As Boolean) As SYRIROBelegVerwaltung
+        Dim b As New SYRIROBelegVerwaltung
+        b.EditBeleg("ASP_Firmen", Nothing, Nothing, "FVN", Art, "K1001", "01001", "Muster Maschinenbau GmbH", "", "Industriestr. 1", "12345", "Musterstadt", "Herr", "Muster", "max.muster@example.com", Nr, 0, "", "", AusAngebot)
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub Quote_TotalsNumberAndInvoice()
+        Dim a = Beleg("Angebot", "", False), dgv = C(Of DataGridView)(a, "dgv")
+        Dim Nr = C(Of TextBox)(a, "txtBelegNr").Text
+        dgv.Rows.Add("TA60", 2, "Grundmodul", 150, Nothing, "10", Nothing, "")
+        dgv.Rows.Add("EUR1", 1, "EUR.1", 50, Nothing, "", Nothing, "")
+        a.Berechnung()
+        Assert.Equal(320.0, CDbl(C(Of TextBox)(a, "txtGesBetr").Text))
+        a.Call_Fkt(20000)
+        Assert.Equal((CLng(Nr) + 1).ToString, Verwaltungstools.GetBelegNrNext("Angebot"))
+        a.Close()
+        Dim r = Beleg("Angebot", Nr, True)
+        Dim RNr = C(Of TextBox)(r, "txtBelegNr").Text
+        Assert.Equal(Verwaltungstools.GetBelegNrNext("Rechnung"), RNr)
+        Assert.Equal(2, C(Of DataGridView)(r, "dgv").Rows.Cast(Of DataGridViewRow).Count(Function(x) Not x.IsNewRow))
+        r.Call_Fkt(20000)
+        r.Close()
+        Assert.True(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Verwaltung", "Rechnung", RNr & ".PDF")))
+        Dim op = Verwaltungstools.BelegDatenGetOposList.Select("RGNr = '" & RNr & "'")
+        Assert.Equal(380.8, CDbl(op.Single()("BetragBrutto")), 2)
+    End Sub
+
+    ''' <summary>Answers the open or save dialog with the file Datei.</summary>
+    Private Shared Datei As String
+    Private Shared Sub Dateidialog(ByVal s As Object, ByVal e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso TypeOf x.AcceptButton Is Button).ToList
+            Alle(f).OfType(Of ComboBox).First(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
+            CType(f.AcceptButton, Button).PerformClick()
+        Next
+    End Sub
+    Private Shared Function Alle(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Alle(x)))
+    End Function
+
+    <Fact>
+    Public Sub CodeList_ExportedToXmlAndImportedBack()
+        WinFunctions.OEM_CodelistVerwaltung("Codelisten-Verwaltung", Nothing, Nothing)
+        Dim w = Application.OpenForms.OfType(Of SYRIROCodelisten).Last, tv = C(Of TreeView)(w, "TreeView1")
+        tv.SelectedNode = tv.Nodes.Find("ASP_Artikel", True)(0)
+        w.Call_Fkt(90010)
+        Datei = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".XML")
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, AddressOf Dateidialog
+        t.Start()
+        w.Call_Fkt(90018)
+        w.Call_Fkt(90019)
+        t.Stop()
+        Dim Tabs = C(Of TabControl)(w, "TabControl1").TabPages
+        Dim Codes = Function(p As TabPage) String.Join(",", CType(p.Controls.Find("dgv_ASP_Artikel", False)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CString(r.Cells("Artikelcode").Value)))
+        Assert.Equal(2, Tabs.Count)
+        Assert.Contains("TA60", Codes(Tabs(0)))
+        Assert.Equal(Codes(Tabs(0)), Codes(Tabs(1)))
+        w.Close()
+    End Sub
+
+    ''' <summary>Answers the InputBox with the next of Eingaben and the message boxes with OK, keeping their texts in Meldungen.</summary>
+    Private Shared Eingaben As New Queue(Of String), Meldungen As New List(Of String)
+    Private Shared Sub Dialoge(ByVal s As Object, ByVal e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+            Dim m = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If m IsNot Nothing Then Meldungen.Add(CStr(m.GetValue(f))) Else Alle(f).OfType(Of TextBox).First.Text = Eingaben.Dequeue
+            Alle(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AuthenticationCode_ShownForEachAddressUntilAnEmptyEntry()
+        Dim k As New SYRIROKundensuche With {.TableName = "ASP_Interessent"}
+        k.Show()
+        For Each a In {"max.muster@example.com", " Erika.Beispiel@Example.COM", ""} : Eingaben.Enqueue(a) : Next
+        Meldungen.Clear()
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, AddressOf Dialoge
+        t.Start()
+        k.Call_Fkt(6505)
+        t.Stop()
+        k.Close()
+        Assert.Equal({"2221", "2592"}, Meldungen)
+        Assert.Equal("2221", Authentifizierung_CodeFromMailAddress("MAX.Muster@example.com "))
+    End Sub
+
+    <Fact>
+    Public Sub Messenger_MessagePublishedAndListed()
+        Dim Betreff = "Test " & Guid.NewGuid.ToString("N")
+        Dim m As New MessengerMessage(400) With {.Id = COMModulMessenger.Messenger_ItemSave(Nothing, 1, 400, Betreff, "", 0)}
+        m.Publish(New List(Of Long) From {1}, MESSAGEPRIORITAET.SOFORT, MESSAGESTATUS.NEU)
+        Dim Neu = New Messenger("ADMIN", {0L}).Messages.ToMeNew
+        Assert.Contains(Betreff, Neu.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Betreff"))))
+    End Sub
+
+    ''' <summary>The administration writes customers on the server, the login still finds no partner for a serial number and no licence.</summary>
+    <Fact>
+    Public Sub Login_StillFindsNoPartnerNorLicence()
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing, demo, locked, expired As Boolean, firm = "", partner = "", limit As Date, partners As DataTable = Nothing
+        TypeFldVal_Set(fl, W(2095), "FVN")
+        Using DB_Open(0, False, conn)
+            Table_RecInsert(conn, TBL.ASP_PARTNER, fl, False)
+        End Using
+        Assert.False(LizenzVorhanden("0123456789", demo, locked, expired, firm, limit, partner, partners))
+        Assert.Equal("", WinFunctions.OEM_GetPartnerNr("FVN1234", partners))
+    End Sub
+
+End Class

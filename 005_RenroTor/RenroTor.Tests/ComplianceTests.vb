@@ -1,0 +1,227 @@
+Imports GarlaVex.ComCompliance
+
+' Sanction-list checks (WinCompliance, ComCompliance) on the sample lists of COMPLIANCE.sql, behind the login with the
+' compliance licence; and the goods catalogue (WinWarenkatalog). Needs the SQL Server stand-in.
+Public Class ComplianceTests
+
+    Public Sub New()
+        StandIn.Prepare()
+        glb_Par.User = "1" : glb_Par.UserKennung = "TEST" : glb_Par.Firmen_Nummer = "05000" : glb_Par.LizenzNummer = "4711000001"
+        glb_Par.ProgrammStatus = 0 : glb_Par.DemoOnly = False : glb_Par.Systemzeit = Now : glb_Par.RecMarkDefault.UserInsert = glb_Par.User
+        Dim m As New DataTable
+        m.Columns.Add("Modulname") : m.Columns.Add("Grenzdatum")
+        m.Rows.Add("COMPLIANCE", Nothing)
+        glb_Par.ProgrammModule = m
+        glb_ComplianceFreigeschaltet = Modul_ComplianceFreigeschaltet()
+        WINModuleGlobals.FILE_LIST_DELETE = New List(Of String)
+        ' The windows' background textures belong to the program folder (here the test runner's).
+        Dim dir As String = IO.Path.Combine(Application.StartupPath, "images", "textures")
+        IO.Directory.CreateDirectory(dir)
+        For Each t In {"Texture_white2", "Texture0102", "texture_sybelix", "texture_sybelix2", "texture_yellow2"}
+            If Not IO.File.Exists(IO.Path.Combine(dir, t & ".jpg")) Then
+                Using b As New Drawing.Bitmap(2, 2) : b.Save(IO.Path.Combine(dir, t & ".jpg"), Drawing.Imaging.ImageFormat.Jpeg) : End Using
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Runs act, closing each message box it shows (as the user's OK); returns their texts.</summary>
+    Private Shared Function Messages(ByVal act As Action) As List(Of String)
+        Dim shown As New List(Of String)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                       shown.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                       f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            act()
+        End Using
+        Return shown
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(ByVal w As Control, ByVal Name As String) As T
+        Return w.Controls.Find(Name, True).OfType(Of T).First
+    End Function
+
+    ''' <summary>Compliance_SingleCheck as the window calls it (all lists, limit 0.2); its result code is returned in Anzahl.</summary>
+    Private Shared Function Check(ByVal Name As String, Optional ByVal Strasse As String = "", Optional ByVal Ort As String = "", Optional ByVal Land As String = "",
+                                  Optional ByVal Organisationen As Boolean = True, Optional ByVal GoodGuys As DataTable = Nothing) As Type_ComplianceSingleCheckErg
+        Dim e As New Type_ComplianceSingleCheckErg, conn As New Type_Conn
+        Using DB_Open(DB_HDL_COMPLIANCE, True, conn)
+            e.Anzahl = Compliance_SingleCheck(conn, "Compliance_IndexName", 0, "", Name, "U", Nothing, Strasse, "", Ort, Land, "", True, True, Organisationen, True, True, True, True, 100, 0.2, e, Nothing, GoodGuys, Nothing)
+        End Using
+        Return e
+    End Function
+
+    <Fact>
+    Public Sub SingleCheck_NameOnTheList_IsAHitWithProtocol_OtherNamesAreNot()
+        WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+        Using w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Dim txtName As TextBox = Ctl(Of TextBox)(w, "txtName")
+            txtName.Text = "Boris Beispielow"
+            Assert.Equal({"Ähnlichkeit gefunden."}, Messages(Sub() w.Call_Fkt(80000)))
+            Dim pdf As WinPDF = Application.OpenForms.OfType(Of WinPDF).Last
+            Assert.True(IO.File.Exists(pdf.FullPath))
+            Assert.Equal({"Das Dokument wurde noch nicht archiviert, jetzt archivieren ?"}, Messages(AddressOf pdf.Close))
+            Dim conn As New Type_Conn
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Dim s As DataRow = Table_Select(conn, "SELECT * FROM Compliance_CheckList WHERE Sachbearbeiter = 'TEST' ORDER BY ID DESC").Rows(0)
+                Assert.Equal("Boris Beispielow", s("Prüfdaten"))
+                Dim hits As DataTable = Table_Select(conn, "SELECT * FROM Compliance_CheckListHits WHERE IDMain = '" & CStr(s("ID")) & "'")
+                Assert.Equal(COMPLIANCE_STATUS_ERR, CInt(hits.Rows.Cast(Of DataRow).Single()("Status")))
+            End Using
+            txtName.Text = "Anna Unbekannt"
+            Assert.Equal({"Keine Ähnlichkeit gefunden."}, Messages(Sub() w.Call_Fkt(80000)))
+            ' Without a name of two letters the check is not offered; run anyway, it finds nothing.
+            txtName.Text = ""
+            Assert.False(Ctl(Of MenuStrip)(w, "COMPLIANCE_CHECK1").Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Einzelprüfung").Enabled)
+            Assert.Equal({"Keine Ähnlichkeit gefunden."}, Messages(Sub() w.Call_Fkt(80000)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SingleCheck_WithoutLicenceOrDemo_GivesNoResult()
+        glb_Par.ProgrammModule.Rows.Clear()
+        glb_ComplianceFreigeschaltet = Modul_ComplianceFreigeschaltet()
+        WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+        Using w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Ctl(Of TextBox)(w, "txtName").Text = "Boris Beispielow"
+            Assert.Equal({"Ergebnis nicht verfügbar, da Test-Phase beendet"}, Messages(Sub() w.Call_Fkt(80000)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Matching_ExactReorderedAndNearNamesHit_FarOnesDoNot()
+        Dim e = Check("Boris Beispielow", "Musterweg 1", "Fiktivgrad", "Utopien")
+        Assert.Equal(COMPLIANCE_CHECKERG_NOTOK, e.Anzahl)
+        Assert.Equal({"EU_CFSP", "9001", "BEISPIELOW, BORIS"}, {e.BestFinds(0).List_Code, CStr(e.BestFinds(0).Entity_Id), e.BestFinds(0).Names(0).Name})
+        Assert.Equal(99.0, e.BestFinds(0).Names(0).Norm, 6)
+        ' The listed address: city and country match, the street nearly (house number not compared).
+        Dim a = e.BestFinds(0).Addresses.Single
+        Assert.Equal({0.0, 0.0}, {a.Norm_City, a.Norm_Country})
+        Assert.InRange(a.Norm_Street, 0.0, 0.05)
+        Assert.Equal(99.0, Check("Beispielow, Boris").BestFinds(0).Names(0).Norm, 6)
+        Assert.Equal(94.0, Check("Boris Beispielov").BestFinds(0).Names(0).Norm, 6)
+        Assert.Equal(COMPLIANCE_CHECKERG_OK, Check("Borys Beyspielow").Anzahl)
+        Assert.Equal(COMPLIANCE_CHECKERG_OK, Check("Anna Unbekannt").Anzahl)
+        Assert.Equal(COMPLIANCE_CHECKERG_OK, Check("12345").Anzahl)
+        ' An organisation is not found when only persons are checked.
+        Assert.Equal("EXEMPLA TRADING LTD", Check("Exempla Trading").BestFinds(0).Names(0).Name)
+        Assert.Equal(COMPLIANCE_CHECKERG_OK, Check("Exempla Trading", Organisationen:=False).Anzahl)
+    End Sub
+
+    <Fact>
+    Public Sub Matching_SpecialCharactersOfTheListAreWrittenAsTheSonderzeichenTabelleSays()
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_COMPLIANCE, True, conn)
+            Compliance_ImportToIndexList(conn, True, "US_DPL")
+            Assert.Equal("MUEHLENFIKTIV HANDELS GMBH", Table_Select(conn, "SELECT WholeNameNorm FROM Compliance_IndexName WHERE List_Code = 'US_DPL'").Rows(0)(0))
+        End Using
+        Assert.Equal("MÜHLENFIKTIV HANDELS GMBH", Check("Muehlenfiktiv Handels GmbH").BestFinds(0).Names(0).Name)
+        ' Accented letters of the list: found written plainly and as listed.
+        Assert.Equal(99.0, Check("Jose Ejemplo Garcia").BestFinds(0).Names(0).Norm, 6)
+        Assert.Equal("JOSÉ EJEMPLO GARCÍA", Check("José Ejemplo García").BestFinds(0).Names(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub GoodGuy_RatedHitIsNoLongerOpen_AndTheAddressNoLongerReported()
+        Const Name As String = "Felix Fantasio", Strasse As String = "Gutweg 5"
+        Dim e = Check(Name, Strasse)
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Dim Main As String = Compliance_SaveSession(conn, COMPLIANCE_CHECK_SINGLE, 15, 3, Name, 1, 0.2)
+            Compliance_SaveHits(conn, e, Main, 0.2)
+        End Using
+        Dim Offen = Function() WinCompliance.GetListUncheckedItems(DB_HDL_DATA, 0).Select("Name = '" & Name & "'").Length
+        Assert.Equal(1, Offen())
+        Dim hit As DataRow = WinCompliance.Compliance_GetIDList(DB_HDL_DATA, 0, Name, Strasse, "", "", "").Rows.Cast(Of DataRow).Last
+        Try
+            Assert.Equal(COMPLIANCE_STATUS_CHECKED_OK, WinCompliance.SaveCheckErg(DB_HDL_DATA, 0, CStr(hit("ID")), COMPLIANCE_STATUS_CHECKED_OK, "TEST", Now, "", Name, Strasse, "", "", "", "", CStr(hit("IDMain")), True))
+            Assert.Equal(0, Offen())
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Dim Good As DataTable = Compliance_GetGuys(conn, "Compliance_GoodGuys")
+                Assert.Equal(COMPLIANCE_CHECKERG_ISGOODGUY, Check(Name, Strasse, GoodGuys:=Good).Anzahl)
+                Assert.Equal(COMPLIANCE_CHECKERG_NOTOK, Check(Name, "Andere Strasse 1", GoodGuys:=Good).Anzahl)
+            End Using
+        Finally
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Compliance_DeleteGuys(conn, New List(Of Object) From {Compliance_MakeItemHashCode("", Name, Strasse, "", "", "", "")}, "Compliance_GoodGuys")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ListCheck_OfASavedCsvSource_ReportsTheOneListedAddress()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath, "ComplianceTests")
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllLines(IO.Path.Combine(dir, "adressen.csv"), {"Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien", "Anna Unbekannt;Lindenweg 2;12345;Irgendwo;Deutschland", "Beispiel Baeckerei GmbH;Markt 1;54321;Musterstadt;Deutschland"})
+        ' The source as WINDataSource saves it: local flag | table (none for a file) | file.
+        Dim fl() As Type_FldVal = Nothing, conn As New Type_Conn, wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, "VorgangsID", "COMPLIANCE_%", W(7000), " LIKE ")
+        For Each nv In {({"VorgangsID", "COMPLIANCE_0"}), ({"Beschreibung", "Adressen (CSV)"}), ({"Schema", "1||" & IO.Path.Combine(dir, "adressen.csv")}),
+                        ({"Felder", "Firmenname(1);Straße(2);Zip-Code(3);Ort(4);Land(5)"}), ({"Firmennummer", "05000"})}
+            TypeFldVal_Set(fl, nv(0), nv(1))
+        Next
+        TypeFldVal_Set(fl, "Typ", 1, W(7001))
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Table_RecDelete(conn, TBL.TBL_COM_CONFIG, wh)
+            Table_RecInsert(conn, TBL.TBL_COM_CONFIG, fl, False, False, Nothing)
+        End Using
+        Try
+            WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+            Using w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+                Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageListenpruefung")
+                Assert.Equal(3, Ctl(Of DataGridView)(w, "dgvDataSource").Rows.Count)
+                Dim shown = Messages(Sub() w.Call_Fkt(81000))
+                Assert.Equal("Ähnlichkeiten gefunden, 1 Treffer.", shown.Last)
+                Dim Ergebnis As DataGridView = Ctl(Of DataGridView)(w, "dgvErgebnisListe")
+                Assert.Equal({"Exempla Trading Ltd", "EXEMPLA TRADING LTD"}, {Ergebnis.Rows(0).Cells(1).Value, Ergebnis.Rows(0).Cells(2).Value})
+                Messages(AddressOf Application.OpenForms.OfType(Of WinPDF).Last.Close)
+            End Using
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Dim s As DataRow = Table_Select(conn, "SELECT * FROM Compliance_CheckList WHERE Sachbearbeiter = 'TEST' ORDER BY ID DESC").Rows(0)
+                Assert.Equal({COMPLIANCE_CHECK_MULTI, 1}, {CInt(s("Prüfart")), CInt(s("Anzahl Treffer"))})
+                Assert.Equal("Hafenstrasse 99", Table_Select(conn, "SELECT Strasse FROM Compliance_CheckListHits WHERE IDMain = '" & CStr(s("ID")) & "'").Rows(0)(0))
+            End Using
+        Finally
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_RecDelete(conn, TBL.TBL_COM_CONFIG, wh)
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Catalogue_SearchFindsTheGoodsNumber_AndASavedLayoutReopens()
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
+        Dim w As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+        Dim tv As TreeView = Ctl(Of TreeView)(w, "TreeView1")
+        Assert.Equal(21, tv.Nodes(0).Nodes.Count) ' sections I-XXI
+        tv.Nodes.Find("I", True).Single.Expand()
+        tv.SelectedNode = tv.Nodes.Find("01", True).Single
+        Dim sova As DataGridView = Ctl(Of DataGridView)(w, "dgvSOVA")
+        Assert.Equal(2, sova.Rows.Count)
+        Ctl(Of TabControl)(w, "TabControl1").SelectedIndex = 1
+        w.Call_Fkt(15005, -1, "")
+        Ctl(Of TextBox)(w, "txtWarennummer").Text = "010129"
+        Assert.Equal({"01012910", "p/st", "Pferde zum Schlachten"}, sova.Rows.Cast(Of DataGridViewRow).Single.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
+        w.Call_Fkt(15002, -1, "Test")
+        w.Call_Fkt(15012, -1, "")
+        w.Close()
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
+        Dim w2 As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+        Try
+            Dim tv2 As TreeView = Ctl(Of TreeView)(w2, "TreeView1")
+            Assert.False(tv2.Nodes.Find("I", True).Single.IsExpanded)
+            Assert.Contains("Test", w2.Controls.Find("SOVAKATALOG", True).OfType(Of ToolStrip).SelectMany(Function(t) t.Items.OfType(Of ToolStripComboBox)).First.Items.Cast(Of String))
+            w2.Call_Fkt(15002, 1, "")
+            Assert.True(tv2.Nodes.Find("I", True).Single.IsExpanded)
+            w2.Call_Fkt(15009, -1, "")
+            Assert.Empty(Options_ReadNames(23, "SOVAKATALOG_Test", True).Rows)
+        Finally
+            Options_Delete(23, "SOVAKATALOG_Test", True)
+            w2.Close()
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,270 @@
+Imports WeifenLuo.WinFormsUI
+
+' Issue 10: the jobs of forms, documents and queries (WinFormular, WinDocumentSearch, WinQuery, BrabevexPrintDocument) behind the login,
+' on the SQL Server stand-in.
+Public Class FormsTests
+    Implements IDisposable
+
+    Public Sub New()
+        Prepare()
+        glb_Par.User = "1" : glb_Par.UserKennung = "TEST" : glb_Par.Firmen_Nummer = "05000" : glb_Par.LizenzNummer = "0500000001"
+        glb_Par.ProgrammStatus = 0 : glb_Par.Systemzeit = Now : glb_Par.RecMarkDefault.UserInsert = glb_Par.User
+        glb_AutoSaveDir = IO.Path.Combine(IO.Path.GetTempPath, "FormsTests") : FILE_LIST_DELETE = New List(Of String)
+        WinFunctions.GetForms()
+    End Sub
+
+    ''' <summary>Answers the modal dialogs while a job runs: clicks the first button whose text starts with one of Antworten; their texts go into Meldungen.</summary>
+    Private Class Dialoge
+        Implements IDisposable
+        Public Meldungen As New List(Of String)
+        Public Antworten() As String
+        ''' <summary>Fills and sends the mail window when it comes up (outside the timer's tick).</summary>
+        Public Mail As Action(Of WinSendMailToServer)
+        Private WithEvents T As New Timer With {.Interval = 200, .Enabled = True}
+        Public Sub New(ByVal ParamArray Antworten() As String)
+            Me.Antworten = Antworten
+        End Sub
+        Private Sub Tick() Handles T.Tick
+            For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                If TypeOf f Is WinSendMailToServer Then
+                    If Mail IsNot Nothing Then f.BeginInvoke(Mail, f) : Mail = Nothing
+                    Continue For
+                End If
+                Dim txt As Reflection.FieldInfo = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Meldungen.Add(If(txt Is Nothing, f.Text, CStr(txt.GetValue(f))))
+                Dim b As Button = Knoepfe(f).FirstOrDefault(Function(k) Antworten.Any(Function(a) k.Text.Replace("&", "").StartsWith(a)))
+                If b IsNot Nothing Then b.PerformClick() Else f.Close()
+            Next
+        End Sub
+        Private Shared Function Knoepfe(ByVal c As Control) As IEnumerable(Of Button)
+            Return c.Controls.OfType(Of Button).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Knoepfe(x)))
+        End Function
+        Public Sub Dispose() Implements IDisposable.Dispose
+            T.Dispose()
+        End Sub
+    End Class
+
+    Private Fenster As New List(Of Form)
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Fenster.ForEach(Sub(f) f.Dispose())
+    End Sub
+
+    Private Function Panel() As DockPanel
+        Dim main As New Form With {.IsMdiContainer = True, .Width = 1100, .Height = 800}
+        Fenster.Add(main)
+        Dim p As New DockPanel
+        main.Controls.Add(p)
+        main.Show()
+        Return p
+    End Function
+
+    ''' <summary>Column Spalte of the rows of the data database's table that fit Where (SQL).</summary>
+    Private Shared Function Werte(ByVal Tabelle As String, ByVal Spalte As String, ByVal Where As String) As String()
+        Dim conn As New Type_Conn
+        Using DB_Open(0, True, conn)
+            Return Table_Select(conn, "SELECT " & Spalte & " FROM " & Tabelle & " WHERE " & Where).Rows.Cast(Of DataRow).Select(Function(r) CString(r(0))).ToArray
+        End Using
+    End Function
+
+    Private Shared Sub Ausfuehren(ByVal ParamArray SQL() As String)
+        Dim conn As New Type_Conn
+        Using DB_Open(0, True, conn)
+            For Each s As String In SQL
+                Table_ExecuteNonQuery(conn, s, "FormsTests")
+            Next
+        End Using
+    End Sub
+
+    Private Shared Sub Leeren(ByVal Tabelle As String, ByVal Where As String)
+        Ausfuehren("DELETE FROM " & Tabelle & " WHERE " & Where)
+    End Sub
+
+    ''' <summary>Text blocks ZQA (eins x), ZQB (zwei x), ZQC (drei) and the query window (ATLAS.SucheDatensatz) on their table.</summary>
+    Private Shared Function Abfrage(ByVal p As DockPanel) As WinQuery
+        Leeren("Textbausteine", "Kuerzel LIKE 'ZQ%'")
+        Ausfuehren("INSERT INTO Textbausteine (ID, Kuerzel, Text) VALUES ('ZQA', 'ZQA', 'eins x'), ('ZQB', 'ZQB', 'zwei x'), ('ZQC', 'ZQC', 'drei')")
+        ATLAS.SucheDatensatz("Textbausteine", True, True, "Textbausteine", True, p)
+        Return p.Documents.OfType(Of WinQuery).Last
+    End Function
+
+    ''' <summary>Conditions as the user enters them: per row the field, then operator and value (further pairs: OR); rows are joined by AND.</summary>
+    Private Shared Function Bedingungen(ByVal q As WinQuery, ByVal ParamArray Zeilen()() As String) As DataGridView
+        Dim b As DataGridView = q.Controls.Find("dgvBedingung", True).OfType(Of DataGridView).Single
+        For Each z As String() In Zeilen
+            b.Rows.Add(z)
+        Next
+        Return b
+    End Function
+
+    Private Function Textbausteine() As WinFormular
+        Dim p As DockPanel = Panel()
+        WinFunctions.OEM_FormularOpenLocal("Textbausteine", p, "", "", True, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False)
+        Return p.Documents.OfType(Of WinFormular).Single
+    End Function
+
+    Private Shared Sub Eingeben(ByVal w As WinFormular, ByVal Feld As String, ByVal Text As String)
+        w.Controls.Find(Feld, True).OfType(Of TextBox).Single.Text = Text
+    End Sub
+
+    <Fact>
+    Public Sub Textbausteine_RecordsAreSavedFoundChangedAndDeleted_ThroughCallFkt()
+        Leeren("Textbausteine", "Kuerzel LIKE 'ZT%'")
+        Dim w As WinFormular = Textbausteine()
+        Using d As New Dialoge("Yes")
+            Eingeben(w, "Kuerzel", "ZTGR") : Eingeben(w, "Text", "Mit freundlichen Grüßen")
+            w.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+            w.Call_Fkt(FKT.FORMULAR_NEU, "")
+            Eingeben(w, "Kuerzel", "ZTAN") : Eingeben(w, "Text", "Anlage")
+            w.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+            Assert.Equal({"Anlage", "Mit freundlichen Grüßen"}, Werte("Textbausteine", "Text", "Kuerzel LIKE 'ZT%' ORDER BY Kuerzel"))
+
+            w.Call_Fkt(FKT.FORMULAR_FILTERN, "")
+            Eingeben(w, "Kuerzel", "ZTG")
+            Assert.Equal("Mit freundlichen Grüßen", w.Controls.Find("Text", True)(0).Text)
+            w.Call_Fkt(FKT.FORMULAR_AENDERN, "")
+            Eingeben(w, "Text", "MfG")
+            w.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+            Assert.Equal({"MfG"}, Werte("Textbausteine", "Text", "Kuerzel = 'ZTGR'"))
+
+            w.Call_Fkt(FKT.MDI_DOKUMENT_LOESCHEN, "")
+            Assert.Equal({"ZTAN"}, Werte("Textbausteine", "Kuerzel", "Kuerzel LIKE 'ZT%'"))
+            Assert.Single(d.Meldungen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Textbausteine_RequiredFieldLeftEmpty_IsRefusedWithItsMessage()
+        Leeren("Textbausteine", "Text = 'ZT ohne Kürzel'")
+        Dim w As WinFormular = Textbausteine()
+        Using d As New Dialoge("OK")
+            Eingeben(w, "Text", "ZT ohne Kürzel")
+            w.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+            Assert.Equal({"Kuerzel: Pflichtfeld ist nicht ausgefüllt"}, d.Meldungen)
+        End Using
+        Assert.Empty(Werte("Textbausteine", "ID", "Text = 'ZT ohne Kürzel'"))
+    End Sub
+
+    <Fact>
+    Public Sub WinQuery_TwoConditions_SelectTheRowsBothHold()
+        Dim q As WinQuery = Abfrage(Panel())
+        q.Call_Fkt(FKT.QUERY_CONDNEW)
+        Dim b As DataGridView = Bedingungen(q, {"Text", "LIKE", "%x"}, {"Kuerzel", "=", "ZQA", "=", "ZQC"}, {"Kuerzel", "=", "ZQB"})
+        b.ClearSelection() : b.Rows(2).Selected = True
+        q.Call_Fkt(FKT.QUERY_CONDDEL)
+        Assert.Equal("SELECT * FROM Textbausteine WHERE (([Text] LIKE '%x')) AND (([Kuerzel] = 'ZQA') OR ([Kuerzel] = 'ZQC'))", q.SQLFilter)
+        Assert.Equal({"ZQA"}, q.dt_query.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Kuerzel"))))
+    End Sub
+
+    <Fact>
+    Public Sub WinQuery_SavedFilter_IsLoadedAgainInTheNextQueryWindow()
+        Ausfuehren("DELETE FROM Optionen WHERE Typ = 11 AND Bereich LIKE '%Textbausteine'")
+        Dim p As DockPanel = Panel()
+        Dim q As WinQuery = Abfrage(p)
+        Bedingungen(q, {"Kuerzel", "LIKE", "ZQ%"}, {"Text", "LIKE", "z%"})
+        q.Call_Fkt(FKT.QUERY_CONDDEL)
+        Using d As New Dialoge("Neu speichern")
+            q.Call_Fkt(FKT.QUERY_SAVE)
+        End Using
+        q.Close()
+        Dim q2 As WinQuery = Abfrage(p)
+        q2.Controls.Find("ComboBox1", True).OfType(Of ComboBox).Single.SelectedIndex = 0
+        Assert.Equal(q.SQLFilter, q2.SQLFilter)
+        Assert.Equal({"ZQB"}, q2.dt_query.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Kuerzel"))))
+    End Sub
+
+    <Fact>
+    Public Sub WinQuery_Print_WritesAPdfThatHoldsTheListedRows()
+        Dim p As DockPanel = Panel()
+        Dim q As WinQuery = Abfrage(p)
+        Bedingungen(q, {"Kuerzel", "LIKE", "ZQ%"}, {"Text", "LIKE", "%x"})
+        q.Call_Fkt(FKT.QUERY_CONDDEL)
+        q.Call_Fkt(FKT.QUERY_EXPORTPDF)
+        Dim pdf As New iTextSharp.text.pdf.PdfReader(p.Documents.OfType(Of WinPDF).Single.FullPath)
+        Dim Inhalt As String = Text.Encoding.GetEncoding(1252).GetString(pdf.GetPageContent(1))
+        Assert.Contains("ZQA          eins x", Inhalt)
+        Assert.Contains("ZQB          zwei x", Inhalt)
+        Assert.DoesNotContain("ZQC", Inhalt)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentSearch_FiltersByReferenceNumberAndDocumentType()
+        Leeren("Document", "ID LIKE 'ZD%'")
+        Ausfuehren("INSERT INTO Document (ID, Firmennummer, Maskenname, Satzname, Bezugsnummer1, Datentyp, User_angelegt, Zeit_angelegt, User_geaendert, Zeit_geaendert) VALUES " &
+                   "('ZD1', '05000', '0733', 'ZD Ausfuhr', 'ZB-4711', 1, '1', '2024-05-02 10:00:00', '1', '2024-05-02 10:00:00'), " &
+                   "('ZD2', '05000', 'Protokoll', 'ZD Protokoll', 'ZB-4711', 2, '1', '2024-05-03 10:00:00', '1', '2024-05-03 10:00:00'), " &
+                   "('ZD3', '05000', '0733', 'ZD Ausfuhr', 'ZB-4712', 1, '1', '2024-05-03 11:00:00', '1', '2024-05-03 11:00:00')")
+        Dim p As DockPanel = Panel()
+        WinFunctions.OEM_SearchDocument("Dokumentverwaltung", p, Nothing)
+        Dim w As WinDocumentSearch = p.Documents.OfType(Of WinDocumentSearch).Single
+        Dim Gefunden = Function() w.Controls.Find("DataGridView1", True).OfType(Of DataGridView).Single.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ID").Value)).ToArray
+        w.Controls.Find("txtBezugsnummer1", True)(0).Text = "ZB-4711"
+        w.Search_Refresh(False, False)
+        Assert.Equal({"ZD1", "ZD2"}, Gefunden())
+        w.Controls.Find("cmbDokTyp", True).OfType(Of ComboBox).Single.SelectedIndex = 3 ' PDF-Dateien
+        w.Search_Refresh(False, False)
+        Assert.Equal({"ZD2"}, Gefunden())
+    End Sub
+
+    <Fact>
+    Public Sub DocumentSearch_SendPdf_QueuesTheMailWithThePdfOnTheServer()
+        Dim Datei As String = IO.Path.Combine(PATH_DB, "Listen", "ZD4.pdf"), Inhalt() As Byte = Text.Encoding.ASCII.GetBytes("%PDF-1.4 ZD4")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Datei)) : IO.File.WriteAllBytes(Datei, Inhalt)
+        Leeren("Document", "ID = 'ZD4'") : Leeren("DocumentDetails", "ParentID = 'ZD4'")
+        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp) VALUES ('ZD4', 'Protokoll', 'ZD4 Protokoll', 'ZB-4714', 2)",
+                   "INSERT INTO DocumentDetails (ParentID, Feldname, Feldinhalt) VALUES ('ZD4', 'PDF', 'Listen\ZD4.pdf')")
+        Dim p As DockPanel = Panel()
+        WinFunctions.OEM_SearchDocument("Dokumentverwaltung", p, Nothing)
+        Dim w As WinDocumentSearch = p.Documents.OfType(Of WinDocumentSearch).Single
+        w.Controls.Find("txtBezugsnummer1", True)(0).Text = "ZB-4714"
+        w.Controls.Find("cmbDokTyp", True).OfType(Of ComboBox).Single.SelectedIndex = 3
+        w.Search_Refresh(False, False)
+        w.Controls.Find("DataGridView1", True).OfType(Of DataGridView).Single.Rows(0).Selected = True
+        Dim Betreff As String = "ZD4 " & Now.Ticks
+        Using d As New Dialoge("OK") With {.Mail = Sub(m)
+                                                      Fenster.Add(m)
+                                                      m.Controls.Find("txtEMail", True)(0).Text = "kunde@example.com"
+                                                      m.Controls.Find("txtBetreff", True)(0).Text = Betreff
+                                                      m.Call_Fkt(14000)
+                                                  End Sub}
+            w.Call_Fkt(3007, "")
+        End Using
+        Dim conn As New Type_Conn
+        Using DB_Open(0, False, conn)
+            Dim dt As DataTable = Table_Select(conn, "SELECT ASP_MailService.MailAdresse, ASP_MailServiceAnlagen.Name, ASP_MailServiceAnlagen.DateiInhalt FROM ASP_MailService " &
+                                               "INNER JOIN ASP_MailServiceAnlagen ON ASP_MailService.ID = ASP_MailServiceAnlagen.IDMain WHERE Betreff = '" & Betreff & "'")
+            Assert.Equal("kunde@example.com", CString(dt.Rows.Cast(Of DataRow).Single()(0)))
+            Assert.Equal("ZD4 Protokoll", CString(dt.Rows(0)(1)))
+            Assert.Equal(Inhalt, CType(dt.Rows(0)(2), Byte()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WinPDF_Closing_ArchivesThePdfSoTheDocumentListFindsItsFile()
+        IO.Directory.CreateDirectory(IO.Path.Combine(PATH_DB, "AES", "Protokoll"))
+        IO.File.WriteAllText(IO.Path.Combine(PATH_DB, "AES", "Protokoll", "ZD5.pdf"), "%PDF-1.4")
+        Ausfuehren("DELETE FROM DocumentDetails WHERE ParentID IN (SELECT ID FROM Document WHERE Satzname = 'ZD5 Protokoll')", "DELETE FROM Document WHERE Satzname = 'ZD5 Protokoll'")
+        Dim p As DockPanel = Panel()
+        WinFunctions.OEM_ShowPDF("AES\Protokoll", "ZD5.pdf", p, "Protokoll (PDF)", "ZD5 Protokoll", False, "Protokoll", "ZB-4715")
+        Using d As New Dialoge("Yes", "Archivieren")
+            p.Documents.OfType(Of WinPDF).Single.Close()
+        End Using
+        Dim ID As String = Werte("Document", "ID", "Satzname = 'ZD5 Protokoll' AND Datentyp = 2").Single
+        Assert.Equal("AES\Protokoll\ZD5.pdf", Data_GetPDFPath(New Type_RecDefine With {.IDRec = ID, .LocalHost = True})) ' below PATH_DB, as the list reads it
+    End Sub
+
+    <Fact>
+    Public Sub ShowCodes_ReturnsTheFieldsOfTheChosenCode()
+        Dim conn As New Type_Conn
+        Using DB_Open(1, True, conn)
+            Table_ExecuteNonQuery(conn, "DELETE FROM Ausgangszollstellen WHERE Code = 'ZZ000001'", "FormsTests")
+            Table_ExecuteNonQuery(conn, "INSERT INTO Ausgangszollstellen (Code, Bezeichnung, Mitgliedstaat) VALUES ('ZZ000001', 'Testhafen', 'DE')", "FormsTests")
+        End Using
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, "Code", "ZZ000001")
+        Using d As New Dialoge("Übernehmen")
+            Dim r() As Type_RessourceFelder = WinFunctions.OEM_ShowCodes("Ausgangszollstellen", False, "", wh, Nothing)
+            Assert.Equal({"Code=ZZ000001", "Bezeichnung=Testhafen"}, r.Select(Function(x) x.FeldnameFormular & "=" & x.FeldInhalt))
+        End Using
+    End Sub
+
+End Class

@@ -642,7 +642,7 @@ Public Class Update
 
         Me.Cursor = Cursors.WaitCursor
 
-        pathClient = Application.StartupPath & "\LorleLio.exe"
+        pathClient = Path.Combine(Application.StartupPath, "LorleLio.exe")
         lizstr = GetLicenseNumber()
         pathKeyFile = Application.StartupPath & "\" & lizstr & ".KEY"
 

@@ -842,7 +842,8 @@ Public Class COMImport
         conn.SendErrorMessageToServer = True
 
 
-        SavedID = Table_RecInsert(conn, TableName, fvals, True, True, rbp)
+        ' Nested records carry no standard values (rbp is empty): stamping them would write unset (year 1) times.
+        SavedID = Table_RecInsert(conn, TableName, fvals, True, Tiefe = 0, rbp)
 
         If TableName = "AMPositionen" Then
             If dtPack.Rows.Count > 0 Then

@@ -43,6 +43,8 @@ Partial Public Module COMModuleGlobals
 
 
         PATH_DB = COMDB.GetDataPath(0)
+        ' The form definitions the windows open through glb_connform lie in the local object database.
+        glb_connform.DBHandle = DB_HDL_OBJECTS : glb_connform.LocalHost = True : glb_connform.DBType = DB_SQLSERVER
 
         DbConn = Nothing
         Using COMDB.DB_Open(DATADB, True, DbConn)

@@ -201,40 +201,4 @@ Public Class AESTests
         Assert.Equal("2", Wert("0734", "32 Position#1"))
         Assert.StartsWith("Acme Inc.", Wert("0733", "8 Empfänger"))
     End Sub
-    <Fact>
-    Public Sub ExploreList()
-        Dim a = Neu()
-        Ausfuellen(a)
-        a.Call_Fkt(60006, "")
-        Dim b = Neu()
-        Ausfuellen(b)
-        b.Call_Fkt(60007, "")
-        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
-        Dim l = Panel.Documents.OfType(Of WinAESList).Last
-        Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
-        Do While bw.IsBusy : Application.DoEvents() : Loop
-        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
-        l.SetAESLists(-1)
-        Dim tc = CType(Feld(l, "TabControl1"), TabControl)
-        For Each f In {3510, 3506, 3509, 3500, 3511, 3531, 3555, 3508, 3503, 3550, 3505}
-            Meldungen.Add("== " & f)
-            tc.SelectedIndex = If(f = 3503, 3, 4)
-            Feld(l, "AMArt").GetType()
-            l.GetType.GetField("AMArt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(l, tc.SelectedIndex)
-            l.SetAESLists(-1)
-            Dim g = CType(Feld(l, If(f = 3503, "dgvAESListUnversendet", "dgvAESListHistorie")), DataGridView)
-            If g.Rows.Count > 0 Then g.Rows(0).Selected = True
-            If f = 3555 Then For Each r As DataGridViewRow In CType(Feld(l, "dgvAESListHistorie"), DataGridView).Rows : r.Selected = True : Next
-            Antwort = If(f = 3505, "Yes", "No")
-            Try
-                l.Call_Fkt(f)
-                Application.DoEvents()
-            Catch ex As Exception
-                Meldungen.Add(ex.ToString.Substring(0, Math.Min(900, ex.ToString.Length)))
-            End Try
-            Meldungen.AddRange(Fehler.Select(Function(x) x.ToString.Substring(0, Math.Min(900, x.ToString.Length)))) : Fehler.Clear()
-            Meldungen.Add("Docs: " & String.Join(",", Panel.Documents.Select(Function(d) d.GetType.Name)))
-        Next
-        IO.File.WriteAllLines("/tmp/aes/msgs.txt", Meldungen)
-    End Sub
 End Class

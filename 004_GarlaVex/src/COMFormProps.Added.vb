@@ -59,6 +59,7 @@ Partial Public Class COMFormProps
         Me.RecDef = RecDef
         Me.IDType = FormDef.IDType
         Me.FormTyp = DocType
+        Me.XMLPath = CString(FormDef.XMLPath)
         Dim conn As New Type_Conn
         Using DB_Open(FormDef.DBHandle_Maske, FormDef.ServerHandle_Maske, conn)
             Dim fv() As Type_FldVal = Nothing
@@ -104,7 +105,7 @@ Partial Public Class COMFormProps
             End If
             If Not DataTable_IsEmpty(hdr) Then
                 Dim h As DataRow = hdr.Rows(0)
-                Beschreibung = CString(h(W(FLD.BESCHREIBUNG))) : FormTyp = CInteger(h(FNam_Typ))
+                Beschreibung = CString(h(W(FLD.BESCHREIBUNG))) : FormTyp = CInteger(h(FNam_Typ)) : Dokument = FormTyp <> FORMULARTYP.TABELLE
                 Wid = CSng(CDouble(h("Breite"))) : Hgt = CSng(CDouble(h("Höhe")))
                 If CString(h("Einheit")) <> "" Then Einheit = CString(h("Einheit"))
                 maxPage = Math.Max(1, CInteger(h("Seiten")))
@@ -164,6 +165,15 @@ Partial Public Class COMFormProps
         List_Details = New DataSet
         If CString(XMLPath) <> "" AndAlso File_Exists(XMLPath) Then
             List_Details.ReadXml(XMLPath)
+            ' A document's XML (Form_WriteXML: the header PriraLioHeader, then its detail rows) holds the fields as rows.
+            If List_Details.Tables.Contains("PriraLioHeader") Then List_Details = DocumentSet(List_Details.Tables(1))
+        ElseIf Dokument Then
+            ' A form of the form list other than a table keeps its records as documents: the fields are rows of DocumentDetails.
+            Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
+            TypeFldVal_Set(wh, W(FLD.IDMAIN), RecDef.IDRec, ID_GetTypeFromValue(RecDef.IDRec))
+            Using DB_Open(RecDef.DBHandle, If(RecDef.LocalHost, 0, RecDef.ServerHandle), conn)
+                List_Details = DocumentSet(Table_Select(conn, TBL.DOCUMENTDETAILS, False, Nothing, wh))
+            End Using
         Else
             Dim conn As New Type_Conn
             Using DB_Open(RecDef.DBHandle, If(RecDef.LocalHost, 0, RecDef.ServerHandle), conn)
@@ -194,6 +204,19 @@ Partial Public Class COMFormProps
         End If
         Table = If(List_Details.Tables.Contains(MainTableName), List_Details.Tables(MainTableName), Nothing)
     End Sub
+
+    ''' <summary>The text rows (Typ 0) of a document's details (Feldname, Feldinhalt) as the one row of the main table, a column per field.</summary>
+    Private Function DocumentSet(ByVal Details As DataTable) As DataSet
+        Dim main As New DataTable(MainTableName())
+        For Each r As DataRow In List_Fields.Rows
+            If Not main.Columns.Contains(CString(r(W(DBF_FELDNAME)))) Then main.Columns.Add(CString(r(W(DBF_FELDNAME))))
+        Next
+        Dim row As DataRow = main.Rows.Add()
+        For Each d As DataRow In If(Details, New DataTable).Rows
+            If CInteger(d(W(2043))) = 0 AndAlso main.Columns.Contains(CString(d(W(2032)))) Then row(CString(d(W(2032)))) = d(W(2059))
+        Next
+        DocumentSet = New DataSet : DocumentSet.Tables.Add(main)
+    End Function
 
     Public Sub Data_Load(ByVal RecDef As Type_RecDefine, ByVal Status As RECSTAT, Optional ByVal XMLPath As String = "", Optional ByVal AutoSaveID As Long = 0)
         RecStatus = Status
@@ -310,6 +333,8 @@ Partial Public Class COMFormProps
     Public ZuSpeichern As Boolean
     Public XMLPath As String = ""
     Public XMLKill As Boolean
+    ''' <summary>The form keeps its records as documents (Document, DocumentDetails): a form of the form list other than a table.</summary>
+    Private Dokument As Boolean
     Public IsLoaded As Boolean
     Public PageMode As Boolean
     Public ImportData As Boolean

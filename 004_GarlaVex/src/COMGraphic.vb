@@ -617,7 +617,7 @@ Public Class COMGraphic
             Pdf = True
             ' A PdfContentByte cannot measure text, so the hidden TextBox's screen Graphics is
             ' used for all measurements and line breaks.
-            g = TextB.CreateGraphics ' SCHRAFF
+            g = Graphics.FromHwnd(IntPtr.Zero) ' SCHRAFF (the screen's: one of TextB's window, never disposed, outlives it and breaks GDI+ under X11)
         Else
             g = GraphicContent
         End If

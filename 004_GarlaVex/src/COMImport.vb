@@ -1371,6 +1371,8 @@ Public Class COMImport
             If Ausgabe = "" Then
                 Ausgabe = PATH_DB + "\"
             End If
+            ' A relative folder is the working folder's, as Windows takes it (Mono maps backslashes in full paths only).
+            Ausgabe = System.IO.Path.GetFullPath(Ausgabe)
             Dim directory As New System.IO.DirectoryInfo(Ausgabe)
 
             Dim bZip As Boolean = False

@@ -428,18 +428,18 @@ Partial Public Module COMModuleGlobals
         Dim CharsCopied As Integer
         Dim strLine As String
 
-        LineIndex = SendMessage(TextBox.Handle, EM_LINEINDEX, LineNumber, 0)
-        LineLength = SendMessage(TextBox.Handle, EM_LINELENGTH, LineIndex, 0)
-        strLine = Chr(LineLength And &HFF) & Chr(LineLength \ 256) & Space(LineLength)
-        CharsCopied = SendMessage(TextBox.Handle, EM_GETLINE, LineNumber, strLine)
-        Return Left(strLine, CharsCopied)
+        ' The shown (wrapped) line through the managed calls: the messages EM_LINEINDEX, EM_GETLINE need user32.
+        LineIndex = TextBox.GetFirstCharIndexFromLine(LineNumber)
+        LineLength = TextBox.GetFirstCharIndexFromLine(LineNumber + 1)
+        strLine = TextBox.Text.Substring(LineIndex, If(LineLength < 0, TextBox.TextLength, LineLength) - LineIndex)
+        Return strLine.TrimEnd(ControlChars.Cr, ControlChars.Lf)
     End Function
 
     Private Function GetTextBoxLines(ByVal TextBox As TextBoxBase, ByRef LineCount As Integer) As String()
         Dim Line() As String
         Dim i As Integer
 
-        LineCount = SendMessage(TextBox.Handle, EM_GETLINECOUNT, 0, 0)
+        LineCount = 0 : Do While TextBox.GetFirstCharIndexFromLine(LineCount) >= 0 : LineCount += 1 : Loop ' as EM_GETLINECOUNT (user32)
         ReDim Line(LineCount - 1)
         For i = 0 To LineCount - 1
             Line(i) = GetLine(TextBox, i)
@@ -454,7 +454,7 @@ Partial Public Module COMModuleGlobals
         If Not tb.Multiline Then LineCount = 1
         Lines = GetTextBoxLines(tb, LineCount)
 
-        g = tb.CreateGraphics()
+        g = Graphics.FromHwnd(IntPtr.Zero) ' the screen's: one of tb's window, never disposed, outlives it and breaks GDI+ under X11
         DefaultLen = g.MeasureString("eeeeeeeeee", tb.Font) 'Could be done faster
         DefaultLineheight = g.MeasureString("W", tb.Font)
         If tb.Multiline Then

@@ -1788,6 +1788,7 @@ Public Module ComCompliance
                     If Progress IsNot Nothing Then Progress.Value = i + 1
                 Next
             End Using
+            SetSystemTimeWS(False) ' the session's time (GetSystemTime) is the server's, which no login has fetched in an unattended run
             Dim PruefDaten As String = SchemaName & ": " & DatenQuelle & If(BackupFiles Is Nothing OrElse BackupFiles.Count = 0, "", " (" & String.Join(", ", BackupFiles) & ")")
             Dim MainID As String = Compliance_SaveSession(connData, COMPLIANCE_CHECK_MULTI, COMPLIANCE_LIST_CSFP Or COMPLIANCE_LIST_DPL Or COMPLIANCE_LIST_SDN Or COMPLIANCE_LIST_CLT, _
                                                           COMPLIANCE_CHECK_PERSON Or COMPLIANCE_CHECK_GROUP, PruefDaten, Erg.Count, 0)

@@ -29,6 +29,7 @@ Public Class AESTests
         For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
             Dim m = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) ' Mono's MessageBox
             Meldungen.Add(If(m Is Nothing, f.Text, CStr(m.GetValue(f))))
+            For Each t In f.Controls.OfType(Of TextBox) : t.Text = Eingabe : Next
             Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(k) k.Text.Replace("&", "").StartsWith(Antwort))
             If b IsNot Nothing Then b.PerformClick() Else f.Close()
         Next
@@ -200,5 +201,103 @@ Public Class AESTests
         Assert.Equal("84713000", Wert("0733", "33 Warennummer"))
         Assert.Equal("2", Wert("0734", "32 Position#1"))
         Assert.StartsWith("Acme Inc.", Wert("0733", "8 Empfänger"))
+    End Sub
+    ''' <summary>The assistant as menu 105 opens it, with choice Wahl of its start page, the search field Feld set to Wert; then "Weiter".</summary>
+    Private Function Start(ByVal Wahl As Integer, ByVal ParamArray FeldWert() As String) As WinAESAssist
+        WinFunctions.OEM_AESAssistent("Anmeldungsassistent", Panel, Nothing, Nothing, Nothing, True, False)
+        Dim w = Panel.Documents.OfType(Of WinAESAssist).Last, Pan = CType(Feld(w, "Pan"), Panel)
+        CType(Pan.Controls.Find("Ich möchte_" & Wahl, True)(0), RadioButton).Checked = True
+        For i As Integer = 0 To FeldWert.Length - 1 Step 2
+            Pan.Controls.Find(FeldWert(i), True).OfType(Of ComboBox).First.Text = FeldWert(i + 1)
+        Next
+        w.Call_Fkt(60201, "")
+        Return w
+    End Function
+
+    <Fact>
+    Public Sub Startseite_BearbeitetKopiertUndUebernimmtFormular()
+        Dim w = Neu()
+        Ausfuellen(w)
+        w.Call_Fkt(60007, "")
+        Dim ID As String = CStr(Daten(w).Tables("AM").Rows(0)("ID"))
+        ' "bearbeiten": the declaration found by its reference number; its 0733 is named by it.
+        Dim b = Start(1, "Bezugsnummer", Bezug), ds = Daten(b)
+        b.Call_Fkt(60020, "")
+        Assert.Equal({ID, "Acme Inc.", "2"}, {CString(ds.Tables("AM").Rows(0)("ID")), CString(ds.Tables("AM").Rows(0)("EmpfaengerName")), ds.Tables("AMPositionen").Rows.Count.ToString})
+        ' "kopieren": saved as a new declaration beside the first.
+        Dim k = Start(2, "Bezugsnummer", Bezug)
+        k.Call_Fkt(60007, "")
+        Assert.NotEqual(ID, CStr(Daten(k).Tables("AM").Rows(0)("ID")))
+        Assert.Equal(2, Db(True, "AM", "Bezugsnummer", Bezug).Rows.Count)
+        ' "die Daten eines Formulars übernehmen": a new declaration with the fields of the 0733 made from it.
+        ds = Daten(Start(3, "Maskenname", "0733", "Satzname", Bezug))
+        Assert.Equal({"", Bezug, "US", "84713000"}, {CString(ds.Tables("AM").Rows(0)("ID")), CString(ds.Tables("AM").Rows(0)("Bezugsnummer")), CString(ds.Tables("AM").Rows(0)("Bestimmungsland")), CString(ds.Tables("AMPositionen").Rows(0)("Warennummer"))})
+    End Sub
+    Private Shared Eingabe As String = "Falsche Menge"
+    <Fact>
+    Public Sub Z_Explore()
+        Dim Versuch = Sub(n As String, act As Action)
+                          Meldungen.Clear() : Fehler.Clear()
+                          Try
+                              act()
+
+                              Console.WriteLine("### " & n & " OK; msgs=" & String.Join(" | ", Meldungen) & " errs=" & String.Join(" || ", Fehler.Select(Function(x) x.ToString.Split(CChar(vbLf)).Take(14).Aggregate(Function(p, q) p & q))))
+                          Catch ex As Exception
+                              Console.WriteLine("### " & n & " EXC " & ex.ToString.Substring(0, Math.Min(3000, ex.ToString.Length)) & " msgs=" & String.Join(" | ", Meldungen))
+                          End Try
+                      End Sub
+        Dim a = Neu() : Ausfuellen(a) : a.Call_Fkt(60006, "")
+        Dim b = Neu() : Ausfuellen(b) : b.Call_Fkt(60007, "")
+        Dim c = Neu() : Ausfuellen(c) : c.Call_Fkt(60007, "")
+        For Each fk In {60400, 60401, 60402, 60403, 60404, 60405, 60406}
+            Dim k = fk
+            Versuch("assist " & k, Sub() a.Call_Fkt(k, ""))
+        Next
+        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
+        Dim l = Panel.Documents.OfType(Of WinAESList).Last
+        Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
+        Do While bw.IsBusy : Application.DoEvents() : Loop
+        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
+        l.SetAESLists(-1)
+        Dim tc = CType(Feld(l, "TabControl1"), TabControl)
+        Dim Wahl = Sub(tab As Integer, grid As String, n As Integer)
+                       tc.SelectedIndex = tab
+                       GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tc, {EventArgs.Empty})
+                       Dim g = CType(Feld(l, grid), DataGridView)
+                       g.ClearSelection()
+                       For i = 0 To Math.Min(n, g.Rows.Count) - 1 : g.Rows(i).Selected = True : Next
+                       Console.WriteLine("  grid " & grid & " rows=" & g.Rows.Count & " sel=" & g.SelectedRows.Count)
+                   End Sub
+        Antwort = "Yes"
+        For Each fk In {3500, 3507, 3521, 3522, 3523, 3524, 3506, 3509}
+            Dim k = fk
+            Wahl(4, "dgvAESListHistorie", 1)
+            Versuch("list " & k, Sub() l.Call_Fkt(k))
+        Next
+        Wahl(3, "dgvAESListUnversendet", 2)
+        Versuch("merge 3555", Sub() l.Call_Fkt(3555))
+        Console.WriteLine("  AM rows now: " & Db(True, "AM", "Bezugsnummer", Bezug).Rows.Count)
+        Wahl(3, "dgvAESListUnversendet", 1)
+        Dim pr As New List(Of Type_SaveProt), sv() As Type_FldVal = Nothing
+        TypeFldVal_Set(sv, "Zollstatus", glb_StatusValsSperren)
+        Dim lst = GetSelectedItemIDs(Nothing, "AM", True, CType(Feld(l, "dgvAESListUnversendet"), DataGridView), "ID", "", "", "", True)
+        Console.WriteLine("LIST: " & String.Join("|", lst.Cast(Of String)))
+        WinFunctions.OEM_DocumentsMake(lst, Panel, "", DATATYPE.SEND, Nothing, Nothing, sv, Nothing, pr, "Senden")
+        Console.WriteLine("PROT: " & String.Join("|", pr.Select(Function(x) x.ID & "/" & x.Ok & "/" & x.Message)))
+        Versuch("send 3503", Sub() l.Call_Fkt(3503))
+        Console.WriteLine("  server rows now: " & Db(False, "AES", "Bezugsnummer", Bezug).Rows.Count)
+        Wahl(4, "dgvAESListHistorie", 1)
+        Antwort = "OK"
+        Versuch("storno 3508", Sub() l.Call_Fkt(3508))
+        Console.WriteLine("  server status: " & String.Join(",", Db(False, "AES", "Bezugsnummer", Bezug).Rows.Cast(Of DataRow).Select(Function(r) CString(r("Zollstatus")) & "/" & CString(r("Stornierungsgrund")))))
+        Antwort = "Yes"
+        Versuch("reset 3511", Sub() l.Call_Fkt(3511))
+        Console.WriteLine("  bez text: '" & CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text & "'")
+        l.SetAESLists(-1)
+        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
+        l.SetAESLists(-1)
+        Wahl(3, "dgvAESListUnversendet", 1)
+        Versuch("delete 3505", Sub() l.Call_Fkt(3505))
+        Console.WriteLine("  AM rows now: " & Db(True, "AM", "Bezugsnummer", Bezug).Rows.Count)
     End Sub
 End Class

@@ -44,6 +44,20 @@ Public Class ComplianceTests
         Return w.Controls.Find(Name, True).OfType(Of T).First
     End Function
 
+    ''' <summary>Runs act, answering the remark dialog (WinInput) it shows with Text.</summary>
+    Private Shared Sub Remark(ByVal Text As String, ByVal act As Action)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As WinInput In Application.OpenForms.OfType(Of WinInput).ToList
+                                       Ctl(Of TextBox)(f, "TextBox1").Text = Text
+                                       Ctl(Of Button)(f, "Button1").PerformClick()
+                                   Next
+                               End Sub
+            t.Start()
+            act()
+        End Using
+    End Sub
+
     ''' <summary>Compliance_SingleCheck as the window calls it (all lists, limit 0.2); its result code is returned in Anzahl.</summary>
     Private Shared Function Check(ByVal Name As String, Optional ByVal Strasse As String = "", Optional ByVal Ort As String = "", Optional ByVal Land As String = "",
                                   Optional ByVal Organisationen As Boolean = True, Optional ByVal GoodGuys As DataTable = Nothing) As Type_ComplianceSingleCheckErg
@@ -222,6 +236,182 @@ Public Class ComplianceTests
             Options_Delete(23, "SOVAKATALOG_Test", True)
             w2.Close()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub BadGuy_ConfirmedHitIsReported_UntilDeletedFromTheList()
+        Const Name As String = "Boris Beispielow"
+        WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+        Using win As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Ctl(Of TextBox)(win, "txtName").Text = Name
+            Messages(Sub() win.Call_Fkt(80000))
+            Messages(AddressOf Application.OpenForms.OfType(Of WinPDF).Last.Close)
+            Try
+                ' In the overview, after "Filter aufheben", the newest check of the name (its hit not yet rated): the hit confirmed, with a remark.
+                Ctl(Of TabControl)(win, "TabControl1").SelectedTab = Ctl(Of TabPage)(win, "TabPageListe")
+                Dim Filter As TextBox = Ctl(Of TextBox)(win, "TextBoxPruefDaten")
+                Filter.Text = "Niemand"
+                win.Call_Fkt(82000)
+                Assert.Equal("", Filter.Text)
+                Dim Liste As DataGridView = Ctl(Of DataGridView)(win, "Compliance_CheckList")
+                Liste.CurrentCell = Nothing
+                Liste.CurrentCell = Liste.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Prüfdaten").Value) = Name).Cells("Prüfdaten")
+                Dim Treffer As DataGridView = Ctl(Of DataGridView)(win, "Compliance_CheckListHits")
+                Treffer.CurrentCell = Treffer.Rows(0).Cells("Statustext")
+                Remark("Lieferstopp", Sub() Treffer.CurrentCell.Value = "bestätigt")
+                Dim conn As New Type_Conn
+                Using DB_Open(DB_HDL_DATA, True, conn)
+                    Assert.Equal(COMPLIANCE_STATUS_CHECKED_NOTOK, CInt(Table_Select(conn, "SELECT Status FROM Compliance_CheckListHits WHERE ID = '" & CStr(Treffer.Rows(0).Cells("ID").Value) & "'").Rows(0)(0)))
+                End Using
+                ' Checked again, the name is reported from the BadGuy list; deleted from that list, it is a hit as before.
+                Assert.Equal({"Daten NICHT ok., da bereits in BadGuy-Liste enthalten."}, Messages(Sub() win.Call_Fkt(80000)))
+                Ctl(Of TabControl)(win, "TabControl1").SelectedTab = Ctl(Of TabPage)(win, "TabPageBadGuys")
+                Dim Bad As DataGridView = Ctl(Of DataGridView)(win, "dgvBadGuys")
+                Dim Zeile As DataGridViewRow = Bad.Rows.Cast(Of DataGridViewRow).Single(Function(r) String.Concat(r.Cells("Name").Value) = Name)
+                Assert.Equal("Lieferstopp", Zeile.Cells("Bemerkung").Value)
+                Zeile.Selected = True
+                win.Call_Fkt(95000)
+                Assert.DoesNotContain(Bad.Rows.Cast(Of DataGridViewRow), Function(r) String.Concat(r.Cells("Name").Value) = Name)
+                Assert.Equal({"Ähnlichkeit gefunden."}, Messages(Sub() win.Call_Fkt(80000)))
+                Messages(AddressOf Application.OpenForms.OfType(Of WinPDF).Last.Close)
+            Finally
+                Dim conn As New Type_Conn
+                Using DB_Open(DB_HDL_DATA, True, conn)
+                    Compliance_DeleteGuys(conn, New List(Of Object) From {Compliance_MakeItemHashCode("", Name, "", "", "", "", "")}, "Compliance_BadGuys")
+                End Using
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Catalogue_OwnDescriptions_TakenOverCheckedPrintedAndDeleted()
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
+        For Each nv In {({"ID", Guid.NewGuid.ToString("N")}), ({"Kürzel", "01019999"}), ({"Sprachcode", "DE"}), ({"Text", "Nicht mehr im Katalog"})}
+            TypeFldVal_Set(fl, nv(0), nv(1))
+        Next
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Table_RecInsert(conn, "Warenbezeichnungen", fl, False, False, Nothing)
+        End Using
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
+        Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+        Dim Eigene As DataGridView = Ctl(Of DataGridView)(k, "dgvWBez")
+        Dim Zeile = Function(Code As String) Eigene.Rows.Cast(Of DataGridViewRow).SingleOrDefault(Function(r) String.Concat(r.Cells("Code").Value) = Code)
+        Try
+            ' A number of the catalogue (all chapters while the root is selected) taken over with its text.
+            Ctl(Of TabControl)(k, "TabControl1").SelectedIndex = 1
+            Dim sova As DataGridView = Ctl(Of DataGridView)(k, "dgvSOVA")
+            sova.ClearSelection()
+            sova.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Code").Value) = "84713000").Selected = True
+            k.Call_Fkt(15007, -1, "")
+            Assert.Equal("Tragbare Datenverarbeitungsmaschinen bis 10 kg", Zeile("84713000").Cells("Bezeichnung").Value)
+            ' The check marks the number the catalogue no longer has.
+            Assert.Equal({"Es wurden nicht mehr gültige Warennummern gefunden. Bitte entfernen Sie die gelb markierten Warenbezeichnungen aus der Liste."}, Messages(Sub() k.Call_Fkt(15004, -1, "")))
+            Assert.Equal(Drawing.Color.Yellow, Zeile("01019999").Cells("Code").Style.BackColor)
+            Assert.NotEqual(Drawing.Color.Yellow, Zeile("84713000").Cells("Code").Style.BackColor)
+            ' The selected own descriptions as PDF list.
+            Eigene.ClearSelection()
+            Zeile("84713000").Selected = True
+            Messages(Sub() k.Call_Fkt(15006, -1, ""))
+            Dim pdf As WinPDF = Application.OpenForms.OfType(Of WinPDF).Last
+            Assert.True(IO.File.Exists(pdf.FullPath))
+            Messages(AddressOf pdf.Close)
+            ' Deleted, the number leaves the list and the next check; closing saves the list.
+            Eigene.ClearSelection()
+            Zeile("01019999").Selected = True
+            k.Call_Fkt(15011, -1, "")
+            Messages(Sub() k.Call_Fkt(15004, -1, ""))
+            Assert.Null(Zeile("01019999"))
+            k.Close()
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Assert.Equal({"84713000"}, Table_Select(conn, "SELECT Kürzel FROM Warenbezeichnungen WHERE Kürzel IN ('01019999', '84713000')").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+            End Using
+        Finally
+            If Not k.IsDisposed Then k.Close()
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_Select(conn, "DELETE FROM Warenbezeichnungen WHERE Kürzel IN ('01019999', '84713000')")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Catalogue_WithoutTheSovaModule_TakesOverOnlyTheMaskedNumber()
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, True) ' as the main program opens it without the SOVA module
+        Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+        Try
+            Ctl(Of TabControl)(k, "TabControl1").SelectedIndex = 1
+            Dim sova As DataGridView = Ctl(Of DataGridView)(k, "dgvSOVA")
+            sova.ClearSelection()
+            sova.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Bezeichnung").Value).StartsWith("Tragbare")).Selected = True
+            k.Call_Fkt(15007, -1, "")
+            Dim Codes = Ctl(Of DataGridView)(k, "dgvWBez").Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Concat(r.Cells("Code").Value))
+            Assert.Contains("8471XXXX", Codes)
+            Assert.DoesNotContain("84713000", Codes)
+        Finally
+            k.Close()
+            Dim conn As New Type_Conn
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_Select(conn, "DELETE FROM Warenbezeichnungen WHERE Kürzel = '8471XXXX'")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ListUpdate_ACodeTableFileOfTheServer_ChangesTheListVersionOnce()
+        ' The compliance database is on the SQL server: no database file to fetch (ComplianceListCheck's Compliance_UpdateDB
+        ' then applies the server's code-table files of its version, the lists' new state among them).
+        Dim ok As Boolean, conn As New Type_Conn, alt As DataTable
+        Assert.Equal("", DB_GetDBPath(Application.StartupPath, DB_HDL_COMPLIANCE, False, ok))
+        Using DB_Open(DB_HDL_COMPLIANCE, True, conn)
+            alt = Table_Select(conn, "SELECT * FROM Compliance_Versionen WHERE List_Code = 'EU_CFSP'")
+        End Using
+        Dim Vorher As Date = CDate(alt.Rows(0)("OffizielleVersionVom"))
+        ' The file as the vendor publishes it (rows to delete, structure changes, rows to insert), put on the server.
+        Dim neu As DataTable = alt.Copy
+        neu.TableName = "RowsToInsert"
+        neu.Rows(0)("OffizielleVersionVom") = #3/1/2024#
+        alt.TableName = "RowsToDelete"
+        Dim ds As New DataSet
+        ds.Tables.AddRange({alt, New DataTable("StructureChanges"), neu})
+        Dim Datei As String = Now.ToString("yyyyMMddHHmmssfff") & "_41A_Compliance_Versionen.xml", Lokal As String = IO.Path.Combine(IO.Path.GetTempPath, Datei)
+        Dim Server As String = "C:\Inetpub\Www_root\App_Executables\0.0.0.1\CodeTabellen\" & Datei
+        ds.WriteXml(Lokal, XmlWriteMode.WriteSchema)
+        Assert.Equal("", File_Upload(2, Lokal, Server))
+        Dim Stand = Function() As String
+                        Dim eu = "", gb = "", dpl = "", sdn = "", un = ""
+                        Compliance_GetListsVersionDate(DB_HDL_COMPLIANCE, True, eu, gb, dpl, sdn, un)
+                        Return eu
+                    End Function
+        Try
+            Dim msg As New List(Of String)
+            Assert.True(COMDBSchema.Update_CodeTabellenUndFormulare(0, "0.0.0.1", "05000", DB_HDL_COMPLIANCE, 1, msg))
+            Assert.Equal({"Compliance_Versionen aktualisiert (" & Datei & ")"}, msg)
+            Assert.Equal(#3/1/2024#, CDate(Stand()))
+            Assert.False(COMDBSchema.Update_CodeTabellenUndFormulare(0, "0.0.0.1", "05000", DB_HDL_COMPLIANCE, 1, Nothing))
+        Finally
+            WebService_FileDelete(2, Server)
+            Using DB_Open(DB_HDL_COMPLIANCE, True, conn)
+                Dim v() As Type_FldVal = Nothing, wh() As Type_FldVal = Nothing, d() As Type_FldVal = Nothing
+                TypeFldVal_Set(v, "OffizielleVersionVom", Vorher, W(7006))
+                TypeFldVal_Set(wh, "List_Code", "EU_CFSP")
+                Table_RecUpdate(conn, "Compliance_Versionen", v, wh)
+                TypeFldVal_Set(d, "Dateiname", Datei)
+                Table_RecDelete(conn, "DB_Aenderungen", d)
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EntityListCheck_WithoutALogin_SavesItsSessionAtTheServersTime()
+        glb_Par.Systemzeit = Nothing ' as in ComplianceListCheck, which has no login that fetched it
+        glb_Par.UserKennung = "ZEIT" ' a session of year 1 (SqlDateTime overflow) would spoil the other tests' reading of TEST's sessions
+        Dim Daten As New DataTable, Erg As List(Of Type_ComplianceSingleCheckErg) = Nothing, Quelle As String = Guid.NewGuid.ToString
+        Daten.Columns.Add("Name")
+        Daten.Rows.Add("Anna Unbekannt")
+        Compliance_CheckEntityList(DB_HDL_COMPLIANCE, 1, Nothing, Daten, 0, Quelle, "TEST", "", Nothing, Erg)
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Assert.InRange(CDate(Table_Select(conn, "SELECT Zeit_angelegt FROM Compliance_CheckList WHERE Prüfdaten = 'TEST: " & Quelle & "'").Rows(0)(0)), Now.AddMinutes(-5), Now.AddMinutes(5))
+        End Using
     End Sub
 
 End Class

@@ -267,4 +267,38 @@ Public Class FormsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Document0733_OpensFromTheDocumentListAndPrintsToAPdfThatHoldsItsValues()
+        Leeren("DocumentDetails", "IDMain = 'ZD6'") : Leeren("Document", "ID = 'ZD6'")
+        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp) VALUES ('ZD6', '0733', 'ZD6 Ausfuhr', 'ZB-4716', 1)",
+                   "INSERT INTO DocumentDetails (IDMain, ParentID, Feldname, Feldinhalt, Typ) VALUES ('ZD6', 'ZD6', '33 Warennummer', '84713000', 0)")
+        glb_Par.ProgrammModule = New DataTable ' the licence's modules as the login reads them: the form's own
+        glb_Par.ProgrammModule.Columns.Add("Modulname") : glb_Par.ProgrammModule.Columns.Add("Grenzdatum") : glb_Par.ProgrammModule.Rows.Add("0733")
+        Dim p As DockPanel = Panel()
+        WinFunctions.OEM_SearchDocument("Dokumentverwaltung", p, Nothing)
+        Dim w As WinDocumentSearch = p.Documents.OfType(Of WinDocumentSearch).Single
+        w.Controls.Find("txtBezugsnummer1", True)(0).Text = "ZB-4716"
+        w.Search_Refresh(False, False)
+        w.Controls.Find("DataGridView1", True).OfType(Of DataGridView).Single.Rows(0).Selected = True
+        w.Call_Fkt(3000, "")
+        Assert.Equal("84713000", p.Documents.OfType(Of WinFormular).Single.Controls.Find("33 Warennummer", True)(0).Text)
+        w.Call_Fkt(3010, "")
+        Dim pdf As New iTextSharp.text.pdf.PdfReader(p.Documents.OfType(Of WinPDF).Single.FullPath)
+        Assert.Contains("(84713000)", Text.Encoding.GetEncoding(1252).GetString(pdf.GetPageContent(1)))
+    End Sub
+
+    <Fact>
+    Public Sub Document0733_SavedAsXmlAndItsDraft_OpenAgainWithTheirValues()
+        Dim p As DockPanel = Panel(), Datei As String = IO.Path.Combine(IO.Path.GetTempPath, "ZD7.xml")
+        WinFunctions.OEM_FormularOpenLocal("0733", p, "", "", True, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False)
+        Eingeben(p.Documents.OfType(Of WinFormular).Single, "7 Bezugsnummer", "ZB-4717")
+        p.Documents.OfType(Of WinFormular).Single.Form_SaveAsXML(Datei) ' 4030 with the file chosen
+        WinFunctions.OEM_DocumentOpenXML(Datei, p, "", False) ' 3006 with the file chosen
+        Assert.Equal("ZB-4717", p.Documents.OfType(Of WinFormular).Last.Controls.Find("7 Bezugsnummer", True)(0).Text)
+        ' The drafts the open forms keep are opened again at the next start (here: in another main window).
+        Dim p2 As DockPanel = Panel()
+        WinFunctions.OEM_DocumentsOpenXML(glb_AutoSaveDir, p2, True)
+        Assert.Equal({"ZB-4717", "ZB-4717"}, p2.Documents.OfType(Of WinFormular).Select(Function(f) f.Controls.Find("7 Bezugsnummer", True)(0).Text))
+    End Sub
+
 End Class

@@ -187,6 +187,30 @@ Partial Public Module ATLAS
             If Dokumente IsNot Nothing Then WinFunctions.OEM_DocumentsMake(Dokumente, Container, CString(ID), DATATYPE.ArrayList, Nothing, glb_Par.UserKennung, Nothing, TryCast(Progress, ToolStripProgressBar), Prot, "")
         Next
     End Sub
+
+    ''' <summary>
+    ''' The AES list's jobs on stored declaration ID (OEM_DocumentsMake): Senden hands it to the server as the assistant does
+    ''' (OEM_SendAMasXML; "" when sent, else why not: its status is one of Sperren, sent already or locked), else it prints
+    ''' its protocol into PATH_DB\AES\Protokoll and returns the file's name.
+    ''' </summary>
+    Public Function AES_AMSendenOderProtokoll(ByVal Senden As Boolean, ByVal ID As String, ByVal LocalHost As Boolean, ByVal Sperren() As Type_FldVal) As String
+        Dim f As GarlaVex.COMFormProps = Load_f(W(1044)), conn As New Type_Conn
+        f.Data_LoadRecord(New Type_RecDefine With {.MaskenName = W(1044), .IDRec = ID, .LocalHost = LocalHost}, Nothing, "")
+        Dim am As DataRow = f.List_Details.Tables(W(1044)).Rows(0), Status As String = CString(am("Zollstatus"))
+        If Senden AndAlso Sperren IsNot Nothing AndAlso CType(Sperren(0).Value, String()).Contains(Status) Then Return "Zollstatus " & Status & " (" & Zollstatus_GetText(Status) & ")"
+        If Senden Then
+            am("Username") = glb_Par.UserKennung
+            Return If(WinFunctions.OEM_SendAMasXML(f.List_Details, DataSet_ToXmlString(f.List_Details, XmlWriteMode.WriteSchema), 0L) = ID, "", "Der Server hat die Anmeldung nicht angenommen.")
+        End If
+        Dim Datei As String = COMDataToServer.AES_GetPDFName(ID) & ".PDF", Pfad As String = IO.Path.Combine(PATH_DB, "AES\Protokoll")
+        Dir_Make(Pfad)
+        Dim Obj As New List(Of Type_PDFObj)
+        Using DB_Open(0, LocalHost, conn)
+            AES_AMProt(conn, f.List_Details, ID, f, IO.Path.Combine(Pfad, Datei), True, Obj, False)
+        End Using
+        Dim pd As New GarlaVex.BrabevexPrintDocument(Obj, 308.7, 217, True, IO.Path.Combine(Pfad, Datei))
+        Return Datei
+    End Function
 #End Region
 
 #Region "Answers of the customs"

@@ -322,24 +322,36 @@ Partial Public Class WinAESAssist
     End Sub
 
     ''' <summary>
-    ''' Builds the page of topic ThemaNr: -1 the search for a declaration and for documents to import,
+    ''' Builds the page of topic ThemaNr: 0 the start page with the search for a declaration and for documents to import,
     ''' else one field per row of the field list of the topic's group (positions: group 12).
     ''' </summary>
     Private Sub LoadThemaMenu(ByVal ThemaNr As Integer, ByVal Aufbauen As Boolean, ByVal Checken As Boolean)
         If Not Aufbauen Then Exit Sub
         RemoveControls()
         Dim y As Integer = yTopField, ti As Integer = 0, lbl As Label = Nothing
-        If ThemaNr < 0 Then
-            lblSearchAM = InsertLabel(Pan, MSG_FILTERBEZUGSNR, 10, y - yAdd)
-            dgvSearchAM = InsertDataGrid(Pan, "SearchAM", FeldNamenSearch, FeldBezSearch, FeldWidSearch, 10, y, 820, 300, ti, dtSearch(), False, False, Color.LightGray, 20)
-            lblDokImport = InsertLabel(Pan, "Dokumente zum Übernehmen", 10, y + 310)
-            dgvDokImport = InsertDataGrid(Pan, "DokImport", FeldNamenDokImport, FeldBezDokImport, FeldWidDokImport, 10, y + 310 + yAdd, 820, 200, ti + 1, dtDokImport(), False, False, Color.LightGray, 20)
-            Exit Sub
-        End If
         Select Case ThemaNr
             Case 0
-                InsertRadioGroup("Ich möchte", {"eine neue Ausfuhranmeldung erstellen", "eine Ausfuhranmeldung bearbeiten", "eine Ausfuhranmeldung kopieren",
-                                                "die Daten eines Formulars übernehmen", "eine ergänzende Anmeldung abgeben", "eine ergänzende Anmeldung (außerhalb) abgeben"}, AMSearchMode, y)
+                ' The choice, then the search fields and lists (RadioButton_CheckedChanged shows those it needs): the declarations
+                ' to edit, copy or supplement, the documents whose data to take over ("SEARCH": filters, no fields of the declaration).
+                y = InsertRadioGroup("Ich möchte", {"eine neue Ausfuhranmeldung erstellen", "eine Ausfuhranmeldung bearbeiten", "eine Ausfuhranmeldung kopieren",
+                                                "die Daten eines Formulars übernehmen", "eine ergänzende Anmeldung abgeben", "eine ergänzende Anmeldung (außerhalb) abgeben"}, AMSearchMode, y).Bottom + 5
+                grpSuche = New GroupBox With {.Text = "Suche", .Left = 10, .Top = y, .Width = 600, .Height = 25 + 3 * yAdd}
+                Pan.Controls.Add(grpSuche)
+                cmbBezugsnummer = InsertComboBox(grpSuche, "Bezugsnummer", "AM.Bezugsnummer", 10, 180, 20, 35, 400, ti, lblBezugsnummer, "SEARCH", Nothing, "", True)
+                cmbEmpfaengerName = InsertComboBox(grpSuche, "Name des Empfängers", "AM.EmpfaengerName", 10, 180, 20 + yAdd, 255, 400, ti, lblEmpfaengerName, "SEARCH", Nothing, "", True)
+                cmbUser = InsertComboBox(grpSuche, "Username", "AM.Username", 10, 180, 20 + 2 * yAdd, 50, 400, ti, lblUser, "SEARCH", Nothing, "", True)
+                cmbFormularname = InsertComboBox(grpSuche, "Formular", "Document.Maskenname", 10, 180, 20, 60, 400, ti, lblFormularname, "SEARCH", Nothing, "", True)
+                cmbDokumentname = InsertComboBox(grpSuche, "Dokumentname", "Document.Satzname", 10, 180, 20 + yAdd, 60, 400, ti, lblDokumentname, "SEARCH", Nothing, "", True)
+                cmbBezugsnummer1 = InsertComboBox(grpSuche, "1. Bezugsnummer", "Document.Bezugsnummer1", 10, 180, 20 + 2 * yAdd, 60, 400, ti, lblBezugsnummer1, "SEARCH", Nothing, "", True)
+                y = grpSuche.Bottom + 5
+                lblSearchAM = InsertLabel(Pan, MSG_FILTERBEZUGSNR, 10, y)
+                dgvSearchAM = InsertDataGrid(Pan, "SearchAM", FeldNamenSearch, FeldBezSearch, FeldWidSearch, 10, y + yAdd, 820, 300, ti, dtSearch(), False, False, Color.LightGray, 20)
+                lblDokImport = InsertLabel(Pan, "Dokumente zum Übernehmen", 10, y)
+                dgvDokImport = InsertDataGrid(Pan, "DokImport", FeldNamenDokImport, FeldBezDokImport, FeldWidDokImport, 10, y + yAdd, 820, 300, ti + 1, dtDokImport(), False, False, Color.LightGray, 20)
+                Dim HasAm As Boolean = {MODE.AM_EDIT, MODE.AM_COPY, MODE.AM_ERG}.Contains(AMSearchMode), HasForm As Boolean = AMSearchMode = MODE.AM_IMPORTFORM
+                For Each c As Control In New Control() {cmbBezugsnummer, lblBezugsnummer, cmbEmpfaengerName, lblEmpfaengerName, cmbUser, lblUser, lblSearchAM, dgvSearchAM} : c.Visible = HasAm : Next
+                For Each c As Control In New Control() {cmbFormularname, lblFormularname, cmbDokumentname, lblDokumentname, cmbBezugsnummer1, lblBezugsnummer1, lblDokImport, dgvDokImport} : c.Visible = HasForm : Next
+                grpSuche.Visible = HasAm Or HasForm
                 Exit Sub
             Case 1
                 y = InsertRadioGroup("Anmelder", {"Der Anmelder ist der Ausführer", "Der Ausführer ist ein anderer"}, AnmelderIstAusfuehrer, y).Bottom + 5
@@ -437,22 +449,22 @@ Partial Public Class WinAESAssist
         Return dgv
     End Function
 
-    ''' <summary>The declarations of the user, filtered by the search texts.</summary>
+    ''' <summary>The declarations, filtered by the search texts given (an empty one filters nothing: its field may be empty).</summary>
     Private Function dtSearch() As DataTable
         Dim wh() As Type_FldVal = Nothing
-        TypeFldVal_Set(wh, "Bezugsnummer", SearchTextBezugsnummer & "%", W(7000), "LIKE")
-        TypeFldVal_Set(wh, "EmpfaengerName", SearchTextEmpfaengername & "%", W(7000), "LIKE")
-        TypeFldVal_Set(wh, "Username", SearchTextUsername & "%", W(7000), "LIKE")
+        If SearchTextBezugsnummer <> "" Then TypeFldVal_Set(wh, "Bezugsnummer", SearchTextBezugsnummer & "%", W(7000), "LIKE")
+        If SearchTextEmpfaengername <> "" Then TypeFldVal_Set(wh, "EmpfaengerName", SearchTextEmpfaengername & "%", W(7000), "LIKE")
+        If SearchTextUsername <> "" Then TypeFldVal_Set(wh, "Username", SearchTextUsername & "%", W(7000), "LIKE")
         dtSearchAM = Table_Select(conn, W(1044), False, Nothing, wh, Nothing, Nothing)
         Return dtSearchAM
     End Function
 
-    ''' <summary>The stored documents that can become a declaration, filtered by form, name and reference.</summary>
+    ''' <summary>The stored documents that can become a declaration, filtered by form, name and reference where given.</summary>
     Private Function dtDokImport() As DataTable
         Dim wh() As Type_FldVal = Nothing
-        TypeFldVal_Set(wh, "Maskenname", ImportFormularname & "%", W(7000), "LIKE")
-        TypeFldVal_Set(wh, "Satzname", ImportDokumentname & "%", W(7000), "LIKE")
-        TypeFldVal_Set(wh, "Bezugsnummer1", ImportBezugsnummer & "%", W(7000), "LIKE")
+        If ImportFormularname <> "" Then TypeFldVal_Set(wh, "Maskenname", ImportFormularname & "%", W(7000), "LIKE")
+        If ImportDokumentname <> "" Then TypeFldVal_Set(wh, "Satzname", ImportDokumentname & "%", W(7000), "LIKE")
+        If ImportBezugsnummer <> "" Then TypeFldVal_Set(wh, "Bezugsnummer1", ImportBezugsnummer & "%", W(7000), "LIKE")
         Return Table_Select(conn, TBL.DOCUMENT, False, Nothing, wh, Nothing, Nothing)
     End Function
 
@@ -517,6 +529,11 @@ Partial Public Class WinAESAssist
     ''' the choices of the pages "Konstellation" and "Art der Überführung" and the total masses follow the data loaded.
     ''' </summary>
     Private Function Load_AM(ByVal ID As String) As Boolean
+        ' From the start page: the declaration chosen in its search (edit, copy, supplement) or the document whose data a new one takes.
+        Dim Wahl As DataGridView = If(AktThema <> 0, Nothing, If(AMSearchMode = MODE.AM_IMPORTFORM, dgvDokImport, If({MODE.AM_EDIT, MODE.AM_COPY, MODE.AM_ERG}.Contains(AMSearchMode), dgvSearchAM, Nothing)))
+        If Wahl IsNot Nothing AndAlso Not Pan.Controls.Contains(Wahl) Then Wahl = Nothing
+        If Wahl IsNot Nothing AndAlso Wahl.SelectedRows.Count <> 1 Then Return False
+        If Wahl IsNot Nothing AndAlso Wahl Is dgvSearchAM Then ID = CString(Wahl.SelectedRows(0).Cells(W(2006)).Value) : MainID = ID
         Dim rd As New Type_RecDefine With {.MaskenName = "AM", .IDRec = If(ID = "", ID_Init(IDS.TEXTSET), ID), .LocalHost = True, .DBHandle = 0} ' "" would select all
         If Not ModeLocalHost Then
             ' An external process: the declaration as it was sent to the server (its XML), found by the process number ID.
@@ -533,6 +550,8 @@ Partial Public Class WinAESAssist
         AMGeladen = f.List_Details IsNot Nothing AndAlso f.List_Details.Tables.Contains("AM") AndAlso f.List_Details.Tables("AM").Rows.Count > 0
         If Not AMGeladen Then Return False
         Festwerte_Load("AM", 0)
+        If Wahl IsNot Nothing AndAlso Wahl Is dgvDokImport Then DokumentUebernehmen(Wahl.SelectedRows(0))
+        Bezugsnummer1 = GetValue("AM", 0, "Bezugsnummer") ' as typing it sets it (node text, names of the forms)
         Konstellation = GetValue("AM", 0, "Konstellation").PadRight(4, "0"c)
         AnmelderIstAusfuehrer = Val(Konstellation(0)) : AnmelderNichtVertreten = Val(Konstellation(1)) : Subunternehmer = Val(Konstellation(2))
         ShowAusfuehrer = AnmelderIstAusfuehrer = 1 : ShowAnmelderVerteter = AnmelderNichtVertreten = 1 : ShowSubunternehmer = Subunternehmer = 1
@@ -543,6 +562,28 @@ Partial Public Class WinAESAssist
         SetzeGesamtSummen()
         Return True
     End Function
+
+    ''' <summary>
+    ''' Takes the fields of document Dok into the new declaration: those its form's import spec (FormularImportSpecPositionen)
+    ''' fills from one field of the declaration or of its first position.
+    ''' </summary>
+    Private Sub DokumentUebernehmen(ByVal Dok As DataGridViewRow)
+        SatzNameImport = CString(Dok.Cells("Satzname").Value)
+        Dim wh() As Type_FldVal = Nothing, sp() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, W(2078), Dok.Cells(W(2006)).Value)
+        TypeFldVal_Set(sp, "Name", CString(Dok.Cells("Maskenname").Value) & "%", W(7000), "LIKE")
+        Dim Werte As DataTable = Table_Select(conn, TBL.DOCUMENTDETAILS, False, Nothing, wh)
+        For Each s As DataRow In Table_Select(connobj, TBL.FORMULARIMPORTSPECPOSITIONEN, False, Nothing, sp).Rows
+            Dim Feld As String = CString(s("Spezifikation")), v() As DataRow = Werte.Select("Feldname = '" & CString(s("FeldNameFormular")).Replace("'", "''") & "'")
+            If v.Length = 0 OrElse CString(v(0)("Feldinhalt")) = "" Then Continue For
+            For Each t As String In {"AM", "AMPositionen"}
+                If Not f.List_Details.Tables(t).Columns.Contains(Feld) Then Continue For
+                If t = "AMPositionen" Then AddWarenPos("Pos. 1", False, -1, False)
+                SetValue(t, 0, Feld, v(0)("Feldinhalt"))
+                Exit For
+            Next
+        Next
+    End Sub
 
     ''' <summary>Asks whether to save; Yes saves (Send_AM(-1)), Cancel when saving failed.</summary>
     Private Function NochSpeichern() As MsgBoxResult

@@ -24,7 +24,7 @@ Partial Public Class WinFormular
         FIELD_SHOW = 0
         FIELD_NEW = 1
     End Enum
-    ''' <summary>COMFormProps.DrawMode bits: 1 the field contents, 2 the form's boxes, lines and texts.</summary>
+    ''' <summary>COMFormProps.DrawMode bits: 1 the form's boxes, lines and texts, 2 the field contents (BrabevexPrintDocument).</summary>
     Private Enum E_FormDrawMode
         DRAW = 2
     End Enum
@@ -64,6 +64,7 @@ Partial Public Class WinFormular
                 End If
                 Form_SetFieldMode(False) : ControlMenuItemsStatus()
             Case FKT.FORMULAR_SPEICHERNALSXML : Form_SaveAsXML("")
+            Case FKT.FORMULAR_DRUCKEN : Formular_Drucken()
             Case FKT.FORMULAR_FELDERLEEREN, FKT.FORMULAR_ALLEFELDERLEEREN : Form_Clear(Me, FktID = FKT.FORMULAR_ALLEFELDERLEEREN)
             Case FKT.RESSOURCE_ALLENTRIES : Call_GetValidCodeField(True, Nothing)
             Case FKT.RESSOURCE_VALIDCODES
@@ -154,6 +155,14 @@ Partial Public Class WinFormular
         F.ZuSpeichern = False
         Formular_Neu()
         ShowAllRecords()
+    End Sub
+
+    ''' <summary>Prints the shown document into a PDF (temporary folder) and shows it with the documents of its reference number.</summary>
+    Private Sub Formular_Drucken()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "Formulare"), Datei As String = FileName_FromID(F.FrmName & " " & CString(F.RecDef(F.RecPtr).IDRec)) & ".PDF"
+        Dir_Make(Dir)
+        Dim pd As New BrabevexPrintDocument(F, True, True, IO.Path.Combine(Dir, Datei))
+        OEM_DisplayPDF(Dir, Datei, _Container, TabText, Bezugsnummer)
     End Sub
 
     ''' <summary>Writes the draft of the shown records: to Path as XML, or to the database under AutoSaveNr.</summary>

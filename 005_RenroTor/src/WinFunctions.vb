@@ -322,11 +322,12 @@ Public Module WinFunctions
             .DBHandle_Daten = 0, .LocalHost_Daten = True, .DBType_Daten = glb_connform.DBType, .DocType = DATATYPE.FORMULAR_NORMAL, .IDType = IDS.TEXTSET}
     End Function
 
-    ''' <summary>Opens a new (empty) document of the form in the container.</summary>
+    ''' <summary>Opens a new (empty) document of the form in the container; with XMLPath it takes the data of that XML file.</summary>
     Public Sub OEM_FormularOpenLocal(ByVal FormName As String, ByVal Container As Object, ByVal DokumentName As String, ByVal Bezugsnummer As String,
-                                     ByVal LocalHost As Boolean, ByVal FirmenNr As String, ByVal User As String, ByVal Progress As ToolStripItem, ByVal ModeContentPanel As Boolean)
+                                     ByVal LocalHost As Boolean, ByVal FirmenNr As String, ByVal User As String, ByVal Progress As ToolStripItem, ByVal ModeContentPanel As Boolean,
+                                     Optional ByVal XMLPath As String = "")
         Dim fd As Type_FormDefine = FormDefine(FormName)
-        fd.FirmenNr = FirmenNr : fd.User = User : fd.LocalHost_Daten = LocalHost
+        fd.FirmenNr = FirmenNr : fd.User = User : fd.LocalHost_Daten = LocalHost : fd.XMLPath = XMLPath
         OEM_DocumentOpen(FormName, Nothing, fd, Nothing, Container, Bezugsnummer, DATATYPE.FORMULAR_NORMAL, DokumentName, Progress, ModeContentPanel)
     End Sub
 
@@ -342,6 +343,7 @@ Public Module WinFunctions
         If f Is Nothing Then Exit Sub
         Dim w As New WinFormular With {.F = f, ._Container = Container, .Bezugsnummer = Bezugsnummer, .ModeContentPanel = ModeContentPanel}
         ShowDoc(w, If(CString(DokumentName) = "", FormName, FormName & " - " & DokumentName), Container)
+        If DocType = DATATYPE.FORMULAR_PRINT Then w.Call_Fkt(FKT.FORMULAR_DRUCKEN, "") : w.Close()
     End Sub
 
     ''' <summary>Opens each document of the list (see the module summary); the protocol gets one entry per document.</summary>
@@ -359,8 +361,13 @@ Public Module WinFunctions
                 Dim fd As Type_FormDefine = FormDefine(Feld(0))
                 If FirmenNr IsNot Nothing Then fd.FirmenNr = FirmenNr
                 If User IsNot Nothing Then fd.User = User
-                If IsNumeric(Feld(2)) Then fd.DBHandle_Daten = CInt(Feld(2)) : fd.LocalHost_Daten = (Feld(3) = "1") : fd.DBType_Daten = CInteger(Feld(4))
-                OEM_DocumentOpen(Feld(0), If(Feld(1) = "", Nothing, CObj(Feld(1))), fd, Nothing, Container, Bezugsnummer, Modus, Feld(11), Nothing, False)
+                If IsNumeric(Feld(5)) Then fd.DBHandle_Daten = CInt(Feld(5)) : fd.LocalHost_Daten = (Feld(6) = "1") : fd.DBType_Daten = CInteger(Feld(7))
+                If Modus = DATATYPE.SEND Or Modus = DATATYPE.Status_Liste Then ' declarations (the AES list): sent to the server, or their protocol made (Message: its file)
+                    p.Message = ATLAS.AES_AMSendenOderProtokoll(Modus = DATATYPE.SEND, Feld(1), Feld(6) = "1", StatusFldVal)
+                    p.Ok = Modus <> DATATYPE.SEND OrElse p.Message = "" : ok = ok And p.Ok
+                Else
+                    OEM_DocumentOpen(Feld(0), If(Feld(1) = "", Nothing, CObj(Feld(1))), fd, Nothing, Container, Bezugsnummer, Modus, Feld(11), Nothing, False)
+                End If
             Catch ex As Exception
                 p.Ok = False : p.Message = ex.Message : ok = False
             End Try
@@ -371,7 +378,7 @@ Public Module WinFunctions
         Return ok
     End Function
 
-    ''' <summary>Opens the documents of the list for printing from their windows.</summary>
+    ''' <summary>Prints each document of the list into a PDF (shown) through its form window.</summary>
     Public Sub OEM_DocumentsPrint(ByVal Liste As ArrayList, ByVal Container As Object)
         OEM_DocumentsMake(Liste, Container, "", DATATYPE.FORMULAR_PRINT, Nothing, Nothing, Nothing, Nothing, Nothing, "")
     End Sub
@@ -384,7 +391,7 @@ Public Module WinFunctions
             Dim s As String = CString(e), conn As New Type_Conn, wh() As Type_FldVal = Nothing, whd() As Type_FldVal = Nothing
             TypeFldVal_Set(wh, W(2006), ExtractItem(1, s, ";", True))
             TypeFldVal_Set(whd, W(2078), ExtractItem(1, s, ";", True))
-            Using DB_Open(CInteger(ExtractItem(2, s, ";", True)), ExtractItem(3, s, ";", True) <> "0", conn)
+            Using DB_Open(CInteger(ExtractItem(5, s, ";", True)), ExtractItem(6, s, ";", True) <> "0", conn) ' the data's database (2 and 3: the forms')
                 If TblName = "Document" Then Table_RecDelete(conn, "DocumentDetails", whd)
                 Table_RecDelete(conn, TblName, wh)
             End Using
@@ -465,9 +472,9 @@ Public Module WinFunctions
     ''' <summary>Opens the autosaved documents (XML, header table PriraLioHeader) of a folder again.</summary>
     Public Sub OEM_DocumentsOpenXML(ByVal Dir As String, ByVal Container As Object, ByVal Lokal As Boolean)
         If Not IO.Directory.Exists(Dir) Then Exit Sub
-        For Each f As String In IO.Directory.GetFiles(Dir, "*.XML")
+        For Each f As String In IO.Directory.GetFiles(Dir, "*.XML").OrderBy(Function(x) x)
             Dim n As String = XMLFormName(f)
-            If n <> "" Then OEM_FormularOpenLocal(n, Container, "", "", Lokal, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False)
+            If n <> "" Then OEM_FormularOpenLocal(n, Container, "", "", Lokal, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False, f)
         Next
     End Sub
 
@@ -483,7 +490,7 @@ Public Module WinFunctions
         If n = "" Then ShowMessage("Die Datei enthält kein Formular.") : Exit Sub
         Dir_Make(glb_AutoSaveDir)
         IO.File.Copy(File, IO.Path.Combine(glb_AutoSaveDir, n & " " & (OEM_FormularCount(Container, n) + 1).ToString & ".XML"), True)
-        OEM_FormularOpenLocal(n, Container, "", Bezugsnummer, True, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, ModeContentPanel)
+        OEM_FormularOpenLocal(n, Container, "", Bezugsnummer, True, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, ModeContentPanel, File)
     End Sub
 
     Private Function XMLFormName(ByVal File As String) As String

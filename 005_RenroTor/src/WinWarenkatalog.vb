@@ -101,7 +101,7 @@ Public Class WinWarenKatalog
     ''' </summary>
     Private Sub DeleteWBezSOVA()
         For Each r As DataGridViewRow In dgvWBez.SelectedRows
-            dgvWBez.Rows.Remove(r)
+            dtwbez.Rows.Remove(CType(r.DataBoundItem, DataRowView).Row) ' out of the bound table (CheckWBez pairs grid row i with table row i)
         Next
     End Sub
 

@@ -112,6 +112,11 @@ Public Module Program
         code = Regex.Replace(code, "\(\s*MAX\s*\)", "(2147483647)", IC)
         Dim m = Regex.Match(code, "^(\s*SELECT\s+(DISTINCT\s+)?)TOP\s*\(?\s*(\d+)\s*\)?", IC)
         If m.Success Then code = m.Groups(1).Value & code.Substring(m.Length) & " LIMIT " & m.Groups(3).Value
+        ' Access column types in DDL (the program's schema upgrade writes them): TEXT(n), MEMO, LONG, DOUBLE, DATE after a column name.
+        If Regex.IsMatch(code, "^\s*(CREATE|ALTER)\s+TABLE\b", IC) Then
+            code = Regex.Replace(code, "(?<=[\w\]]\s+)TEXT\s*\((\d+)\)", "NVARCHAR($1)", IC)
+            code = Regex.Replace(code, "(?<=[\w\]]\s+)(MEMO|LONG|DOUBLE|DATE)\b", Function(x) New Dictionary(Of String, String) From {{"MEMO", "NTEXT"}, {"LONG", "INTEGER"}, {"DOUBLE", "FLOAT"}, {"DATE", "DATETIME"}}(x.Value.ToUpperInvariant()), IC)
+        End If
         m = Regex.Match(code, "^\s*EXEC(UTE)?\s+sp_rename\s+\x01(\d+)\x02\s*,\s*\x01(\d+)\x02\s*$", IC)
         If m.Success Then code = "ALTER TABLE " & Ident(lits(CInt(m.Groups(2).Value))) & " RENAME TO " & Ident(lits(CInt(m.Groups(3).Value)))
         Return Regex.Replace(code, "\x01(\d+)\x02", Function(x) Literal(lits(CInt(x.Groups(1).Value))))

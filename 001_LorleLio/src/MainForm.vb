@@ -110,7 +110,7 @@ Public Class MainForm
                         If WB <> "" Then
                             Dim FVWHERE() As Type_FldVal = Nothing
                             ' Each update targets exactly one row, by its W(2006) value.
-                            TypeFldVal_Set(FVWHERE, W(2006), CString(dtDokumente.Rows(x).Item(W(2006))), W(7001))
+                            TypeFldVal_Set(FVWHERE, W(2006), CString(dtDokumente.Rows(x).Item(W(2006))), W(7000))
                             Dim FVSET() As Type_FldVal = Nothing
                             TypeFldVal_Set(FVSET, "Warenbezeichnung", WB)
                             Table_RecUpdate(conn, TBL.Tabelle1045_Warenbezeichnungen, FVSET, FVWHERE)
@@ -393,7 +393,7 @@ Public Class MainForm
         ' the client executable.
         If glb_Par.ProgrammStatus = 0 Then
             AppStartUpPath = Application.StartupPath
-            Dim AppVersion As String = File_GetInfo(IO.Path.Combine(AppStartUpPath, "lorlelio.exe"), 0)
+            Dim AppVersion As String = File_GetInfo(IO.Path.Combine(AppStartUpPath, "LorleLio.exe"), 0)
             Update_CodeTabellenUndFormulare(AppVersion, glb_Par.Firmen_Nummer)
             Update_LoginExe(AppVersion)
         End If

@@ -760,7 +760,8 @@ Public Class frmLogIn
         Do
             _line = e.ReadLine
             If _line <> Nothing Then
-                vErg = Decrypt(_line, "CRYPTO_KEY_PLACEHOLDER")
+                ' A line that does not decrypt is no entry of the key, so the checks below refuse the key.
+                Try : vErg = Decrypt(_line, "CRYPTO_KEY_PLACEHOLDER") : Catch ex As Exception : vErg = "" : End Try
                 Dim col As String, InhVersionsNummer As String = ""
                 col = ExtractItem(1, vErg, "=")
                 Select Case ExtractItem(0, vErg, "=").ToUpper

@@ -224,12 +224,19 @@ Public Class main
 								  {"Expando1", "Externen Vorgang öffnen", 106, 259}, _
 								  {"Expando2", "Formularverwaltung", 3, 323}, _
 								  {"Expando2", "Dokumentverwaltung", 4, 223}, _
+								  {"Expando2", "Explorer", 1, 223}, _
+								  {"Expando2", "Textbausteine", 10, 323}, _
 								  {"Expando2", "Programmende", 6, 25}, _
 								  {"Expando3", "Eingang", 3002, 116}, _
 								  {"Expando3", "Versendung", 3000, 117}, _
 								  {"Expando3", "Anmeldung", 3001, 269}, _
 								  {"Expando4", "Sanktionslistenprüfung", 5000, 90}, _
 								  {"Expando5", "Warenkatalog 2009", 11, 78}, _
+								  {"Expando5", "Warenbezeichnungen", 17, 78}, _
+								  {"Expando5", "Beteiligte", 14, 78}, _
+								  {"Expando5", "Empfänger", 15, 78}, _
+								  {"Expando5", "Artikel", 16, 78}, _
+								  {"Expando5", "Ausgangszollstellen", 12, 259}, _
 								  {"Expando6", "Administration", 1010, 603}, _
 								  {"Expando7", "Kunden", 2000, 300}, _
 								  {"Expando7", "Interessenten", 2001, 300}, _
@@ -242,7 +249,7 @@ Public Class main
 								  {"Expando7", "Codelisten verwalten", 2104, 302}, _
 								  {"Expando7", "Messenger", 2105, 302}}
 		' Length counts every cell of the two-dimensional table, so dividing by the four columns
-		' gives the row count. With 22 rows that is 88 / 4 = 22, so rows 0 to 21. A fifth column
+		' gives the row count. With 29 rows that is 116 / 4 = 29, so rows 0 to 28. A fifth column
 		' would require changing the divisor.
 		For i As Integer = 0 To arrLinks.Length / 4 - 1
 			Dim Group As String = arrLinks(i, 0).ToString

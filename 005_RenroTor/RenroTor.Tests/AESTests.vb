@@ -2,7 +2,7 @@
 Public Class AESTests
     Implements IDisposable
 
-    Private Shared Meldungen As New List(Of String), Fehler As New List(Of Exception), Panel As WeifenLuo.WinFormsUI.DockPanel, Antwort As String
+    Private Shared Meldungen As New List(Of String), Fehler As New List(Of Exception), Panel As WeifenLuo.WinFormsUI.DockPanel, Antwort As String, Eingabe As String
     Private ReadOnly Bezug As String = "T9-" & Guid.NewGuid.ToString("N").Substring(0, 10)
 
     Public Sub New()
@@ -24,7 +24,7 @@ Public Class AESTests
         frm.Show()
     End Sub
 
-    ''' <summary>Answers each modal dialog with Antwort (or closes it) and keeps its text: the code's messages are MsgBoxes.</summary>
+    ''' <summary>Answers each modal dialog with Antwort (or closes it) and keeps its text: the code's messages are MsgBoxes (an InputBox gets Eingabe).</summary>
     Private Shared Sub Antworten(ByVal s As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
             Dim m = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) ' Mono's MessageBox
@@ -88,6 +88,26 @@ Public Class AESTests
     Private Shared Function Fehlerliste(ByVal w As WinAESAssist) As IEnumerable(Of String)
         Return CType(Feld(w, "dtFehler"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Feldname")) & ": " & CStr(r("Fehlerbeschreibung")))
     End Function
+
+    ''' <summary>The list of the declarations as menu 110 opens it, once it has taken the status from the server, filtered by Bezug.</summary>
+    Private Function Liste() As WinAESList
+        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
+        Dim l = Panel.Documents.OfType(Of WinAESList).Last
+        Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
+        Do While bw.IsBusy : Application.DoEvents() : Loop
+        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
+        l.SetAESLists(-1)
+        Return l
+    End Function
+
+    ''' <summary>Clicks tab Tab of list l and marks the rows Zeilen of its grid.</summary>
+    Private Shared Sub Markieren(ByVal l As WinAESList, ByVal Tab As Integer, ByVal Grid As String, ByVal ParamArray Zeilen() As Integer)
+        Dim tc = CType(Feld(l, "TabControl1"), TabControl), g = CType(Feld(l, Grid), DataGridView)
+        tc.SelectedIndex = Tab
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tc, {EventArgs.Empty})
+        g.ClearSelection()
+        For Each z In Zeilen : g.Rows(z).Selected = True : Next
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each d In Panel.Documents : d.Close() : Next
@@ -160,13 +180,8 @@ Public Class AESTests
         Ausfuellen(b)
         Daten(b).Tables("AM").Rows(0)("EmpfaengerName") = "Zenit Ltd."
         b.Call_Fkt(60007, "")
-        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
-        Dim l = Panel.Documents.OfType(Of WinAESList).Last
-        Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
-        Do While bw.IsBusy : Application.DoEvents() : Loop
+        Dim l = Liste()
         Dim Zeilen = Function(g As String) CType(Feld(l, g), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("EmpfaengerName").Value)).ToList
-        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
-        l.SetAESLists(-1)
         ' The sent one has the status "01" from the server (the list's download at its start), the other is not sent.
         Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListInBearbeitung"))
         Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListHistorie"))
@@ -233,71 +248,29 @@ Public Class AESTests
         ds = Daten(Start(3, "Maskenname", "0733", "Satzname", Bezug))
         Assert.Equal({"", Bezug, "US", "84713000"}, {CString(ds.Tables("AM").Rows(0)("ID")), CString(ds.Tables("AM").Rows(0)("Bezugsnummer")), CString(ds.Tables("AM").Rows(0)("Bestimmungsland")), CString(ds.Tables("AMPositionen").Rows(0)("Warennummer"))})
     End Sub
-    Private Shared Eingabe As String = "Falsche Menge"
-    <Fact>
-    Public Sub Z_Explore()
-        Dim Versuch = Sub(n As String, act As Action)
-                          Meldungen.Clear() : Fehler.Clear()
-                          Try
-                              act()
 
-                              Console.WriteLine("### " & n & " OK; msgs=" & String.Join(" | ", Meldungen) & " errs=" & String.Join(" || ", Fehler.Select(Function(x) x.ToString.Split(CChar(vbLf)).Take(14).Aggregate(Function(p, q) p & q))))
-                          Catch ex As Exception
-                              Console.WriteLine("### " & n & " EXC " & ex.ToString.Substring(0, Math.Min(3000, ex.ToString.Length)) & " msgs=" & String.Join(" | ", Meldungen))
-                          End Try
-                      End Sub
-        Dim a = Neu() : Ausfuellen(a) : a.Call_Fkt(60006, "")
-        Dim b = Neu() : Ausfuellen(b) : b.Call_Fkt(60007, "")
-        Dim c = Neu() : Ausfuellen(c) : c.Call_Fkt(60007, "")
-        For Each fk In {60400, 60401, 60402, 60403, 60404, 60405, 60406}
-            Dim k = fk
-            Versuch("assist " & k, Sub() a.Call_Fkt(k, ""))
-        Next
-        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
-        Dim l = Panel.Documents.OfType(Of WinAESList).Last
-        Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
-        Do While bw.IsBusy : Application.DoEvents() : Loop
-        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
-        l.SetAESLists(-1)
-        Dim tc = CType(Feld(l, "TabControl1"), TabControl)
-        Dim Wahl = Sub(tab As Integer, grid As String, n As Integer)
-                       tc.SelectedIndex = tab
-                       GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tc, {EventArgs.Empty})
-                       Dim g = CType(Feld(l, grid), DataGridView)
-                       g.ClearSelection()
-                       For i = 0 To Math.Min(n, g.Rows.Count) - 1 : g.Rows(i).Selected = True : Next
-                       Console.WriteLine("  grid " & grid & " rows=" & g.Rows.Count & " sel=" & g.SelectedRows.Count)
-                   End Sub
+    <Fact>
+    Public Sub Liste_StorniertUndLoescht()
+        Dim a = Neu()
+        Ausfuellen(a)
+        a.Call_Fkt(60006, "")
+        Dim b = Neu()
+        Ausfuellen(b)
+        b.Call_Fkt(60007, "")
+        Dim IDa As String = CStr(Daten(a).Tables("AM").Rows(0)("ID")), IDb As String = CStr(Daten(b).Tables("AM").Rows(0)("ID"))
+        Dim l = Liste()
+        ' "Stornieren" (3508) asks for the reason and marks the sent one cancelled, on the server and here.
+        Markieren(l, 0, "dgvAESListInBearbeitung", 0)
+        Antwort = "OK" : Eingabe = "Falsche Menge"
+        l.Call_Fkt(3508)
+        Assert.Equal({"07", "Falsche Menge"}, {CString(Db(False, "AES", "ID", IDa).Rows(0)("Zollstatus")), CString(Db(False, "AES", "ID", IDa).Rows(0)("Stornierungsgrund"))})
+        Assert.Equal("07", CString(Db(True, "AM", "ID", IDa).Rows(0)("Zollstatus")))
+        ' "Löschen" (3505) of the unsent one after the question.
+        Markieren(l, 3, "dgvAESListUnversendet", 0)
         Antwort = "Yes"
-        For Each fk In {3500, 3507, 3521, 3522, 3523, 3524, 3506, 3509}
-            Dim k = fk
-            Wahl(4, "dgvAESListHistorie", 1)
-            Versuch("list " & k, Sub() l.Call_Fkt(k))
-        Next
-        Wahl(3, "dgvAESListUnversendet", 2)
-        Versuch("merge 3555", Sub() l.Call_Fkt(3555))
-        Console.WriteLine("  AM rows now: " & Db(True, "AM", "Bezugsnummer", Bezug).Rows.Count)
-        Wahl(3, "dgvAESListUnversendet", 1)
-        Dim pr As New List(Of Type_SaveProt), sv() As Type_FldVal = Nothing
-        TypeFldVal_Set(sv, "Zollstatus", glb_StatusValsSperren)
-        Dim lst = GetSelectedItemIDs(Nothing, "AM", True, CType(Feld(l, "dgvAESListUnversendet"), DataGridView), "ID", "", "", "", True)
-        Console.WriteLine("LIST: " & String.Join("|", lst.Cast(Of String)))
-        WinFunctions.OEM_DocumentsMake(lst, Panel, "", DATATYPE.SEND, Nothing, Nothing, sv, Nothing, pr, "Senden")
-        Console.WriteLine("PROT: " & String.Join("|", pr.Select(Function(x) x.ID & "/" & x.Ok & "/" & x.Message)))
-        Versuch("send 3503", Sub() l.Call_Fkt(3503))
-        Console.WriteLine("  server rows now: " & Db(False, "AES", "Bezugsnummer", Bezug).Rows.Count)
-        Wahl(4, "dgvAESListHistorie", 1)
-        Antwort = "OK"
-        Versuch("storno 3508", Sub() l.Call_Fkt(3508))
-        Console.WriteLine("  server status: " & String.Join(",", Db(False, "AES", "Bezugsnummer", Bezug).Rows.Cast(Of DataRow).Select(Function(r) CString(r("Zollstatus")) & "/" & CString(r("Stornierungsgrund")))))
-        Antwort = "Yes"
-        Versuch("reset 3511", Sub() l.Call_Fkt(3511))
-        Console.WriteLine("  bez text: '" & CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text & "'")
-        l.SetAESLists(-1)
-        CType(Feld(l, "cmbBezugsnummer"), ComboBox).Text = Bezug
-        l.SetAESLists(-1)
-        Wahl(3, "dgvAESListUnversendet", 1)
-        Versuch("delete 3505", Sub() l.Call_Fkt(3505))
-        Console.WriteLine("  AM rows now: " & Db(True, "AM", "Bezugsnummer", Bezug).Rows.Count)
+        l.Call_Fkt(3505)
+        Assert.Contains("Löschbestätigung" & vbLf & "1 Datensätze löschen, sind Sie sicher ?", Meldungen)
+        Assert.Empty(Db(True, "AM", "ID", IDb).Rows)
+        Assert.Equal(1, Db(True, "AM", "ID", IDa).Rows.Count)
     End Sub
 End Class

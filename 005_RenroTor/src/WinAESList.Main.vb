@@ -60,6 +60,7 @@ Partial Public Class WinAESList
                 For Each Tbl As String In New String() {"AMPositionen", "AMPositionenPackstuecke", "AMPositionenUnterlagen", "AMPositionenVorpapier", "AMPositionenContainer"}
                     Dim v() As Type_FldVal = Nothing, wh() As Type_FldVal = Nothing
                     TypeFldVal_Set(v, W(2078), IDsEmpfaenger(0))
+                    If Tbl = "AMPositionen" Then TypeFldVal_Set(v, W(2065), IDsEmpfaenger(0)) ' their parent is the declaration
                     TypeFldVal_Set(wh, W(2078), IDsEmpfaenger(i))
                     Table_RecUpdate(conn, Tbl, v, wh)
                 Next

@@ -40,3 +40,8 @@ ALTER TABLE Warenbezeichnungen ADD ParentID NVARCHAR(34);
 ALTER TABLE Warenbezeichnungen ADD Position INTEGER;
 -- The user's own descriptions of commodity codes; the invoice import prefers them to the catalogue's (OBJECTS).
 CREATE TABLE Warenbezeichnung (Code NVARCHAR(11), IDMasseinheit INTEGER, Bezeichnung NTEXT);
+-- What the schema upgrade (upd.ini beside the program) checks: AM with NachweiseSendenAn is of the current layout and is kept; DatenLesen gets its Firmennummer there.
+ALTER TABLE AM ADD NachweiseSendenAn NVARCHAR(255);
+CREATE TABLE DatenLesen (ID INTEGER PRIMARY KEY AUTOINCREMENT);
+-- The run messages of the data imports (Service_SaveMessage).
+CREATE TABLE ServiceMeldungen (ID INTEGER PRIMARY KEY, IDService INTEGER, IDGruppe NVARCHAR(30), Titel NVARCHAR(60), Meldung NTEXT, Zeit DATETIME);

@@ -1,0 +1,187 @@
+Imports WeifenLuo.WinFormsUI
+Imports XPExplorerBar
+
+' Issues 4 and 8: the main window behind the login, on the stand-ins.
+Public Class MainFormTests
+
+    Private Shared Sub Warten(ByVal bis As Func(Of Boolean), Optional ByVal ms As Integer = 5000)
+        Dim t As Date = Now.AddMilliseconds(ms)
+        Do While Not bis() AndAlso Now < t
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    <Fact>
+    Public Sub MainForm_BehindTheLogin_ShowsDockPanelMenuStatusTimeAndHauptmenue()
+        Einloggen("AESEASY")
+        Antworten("Yes")
+        Dim mf As LorleLio.MainForm = Hauptfenster()
+        mf.Show()
+        Warten(Function() mf.mnu.Function_GetToolStripItem(WIN_MENU_INFO.ZeitStatus).Text.Contains("Server-Zeit:"))
+        Assert.Equal(Type_PROGRAMM_MODE.AESULTRA, glb_Par.ProgrammMode)
+        Assert.Same(mf, mf.frmMDI.FindForm)
+        Assert.IsType(Of ToolStripProgressBar)(mf.mnu.Function_GetToolStripItem(WIN_MENU_FUNCTION.MeldeCenter))
+        Assert.Equal("sybeLix GmbH Server-Zeit: " & glb_Par.Systemzeit.ToString, mf.mnu.Function_GetToolStripItem(WIN_MENU_INFO.ZeitStatus).Text)
+        Assert.Same(mf, mf.frmExpand.MdiParent)
+        Assert.Equal(DockState.DockLeft, mf.frmExpand.ShowHint)
+        Assert.Equal("Hauptmenü", mf.frmExpand.Text)
+        mf.Close()
+        Assert.True(mf.IsDisposed)
+    End Sub
+
+    Private Shared Sub Klick(ByVal t As TaskItem)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub Hauptmenue_EachLinkOpensItsWindowInTheDockPanel()
+        Einloggen("AESNORMAL", "VERWALTUNG", "COMPLIANCE", "VERSENDUNG", "EINGANG")
+        Antworten("Cancel") ' input boxes and selections cancelled; "Programmende" too, which keeps the window
+        Dim mf As LorleLio.MainForm = Hauptfenster()
+        mf.Show()
+        Dim Geoeffnet As New List(Of String)
+        For Each t As TaskItem In Alle(mf.frmExpand).OfType(Of TaskItem).ToList
+            Dim vorher As DockContent() = mf.frmMDI.Documents, m As Integer = Meldungen.Count
+            Klick(t)
+            Geoeffnet.Add(t.Tag & " " & String.Join(",", mf.frmMDI.Documents.Except(vorher).Take(1).Select(Function(d) d.GetType.Name & " " & d.Text).Concat(Meldungen.Skip(m).Take(1))))
+        Next
+        Assert.Equal({"1 WINExplorer Explorer", "3 WinDocumentSearch Formularverwaltung", "4 WinDocumentSearch Dokumentverwaltung", "6 MessageBoxForm: PriraLio 6.0 jetzt beenden" & vbCrLf & "Sind Sie sicher ?",
+                      "10 WinFormular Textbausteine", "11 WinWarenKatalog Warenkatalog 2009", "12 WinDialog: Auswahl", "14 WinFormular AESBeteiligte", "15 WinFormular AESEmpfaenger", "16 WinFormular AESArtikel",
+                      "17 WinFormular Warenbezeichnungen", "100 WinAESList Ausfuhranmeldungen", "105 WinAESAssist Anmeldungsassistent", "1010 WinQuery Datenbank-Konfiguration",
+                      "2000 SYRIROKundensuche Kundenverwaltung", "2001 SYRIROKundensuche Interessenten", "2002 SYRIROTermine Termine", "2003 FAWSQLAbfragen Abfragen",
+                      "2100 WinQuery Aktuelle Demos", "2101 WinAESList Ausfuhranmeldungen", "2102 ", "2103 Form: E-Mail-Adresse eingeben", "2104 SYRIROCodelisten Codelisten-Verwaltung", "2105 ",
+                      "3000 WinQuery INTRASTAT (Versendung)", "3001 WinQuery INTRASTAT (Meldungen)", "3002 WinQuery INTRASTAT (Eingang)", "5000 WinCompliance Sanktionslistenprüfung"},
+                     Geoeffnet.OrderBy(Function(x) CInt(x.Split(" "c)(0))))
+        Assert.False(mf.IsDisposed)
+        ' The external process: only in the administrator's mode, for the number entered.
+        glb_Par.ProgrammMode = ProgrammModeEnum.Admin
+        Antworten("Ok", "4711")
+        Using p As New LorleLio.main(False)
+            Klick(Alle(p).OfType(Of TaskItem).Single(Function(t) CInt(t.Tag) = 106))
+        End Using
+        Assert.Equal("Externer Vorgang 4711", mf.frmMDI.ActiveDocument.Text)
+        Antworten("No")
+        For Each c As Form In mf.MdiChildren.Where(Function(x) x IsNot mf.frmExpand)
+            c.Close()
+        Next
+        Antworten("Yes")
+        mf.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Hauptmenue_ShowsGroupsAndLinksOnlyUnderTheirLicences()
+        Einloggen("AESNORMAL", "VERSENDUNG")
+        Using p As New LorleLio.main(False)
+            p.Show()
+            Assert.Equal({"ATLAS Ausfuhr", "Formularwesen", "INTRASTAT", "Stammdaten", "Service"}, Alle(p).OfType(Of Expando).Where(Function(x) x.Visible).Select(Function(x) x.Text))
+            Dim Links = Alle(p).OfType(Of TaskItem).Select(Function(t) CInt(t.Tag))
+            Assert.Contains(3000, Links)
+            Assert.DoesNotContain(3002, Links)
+            Assert.DoesNotContain(106, Links)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Closing_AsksFirst_SavesLayoutAndPosition_AndTheNextStartRestoresThem()
+        Einloggen("AESNORMAL")
+        IO.File.Delete(PATH_DB & "\" & WINModuleGlobals.GetCurrentUser() & glb_Par.LizenzNummer) ' no layout saved yet
+        Dim mf As LorleLio.MainForm = Hauptfenster()
+        mf.Show()
+        mf.WindowState = FormWindowState.Normal
+        Dim Lage As New Drawing.Rectangle(New Random().Next(10, 100), 40, 800, 600)
+        mf.Bounds = Lage
+        For Each a As String In {"Cancel", "No"}
+            Antworten(a)
+            mf.Close()
+            Assert.False(mf.IsDisposed)
+        Next
+        Antworten("Yes")
+        mf.Close()
+        Assert.Equal(3, Meldungen.Count)
+        Dim Layout As XElement = XElement.Load(glb_UserIDName)
+        Dim Pane As XElement = Layout.<Content>.Single(Function(c) c.@PersistString = "LorleLio.main")
+        Assert.Equal("DockLeft", Pane.@DockState)
+        Pane.@DockState = "DockRight" ' as if the pane had been docked right
+        Layout.Save(glb_UserIDName)
+        mf = Hauptfenster()
+        mf.Show()
+        Application.DoEvents()
+        Assert.Equal(Lage, mf.Bounds)
+        Assert.True(mf.frmExpand.Left > 0)
+        mf.Close()
+        IO.File.Delete(glb_UserIDName)
+    End Sub
+
+    Private Shared Function Zeilen(ByVal conn As Type_Conn, ByVal Tabelle As String, ByVal Feld As String, ByVal Wert As String) As DataRow()
+        Dim wh() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, Feld, Wert)
+        Dim dt As DataTable = Table_Select(conn, Tabelle, False, Nothing, wh)
+        Return If(dt Is Nothing, {}, dt.Rows.Cast(Of DataRow).ToArray)
+    End Function
+
+    ''' <summary>The goods of the declaration the import made from invoice Nr, as "code=description".</summary>
+    Private Shared Function Waren(ByVal Nr As String) As String()
+        Dim conn As New Type_Conn
+        Using DB_Open(0, True, conn)
+            Return Zeilen(conn, "AM", "Bezugsnummer", Nr).SelectMany(Function(am) Zeilen(conn, "Warenbezeichnungen", "IDMain", CString(am("ID")))).
+                Select(Function(w) CString(w("Warennummer")) & "=" & CString(w("Warenbezeichnung"))).OrderBy(Function(x) x).ToArray
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub InvoiceFilesInTheImportFolder_BecomeDeclarationsWhoseGoodsGetTheirDescriptions()
+        Einloggen("AESNORMAL")
+        Antworten("Yes")
+        Dim Ordner As String = IO.Path.Combine(IO.Path.GetTempPath, "Rechnungen" & Now.Ticks), Nr As String = "RE" & Now.Ticks Mod 100000000
+        Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing, v() As Type_FldVal = Nothing, eigene() As Type_FldVal = Nothing
+        TypeFldVal_Set(wh, "VorgangsID", "IMPORT_AM")
+        TypeFldVal_Set(v, "Schema", Ordner & "/*.csv") ' the import folder as the user set it
+        TypeFldVal_Set(eigene, "Code", "01012100") : TypeFldVal_Set(eigene, "Bezeichnung", "Zuchtpferde (eigene)")
+        Dim Schema As String
+        Using DB_Open(0, True, conn)
+            Schema = CString(Zeilen(conn, "Datenquellen", "VorgangsID", "IMPORT_AM")(0)("Schema"))
+            Table_RecUpdate(conn, "Datenquellen", v, wh)
+            If Zeilen(conn, "Warenbezeichnung", "Code", "01012100").Length = 0 Then Table_RecInsert(conn, "Warenbezeichnung", eigene, False, False, Nothing)
+        End Using
+        Try
+            IO.Directory.CreateDirectory(Ordner)
+            IO.File.WriteAllText(IO.Path.Combine(Ordner, "1.csv"), Nr & "-1;84713000;" & vbCrLf & Nr & "-1;01012100;Pferd" & vbCrLf)
+            IO.File.WriteAllText(IO.Path.Combine(Ordner, "2.csv"), Nr & "-2;84713000;Notebook" & vbCrLf)
+            Dim mf As LorleLio.MainForm = Hauptfenster()
+            mf.Show()
+            Warten(Function() Waren(Nr & "-2").Length > 0 AndAlso Waren(Nr & "-1").All(Function(w) Not w.EndsWith("=")), 20000)
+            mf.Close()
+            Assert.Empty(IO.Directory.GetFiles(Ordner))
+            ' The user's own description wins, the catalogue's fills only a blank one.
+            Assert.Equal({"01012100=Zuchtpferde (eigene)", "84713000=Tragbare Datenverarbeitungsmaschinen bis 10 kg"}, Waren(Nr & "-1"))
+            Assert.Equal({"84713000=Notebook"}, Waren(Nr & "-2"))
+        Finally
+            v(0).Value = Schema
+            Using DB_Open(0, True, conn)
+                Table_RecUpdate(conn, "Datenquellen", v, wh)
+            End Using
+            IO.Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StartWithUpdIni_UpgradesTheSchemaOnce_KeepingTheDeclarations()
+        Einloggen("AESNORMAL")
+        Antworten("Yes")
+        Dim Ini As String = IO.Path.Combine(Application.StartupPath, "upd.ini"), conn As New Type_Conn
+        Using DB_Open(0, True, conn)
+            Table_Delete(conn, "DatenLesen")
+            Table_ExecuteNonQuery(conn, "CREATE TABLE DatenLesen (ID INTEGER PRIMARY KEY)") ' as an older database has it
+        End Using
+        IO.File.WriteAllText(Ini, "")
+        Hauptfenster().Show()
+        Hauptfenster().Close()
+        Assert.False(IO.File.Exists(Ini))
+        Using DB_Open(0, True, conn)
+            Assert.Equal("nvarchar(5)", Schema_GetColumnInfoText(conn, "DatenLesen", "Firmennummer", DB_TYP.ADO_Sql2000)) ' Access's text(5)
+            Assert.True(Field_Exists(conn, "AM", "Bezugsnummer"))
+        End Using
+    End Sub
+
+End Class

@@ -12,15 +12,19 @@ mono stubs/WebServiceStandIn/bin/Debug/WebServiceStandIn.exe 8088 "$data" >"$dat
 trap 'kill $sqlpid $wspid 2>/dev/null; rm -rf "$data"' EXIT
 sleep 2
 passed=0; failed=0; rc=0
+# Each test class runs in a runner of its own: the windows' tests answer dialogs with timers, which must not
+# reach another class's dialogs.
 for dll in */*Tests/bin/Debug/*.Tests.dll; do
   [ -f "$dll" ] || continue
-  out=$(xvfb-run -a mono "$runner" "$dll" -noshadow 2>&1); code=$?
-  echo "$out"
-  line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
-  t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
-  [ -n "$line" ] || { t=0; f=1; }
-  passed=$((passed + t - f)); failed=$((failed + f))
-  [ $code -eq 0 ] || rc=1
+  for cls in $(grep -ho '^Public Class [A-Za-z0-9_]*Tests' "${dll%%/bin/*}"/*.vb | awk '{print $3}'); do
+    out=$(timeout 600 xvfb-run -a mono "$runner" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
+    echo "$out"
+    line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
+    t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
+    [ -n "$line" ] || { t=1; f=1; }
+    passed=$((passed + t - f)); failed=$((failed + f))
+    [ $code -eq 0 ] || rc=1
+  done
 done
 echo "$passed passed, $failed failed"
 exit $rc

@@ -77,7 +77,7 @@ Public Class MyMessages
     ''' </summary>
     Default Public ReadOnly Property Message(ByVal ID As Long) As MyCurrentMessage
         Get
-            Dim ar() As DataRow = ToMe.Select(W(2006) & " = " & ID.ToString)
+            Dim ar() As DataRow = ToMe.Select(W(2006) & " = '" & ID.ToString & "'")
             If ar.Length = 0 Then
                 Return Nothing
             Else

@@ -142,6 +142,21 @@ Public Class AdminTests
         m.Publish(New List(Of Long) From {1}, MESSAGEPRIORITAET.SOFORT, MESSAGESTATUS.NEU)
         Dim Neu = New Messenger("ADMIN", {0L}).Messages.ToMeNew
         Assert.Contains(Betreff, Neu.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Betreff"))))
+        Dim Texturen = IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, "images", "textures")).FullName ' the window's textures belong to the program folder (here the runner's)
+        For Each t In {"Texture_yellow2", "Texture_white2", "Texture0102"}
+            Using b As New Drawing.Bitmap(2, 2) : b.Save(IO.Path.Combine(Texturen, t & ".jpg"), Drawing.Imaging.ImageFormat.Jpeg) : End Using
+        Next
+        Dim f As New Form With {.IsMdiContainer = True}, p As New WeifenLuo.WinFormsUI.DockPanel With {.Parent = f}
+        f.Show()
+        WinFunctions.OEM_OpenMessenger("Nachrichten-Center", p, Nothing, New Messenger("ADMIN", {0L}), True)
+        Dim w = Application.OpenForms.OfType(Of WinMessenger).Last
+        For Each b In {"2", "3"} ' more arrive while the window is open, then the user comes back to it
+            Call New MessengerMessage(400) With {.Id = COMModulMessenger.Messenger_ItemSave(Nothing, 1, 400, Betreff & b, "", 0)}.Publish(New List(Of Long) From {1}, MESSAGEPRIORITAET.SOFORT, MESSAGESTATUS.NEU)
+        Next
+        Dim g As New Form With {.MdiParent = f} : g.Show() : w.Activate()
+        Application.DoEvents()
+        Assert.Contains(Betreff, C(Of DataGridView)(w, "dgvMyMessages").Rows.Cast(Of DataGridViewRow).Select(Function(r) CString(r.Cells("Betreff").Value)))
+        w.Close()
     End Sub
 
     ''' <summary>The administration writes customers on the server, the login still finds no partner for a serial number and no licence.</summary>

@@ -138,7 +138,7 @@ Public Class WinMessenger
     End Sub
     Private Sub WinMessenger_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
-        For i As Integer = 0 To MyMessenger.Messages.ToMeNew.Rows.Count - 1
+        For i As Integer = 0 To dgvMyMessages.Rows.Count - 1
             Dim ImageIndex As Integer = CInteger(dgvMyMessages.Rows(i).Cells(W(2043)).Value)
             CType(dgvMyMessages.Rows(i).Cells("Image"), DataGridViewImageCell).Value = IL.Images(ImageIndex)
         Next

@@ -21,7 +21,7 @@ CREATE TABLE ASP_MailService (ID TEXT PRIMARY KEY, PartnerNr TEXT, Firmennummer 
 CREATE TABLE ASP_MailServiceAnlagen (ID TEXT PRIMARY KEY, VerweisKopfID TEXT, ParentID TEXT, Sortierung INTEGER, Name TEXT, DateiInhalt BLOB, IDMain TEXT, Position INTEGER);
 CREATE TABLE ASP_AES_TIA (ID TEXT, Vorgangsnummer INTEGER, Firmennummer TEXT, Username TEXT, MRN TEXT, Bezugsnummer TEXT, Zollstatus TEXT, EmpfaengerName TEXT, AnzahlPositionen INTEGER, Zeit_Angelegt DATETIME, ABD BLOB, Ausfuhrnachweis BLOB);
 CREATE TABLE ASP_MessengerMessages (ID TEXT, UserID INTEGER, BodyID TEXT, Betreff TEXT, Typ INTEGER, Zeit_Angelegt DATETIME);
-CREATE TABLE ASP_MessengerMessagesPublished (ID TEXT, ItemId TEXT, UserID INTEGER, Wichtigkeit INTEGER, Status INTEGER, Gelesen INTEGER, WannGelesen DATETIME, Zeitpunkt DATETIME);
+CREATE TABLE ASP_MessengerMessagesPublished (ID INTEGER, ItemId TEXT, UserID INTEGER, Wichtigkeit INTEGER, Status INTEGER, Gelesen INTEGER, WannGelesen DATETIME, Zeitpunkt DATETIME);
 CREATE TABLE ASP_MessengerBody (TextID TEXT, Text TEXT);
 CREATE TABLE ASP_MessengerMessageType (ID INTEGER, Name TEXT);
 CREATE TABLE ASP_MessengerUserName (ID INTEGER, PartnerNr TEXT, Firmennummer TEXT, Username TEXT, Name TEXT, Vorname TEXT, UserTyp INTEGER);
@@ -66,3 +66,13 @@ CREATE TABLE AESTEST AS SELECT * FROM AES WHERE 0;
 INSERT INTO ASP_MessengerUserName VALUES (1, 'SYRIRO', '00000', 'ADMIN', 'Verwaltung', '', 0);
 INSERT INTO ASP_MessengerBody VALUES ('400', 'Ihr ATLAS-Zugang ist freigeschaltet.');
 INSERT INTO ASP_MessengerMessageType VALUES (0, 'Nachricht');
+-- The sanction lists on the server (the assistant checks its parties there when no local list database is beside the program):
+-- the name index of the check (Compliance_SingleCheck) with one listed person of the sample lists (COMPLIANCE.sql).
+CREATE TABLE Compliance_Versionen (ID INTEGER PRIMARY KEY AUTOINCREMENT, List_Code TEXT, Name TEXT, OffizielleVersionVom DATETIME);
+CREATE TABLE Compliance_IndexName (Id INTEGER, List_Code TEXT, Entity_Id TEXT, WholeName TEXT, typ TEXT, form TEXT, WholeNameAscii TEXT, WholeNameNorm TEXT);
+CREATE TABLE Compliance_IndexAddress (Id INTEGER, List_Code TEXT, Entity_Id TEXT, Street TEXT, ZipCode TEXT, City TEXT, Country TEXT, CountryIso2 TEXT, StreetAscii TEXT, StreetNorm TEXT, CityAscii TEXT, CityNorm TEXT);
+CREATE TABLE Compliance_IndexWord (ID INTEGER PRIMARY KEY AUTOINCREMENT, List_Code TEXT, TabellenName TEXT, IndexInUrsprungstabelle INTEGER, Typ TEXT, Wort TEXT);
+INSERT INTO Compliance_Versionen (List_Code,Name,OffizielleVersionVom) VALUES ('EU_CFSP','EU-Finanzsanktionsliste (Beispieldaten)','2024-01-15');
+INSERT INTO Compliance_IndexName VALUES (1,'EU_CFSP','9001','BEISPIELOW, BORIS','P','A','BEISPIELOW, BORIS','BEISPIELOW, BORIS');
+INSERT INTO Compliance_IndexAddress (Id,List_Code,Entity_Id,Street,ZipCode,City,Country,StreetAscii,StreetNorm,CityAscii,CityNorm) VALUES (1,'EU_CFSP','9001','MUSTERWEG 1','10101','FIKTIVGRAD','UTOPIEN','MUSTERWEG 1','MUSTERWEG 1','FIKTIVGRAD','FIKTIVGRAD');
+INSERT INTO Compliance_IndexWord (List_Code,TabellenName,IndexInUrsprungstabelle,Typ,Wort) VALUES ('EU_CFSP','Compliance_IndexName',1,'P','BEISPIELOW'),('EU_CFSP','Compliance_IndexName',1,'P','BORIS');

@@ -5,18 +5,23 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build LorleLio.sln -v q -nologo || exit 1
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
-# The stand-ins of SQL Server and of the vendor's web services, on fresh data for each run.
-data=$(mktemp -d); cp -r stubs/WebServiceStandIn/server.sql stubs/WebServiceStandIn/files "$data/"
-mono stubs/SqlServerStandIn/bin/Debug/SqlServerStandIn.exe 14330 "$data" 001_LorleLio/src/Database >"$data/sql.log" 2>&1 & sqlpid=$!
-mono stubs/WebServiceStandIn/bin/Debug/WebServiceStandIn.exe 8088 "$data" >"$data/ws.log" 2>&1 & wspid=$!
+# The stand-ins of SQL Server and of the vendor's web services, started on fresh data for each test class.
+standins() {
+  kill $sqlpid $wspid 2>/dev/null; wait $sqlpid $wspid 2>/dev/null; rm -rf "$data"
+  data=$(mktemp -d); cp -r stubs/WebServiceStandIn/server.sql stubs/WebServiceStandIn/files "$data/"
+  mono stubs/SqlServerStandIn/bin/Debug/SqlServerStandIn.exe 14330 "$data" 001_LorleLio/src/Database >"$data/sql.log" 2>&1 & sqlpid=$!
+  mono stubs/WebServiceStandIn/bin/Debug/WebServiceStandIn.exe 8088 "$data" >"$data/ws.log" 2>&1 & wspid=$!
+  sleep 2
+}
+sqlpid=; wspid=; data=
 trap 'kill $sqlpid $wspid 2>/dev/null; rm -rf "$data"' EXIT
-sleep 2
 passed=0; failed=0; rc=0
-# Each test class runs in a runner of its own: the windows' tests answer dialogs with timers, which must not
-# reach another class's dialogs.
+# Each test class runs in a runner of its own, on fresh stand-in data: the windows' tests answer dialogs with
+# timers, which must not reach another class's dialogs.
 for dll in */*Tests/bin/Debug/*.Tests.dll; do
   [ -f "$dll" ] || continue
   for cls in $(grep -ho '^Public Class [A-Za-z0-9_]*Tests' "${dll%%/bin/*}"/*.vb | awk '{print $3}'); do
+    standins
     out=$(timeout 600 xvfb-run -a mono "$runner" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
     echo "$out"
     line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)

@@ -22,7 +22,7 @@ for dll in */*Tests/bin/Debug/*.Tests.dll; do
   [ -f "$dll" ] || continue
   for cls in $(grep -ho '^Public Class [A-Za-z0-9_]*Tests' "${dll%%/bin/*}"/*.vb | awk '{print $3}'); do
     standins
-    out=$(timeout 600 xvfb-run -a mono "$runner" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
+    out=$(timeout 300 xvfb-run -a mono "$runner" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
     echo "$out"
     line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
     t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')

@@ -269,7 +269,7 @@ Public Class AESTests
         Markieren(l, 3, "dgvAESListUnversendet", 0)
         Antwort = "Yes"
         l.Call_Fkt(3505)
-        Assert.Contains("Löschbestätigung" & vbLf & "1 Datensätze löschen, sind Sie sicher ?", Meldungen)
+        Assert.Contains("Löschbestätigung" & vbCrLf & "1 Datensätze löschen, sind Sie sicher ?", Meldungen)
         Assert.Empty(Db(True, "AM", "ID", IDb).Rows)
         Assert.Equal(1, Db(True, "AM", "ID", IDa).Rows.Count)
     End Sub

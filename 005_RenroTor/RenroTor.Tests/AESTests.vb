@@ -3,6 +3,7 @@ Public Class AESTests
     Implements IDisposable
 
     Private Shared Meldungen As New List(Of String), Fehler As New List(Of Exception), Panel As WeifenLuo.WinFormsUI.DockPanel, Antwort As String, Eingabe As String
+    Private Shared ReadOnly Antworter As New Timer With {.Interval = 200}
     Private ReadOnly Bezug As String = "T9-" & Guid.NewGuid.ToString("N").Substring(0, 10)
 
     Public Sub New()
@@ -13,11 +14,10 @@ Public Class AESTests
         glb_Par.Systemzeit = Now : glb_Par.RecMarkDefault.UserInsert = glb_Par.User
         glb_AMTblName = "AES" : glb_AutoSaveDir = IO.Path.Combine(IO.Path.GetTempPath, "AESTests") : WinFunctions.GetForms()
         Meldungen.Clear() : Fehler.Clear() : Antwort = "No"
+        Antworter.Start() ' only while a test of this class runs: the other classes answer their dialogs themselves
         If Panel IsNot Nothing Then Return
         AddHandler Application.ThreadException, Sub(s, e) Fehler.Add(e.Exception)
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, AddressOf Antworten
-        t.Start()
+        AddHandler Antworter.Tick, AddressOf Antworten
         Dim frm As New Form With {.IsMdiContainer = True, .Width = 1200, .Height = 900}
         Panel = New WeifenLuo.WinFormsUI.DockPanel
         frm.Controls.Add(Panel)
@@ -30,10 +30,14 @@ Public Class AESTests
             Dim m = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) ' Mono's MessageBox
             Meldungen.Add(If(m Is Nothing, f.Text, CStr(m.GetValue(f))))
             For Each t In f.Controls.OfType(Of TextBox) : t.Text = Eingabe : Next
-            Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(k) k.Text.Replace("&", "").StartsWith(Antwort))
+            Dim b = Alle(f).OfType(Of Button).FirstOrDefault(Function(k) k.Text.Replace("&", "").StartsWith(Antwort))
             If b IsNot Nothing Then b.PerformClick() Else f.Close()
         Next
     End Sub
+
+    Private Shared Function Alle(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Alle(x)))
+    End Function
 
     Private Shared Function Feld(ByVal o As Object, ByVal Name As String) As Object
         Const B As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public
@@ -111,6 +115,7 @@ Public Class AESTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each d In Panel.Documents : d.Close() : Next
+        Antworter.Stop()
     End Sub
 
     <Fact>
@@ -217,13 +222,29 @@ Public Class AESTests
         Assert.Equal("2", Wert("0734", "32 Position#1"))
         Assert.StartsWith("Acme Inc.", Wert("0733", "8 Empfänger"))
     End Sub
-    ''' <summary>The assistant as menu 105 opens it, with choice Wahl of its start page, the search field Feld set to Wert; then "Weiter".</summary>
-    Private Function Start(ByVal Wahl As Integer, ByVal ParamArray FeldWert() As String) As WinAESAssist
+
+    ''' <summary>The control Name on the page the assistant w shows, or Nothing.</summary>
+    Private Shared Function Ctl(ByVal w As WinAESAssist, ByVal Name As String) As Control
+        Return CType(Feld(w, "Pan"), Panel).Controls.Find(Name, True).FirstOrDefault
+    End Function
+
+    ''' <summary>The assistant as menu 105 opens it, moved on ("Weiter") to the page that has the control Name.</summary>
+    Private Function Seite(ByVal Name As String) As WinAESAssist
         WinFunctions.OEM_AESAssistent("Anmeldungsassistent", Panel, Nothing, Nothing, Nothing, True, False)
-        Dim w = Panel.Documents.OfType(Of WinAESAssist).Last, Pan = CType(Feld(w, "Pan"), Panel)
-        CType(Pan.Controls.Find("Ich möchte_" & Wahl, True)(0), RadioButton).Checked = True
+        Dim w = Panel.Documents.OfType(Of WinAESAssist).Last
+        For i As Integer = 1 To 10
+            If Ctl(w, Name) IsNot Nothing Then Return w
+            w.Call_Fkt(60201, "")
+        Next
+        Throw New Xunit.Sdk.XunitException("Keine Seite mit " & Name)
+    End Function
+
+    ''' <summary>Choice Wahl of the assistant's start page, the search fields Feld set to Wert; then "Weiter".</summary>
+    Private Function Start(ByVal Wahl As Integer, ByVal ParamArray FeldWert() As String) As WinAESAssist
+        Dim w = Seite("Ich möchte_0")
+        CType(Ctl(w, "Ich möchte_" & Wahl), RadioButton).Checked = True
         For i As Integer = 0 To FeldWert.Length - 1 Step 2
-            Pan.Controls.Find(FeldWert(i), True).OfType(Of ComboBox).First.Text = FeldWert(i + 1)
+            CType(Ctl(w, FeldWert(i)), ComboBox).Text = FeldWert(i + 1)
         Next
         w.Call_Fkt(60201, "")
         Return w
@@ -272,5 +293,54 @@ Public Class AESTests
         Assert.Contains("Löschbestätigung" & vbCrLf & "1 Datensätze löschen, sind Sie sicher ?", Meldungen)
         Assert.Empty(Db(True, "AM", "ID", IDb).Rows)
         Assert.Equal(1, Db(True, "AM", "ID", IDa).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Liste_FasstZusammenSendetUndProtokolliert()
+        For i As Integer = 1 To 2
+            Dim w = Neu()
+            Ausfuellen(w)
+            w.Call_Fkt(60007, "")
+        Next
+        Dim l = Liste()
+        Antwort = "Yes"
+        ' "Rechnungssendungen zusammenfassen" (3555): the two of one recipient become one declaration of four positions.
+        Markieren(l, 3, "dgvAESListUnversendet", 0, 1)
+        l.Call_Fkt(3555)
+        Dim ID As String = CStr(Db(True, "AM", "Bezugsnummer", Bezug).Rows.Cast(Of DataRow).Single()("ID"))
+        Assert.Equal(4, Db(True, "AMPositionen", "ParentID", ID).Rows.Count)
+        ' "Senden" (3503) hands it to the server and writes the protocol; "Protokoll" (3506) prints it.
+        Markieren(l, 3, "dgvAESListUnversendet", 0)
+        l.Call_Fkt(3503)
+        Assert.Contains("Vorgang beendet", Meldungen)
+        Assert.Equal({"01", "4"}, {CString(Db(False, "AES", "ID", ID).Rows(0)("Zollstatus")), CString(Db(False, "AES", "ID", ID).Rows(0)("Positionen"))})
+        Assert.Equal("Die Anmeldung wurde versendet.", Db(True, "AMProtokoll", "IDMain", ID).Rows(0)("Meldung"))
+        Markieren(l, 3, "dgvAESListUnversendet", 0)
+        l.Call_Fkt(3506)
+        Dim pdf = IO.Path.Combine(PATH_DB, "AES\Protokoll", COMDataToServer.AES_GetPDFName(ID) & ".PDF")
+        Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(pdf), 0, 4))
+    End Sub
+
+    <Fact>
+    Public Sub Codeliste_UebernimmtDieGewaehlteZollstelle()
+        Dim w = Seite("Ausgangszollstelle")
+        ' In the field (its GotFocus), the code look-up (60300) shows its code table; the row found by the search is taken.
+        GetType(Control).GetMethod("OnGotFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(w, "Ausgangszollstelle"), {EventArgs.Empty})
+        Antwort = "Übernehmen" : Eingabe = "DE004501"
+        w.Call_Fkt(60300, "")
+        Assert.Equal("DE004501", CString(Daten(w).Tables("AM").Rows(0)("Ausgangszollstelle")))
+    End Sub
+
+    <Fact>
+    Public Sub Sanktionslisten_MeldenDenGelistetenEmpfaenger()
+        Dim w = Seite("SanktionslistenprüfungEmpfänger")
+        ' The recipient's page switches the check on; leaving the name field checks it (CheckFirmaCompliance, below the page's colours).
+        Dim chk = CType(Ctl(w, "SanktionslistenprüfungEmpfänger"), CheckBox)
+        chk.Checked = True
+        Dim Pruefen = Function(Name As String) CInt(GetType(WinAESAssist).GetMethod("CheckFirmaCompliance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, {chk, New WinAESAssist.type_EmpfChecked With {.NameNach = Name}, Name, 0, Feld(w, "ModeComplianceEmpfaenger")}))
+        Antwort = "OK"
+        Assert.Equal(1, Pruefen("Boris Beispielow"))
+        Assert.Contains(Meldungen, Function(m) m.Contains("BEISPIELOW, BORIS"))
+        Assert.Equal(0, Pruefen("Muster GmbH"))
     End Sub
 End Class

@@ -232,8 +232,8 @@ Partial Public Module ATLAS
                 Dim Spalte As String = If(FktID = FKT.AESASSIST_AUSFUHRNACHWEIS OrElse FktID = FKT.AESLISTE_AMNACHWEIS, "Ausfuhrnachweis", "ABD")
                 Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
                 TypeFldVal_Set(wh, W(2006), ID)
-                Using DB_Open(ConnType_enm.GLOBAL, glb_Server, conn)
-                    Dim b As Object = Table_GetFieldValue(conn, TblName, wh, Spalte)
+                Using DB_Open(0, False, conn) ' the server's declarations (OEM_SendAMasXML), where its job stores the customs' PDFs
+                    Dim b As Object = GetAMPDFFile(conn, TblName, If(Spalte = "ABD", 5, 4), ID)
                     If TypeOf b Is Byte() Then
                         Datei = IO.Path.Combine(Dir, COMDataToServer.AES_GetPDFName(ID) & "_" & Spalte & ".PDF")
                         IO.File.WriteAllBytes(Datei, CType(b, Byte()))

@@ -385,8 +385,14 @@ Partial Public Class WinAESAssist
             Else
                 InsertTextbox(Bez, fn, 10, 220, y, Len, 400, yAdd, False, ti, lbl)
             End If
+            ' Beside the customs offices what Lost_Focus and Text_Changed tell of them (ATLAS.Customs_GetInfo).
+            If fn = "Ausfuhrzollstelle" Then lblInfoEXP = InsertLabel(Pan, InfoEXP, 630, y) : lblOeffEXP = InsertLabel(Pan, OeffEXP, 830, y)
+            If fn = "Ausgangszollstelle" Then lblInfoEXT = InsertLabel(Pan, InfoEXT, 630, y) : lblOeffEXT = InsertLabel(Pan, OeffEXT, 830, y)
             y += yAdd
         Next
+        ' The recipient's and the subcontractor's sanction-list check is switched on here (CheckBox_CheckedChanged, Lost_Focus).
+        If Gruppe = 6 Then chkComplianceSubUnternehmer = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungSubunternehmer", 10, y, ti) : chkComplianceSubUnternehmer.Checked = ModeComplianceSubunternehmer : y += yAdd
+        If Gruppe = 7 Then chkComplianceEmpfaenger = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungEmpfänger", 10, y, ti) : chkComplianceEmpfaenger.Checked = ModeComplianceEmpfaenger : y += yAdd
         ' The goods overview lists the positions; a position shows its lines (packages, documents,
         ' previous documents, containers) below its fields.
         If Thema(ThemaNr) = "Waren" Then dgvPositionen = TableGrid("AMPositionen", f.List_Details.Tables("AMPositionen"), y, ti)
@@ -488,9 +494,9 @@ Partial Public Class WinAESAssist
     End Sub
 
     Private Sub GetValidCodeField(ByVal ct As Control, ByVal All As Boolean, ByVal RessCodeExtern As String)
-        Dim r As DataRow = TryCast(ct.Tag, DataRow)
-        If r Is Nothing Then Exit Sub
-        Dim RessFelder() As Type_RessourceFelder = RessDialog(r, RessCodeExtern)
+        Dim r() As DataRow = f.List_Fields.Select(W(2032) & " = '" & ct.Name.Replace("'", "''") & "'") ' a combo box's Tag holds its list, not the field
+        If r.Length = 0 Then Exit Sub
+        Dim RessFelder() As Type_RessourceFelder = RessDialog(r(0), RessCodeExtern)
         If RessFelder IsNot Nothing Then FillRessFields(ct, False, RessFelder)
     End Sub
 

@@ -53,12 +53,12 @@ Partial Public Class WinAESList
 
                 For i = 0 To IDs.Count - 1
                     ' Each entry is a semicolon-separated record; field 1 gives vorgid and fields
-                    ' 10 and 11 are passed on as strings.
+                    ' 11 and 12 (reference number and recipient) are passed on as strings.
                     Dim vorgid As Object = ExtractItem(1, IDs.Item(i).ToString, ";", True)
                     Dim tblAMFile As ArrayList = Nothing
 
                     'Aus C3 Vorlage geeignete Daten übernehmen
-                    ATLAS.AES_DocumentsFromAM(vorgid, DocArt, CString(ExtractItem(10, IDs.Item(i).ToString, ";", True)), CString(ExtractItem(11, IDs.Item(i).ToString, ";", True)), "", True, _Container, tblAMFile, Nothing, Nothing, Progress)
+                    ATLAS.AES_DocumentsFromAM(vorgid, DocArt, CString(ExtractItem(11, IDs.Item(i).ToString, ";", True)), CString(ExtractItem(12, IDs.Item(i).ToString, ";", True)), "", True, _Container, tblAMFile, Nothing, Nothing, Progress)
                 Next
 
             Case 2 + 3500 : AM_Kopieren()

@@ -103,3 +103,15 @@ CREATE TABLE ImportConfig (ID INTEGER PRIMARY KEY, SchemaName NVARCHAR(60), Typ 
 CREATE TABLE ImportRecordConfig (ID INTEGER PRIMARY KEY, ParentID INTEGER, Name NVARCHAR(60), Tabellenname NVARCHAR(60), RecDef NTEXT);
 INSERT INTO ImportConfig (ID,SchemaName,Typ,Schema) VALUES (1,'RECHNUNGEN',2,'AM;Rechnung(Ware)');
 INSERT INTO ImportRecordConfig (ID,ParentID,Name,Tabellenname,RecDef) VALUES (1,1,'Rechnung','AM','#Rechnungsnummer(Bezugsnummer)'),(2,1,'Ware','Warenbezeichnungen','Warennummer(Warennummer);Warenbezeichnung(Warenbezeichnung)');
+-- Code tables of the declaration's fields (FormularFelder.Ressourcecode, the assistant's code look-up 60300): countries, customs offices, procedures.
+CREATE TABLE [Länder] (ID INTEGER PRIMARY KEY AUTOINCREMENT, ISO NVARCHAR(2), Bezeichnung NVARCHAR(255), [Offizielle Bezeichnung] NVARCHAR(255));
+INSERT INTO [Länder] (ISO,Bezeichnung,[Offizielle Bezeichnung]) VALUES ('DE','Deutschland','Bundesrepublik Deutschland'),('FR','Frankreich','Französische Republik'),('NL','Niederlande','Königreich der Niederlande'),('CH','Schweiz','Schweizerische Eidgenossenschaft'),('TR','Türkei','Republik Türkei'),('CN','China','Volksrepublik China'),('US','Vereinigte Staaten','Vereinigte Staaten von Amerika');
+CREATE TABLE Verfahren (ID INTEGER PRIMARY KEY AUTOINCREMENT, Code NVARCHAR(4), Bezeichnung NVARCHAR(255));
+INSERT INTO Verfahren (Code,Bezeichnung) VALUES ('1000','Endgültige Ausfuhr'),('2100','Vorübergehende Ausfuhr zur passiven Veredelung'),('3151','Wiederausfuhr nach aktiver Veredelung');
+INSERT INTO Ausgangszollstellen (Code,Bezeichnung,Mitgliedstaat) VALUES ('DE004500','Zollamt Musterstadt','DE'),('DE004501','Zollamt Musterhafen','DE');
+INSERT INTO Ressource (Code,Datenbankhandle,Tabelle,BeschreibungTabelle,IDSuchFelder,LocalHost) VALUES ('Länder',1,'Länder','Länder','Länder',1),('Zollstellen',1,'Ausgangszollstellen','Zollstellen','Ausgangszollstellen',1),('Verfahren',1,'Verfahren','Verfahren','Verfahren',1);
+INSERT INTO RessourceFelder (ID,FeldnameFormular,FeldnameTabelle) VALUES ('Länder','*','ISO'),('Zollstellen','*','Code'),('Verfahren','*','Code');
+INSERT INTO RessourceSuchfelder (ID,Nummer,Suchfeld,Beschreibung,Feldlaenge) VALUES ('Länder',1,'ISO','Code',40),('Länder',2,'Bezeichnung','Land',300),('Verfahren',1,'Code','Code',60),('Verfahren',2,'Bezeichnung','Verfahren',300);
+UPDATE FormularFelder SET Ressourcecode = 'Länder' WHERE Formularname = 'AM' AND Feldname IN ('AnmelderLand','AnmelderVertreterLand','AusfuehrerLand','SubunternehmerLand','EmpfaengerLand','Bestimmungsland','Nationalitaet Befoerderungsmittel','Ursprungsland');
+UPDATE FormularFelder SET Ressourcecode = 'Zollstellen' WHERE Formularname = 'AM' AND Feldname IN ('Ausfuhrzollstelle','Ausgangszollstelle','Ausfuhrzollstelle eAM');
+UPDATE FormularFelder SET Ressourcecode = 'Verfahren' WHERE Formularname = 'AM' AND Feldname = 'Verfahren 1';

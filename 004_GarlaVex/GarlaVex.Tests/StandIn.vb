@@ -1,9 +1,9 @@
-' What the stand-in tests (issues 6 and 7) set up first: the texts of W() (Const_Load) and GarlaVex's web-service URLs.
+' What the tests against the stand-ins set up first: the texts of W() (Const_Load) and GarlaVex's web-service URLs.
 Friend Module StandIn
 
     ''' <summary>
     ''' Mono's settings provider reads the config of the entry assembly, which the xunit runner's test domain lacks, so the
-    ''' URLs of GarlaVex.Tests.dll.config (section GarlaVex.My.MySettings) are handed to GarlaVex's settings here.
+    ''' URLs of the test dll's .config (section GarlaVex.My.MySettings) are handed to GarlaVex's settings here.
     ''' </summary>
     Sub Prepare()
         Const_Load()

@@ -1,6 +1,9 @@
 Imports System.IO
 Imports WeifenLuo.WinFormsUI
 
+' The tests share one database and make windows, so they run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Rules of ATLAS and WINModuleGlobals that the jobs rest on, and the menu that starts them. Needs the SQL Server stand-in.
 Public Class RenroTorTests
 

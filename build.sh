@@ -2,9 +2,9 @@
 # Builds every part (LorleLio.sln) and runs the tests under Mono; ends with "N passed, N failed".
 set -uo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=de_DE.UTF-8
 dotnet build LorleLio.sln -v q -nologo || exit 1
-runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472"
 # The stand-ins of SQL Server and of the vendor's web services, started on fresh data for each test class.
 standins() {
   kill $sqlpid $wspid 2>/dev/null; wait $sqlpid $wspid 2>/dev/null; rm -rf "$data"
@@ -20,9 +20,11 @@ passed=0; failed=0; rc=0
 # timers, which must not reach another class's dialogs.
 for dll in */*Tests/bin/Debug/*.Tests.dll; do
   [ -f "$dll" ] || continue
+  # The runner runs from the test's build folder, which thus is Application.StartupPath, the program's folder.
+  cp "$runner"/* "$(dirname "$dll")/"
   for cls in $(grep -ho '^Public Class [A-Za-z0-9_]*Tests' "${dll%%/bin/*}"/*.vb | awk '{print $3}'); do
     standins
-    out=$(timeout 300 xvfb-run -a mono "$runner" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
+    out=$(timeout 300 xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
     echo "$out"
     line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
     t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')

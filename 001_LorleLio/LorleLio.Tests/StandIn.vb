@@ -23,8 +23,6 @@ Friend Module StandIn
     ''' <summary>What frmLogIn leaves in glb_Par after a successful login of user TEST of company 04711 with these licensed modules.</summary>
     Sub Einloggen(ParamArray Module_() As String)
         Prepare()
-        ' The program's folder is the runner's here; the main window reads its own version from LorleLio.exe there.
-        IO.File.Copy(GetType(LorleLio.MainForm).Assembly.Location, IO.Path.Combine(Application.StartupPath, "LorleLio.exe"), True)
         glb_Par.ProgrammStatus = 0 : glb_Par.DemoOnly = False : glb_Par.Firmen_Nummer = "04711" : glb_Par.LizenzNummer = "0123456789"
         glb_Par.UserKennung = "TEST" : glb_Par.User = "01" : glb_Par.Ueberschrift = "PriraLio - Lizensiert für Fa. Test"
         glb_Par.ProgrammModule = New DataTable ' the rows of ASP_LizenzModule, without a time limit

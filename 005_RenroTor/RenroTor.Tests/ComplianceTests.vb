@@ -14,7 +14,7 @@ Public Class ComplianceTests
         glb_Par.ProgrammModule = m
         glb_ComplianceFreigeschaltet = Modul_ComplianceFreigeschaltet()
         WINModuleGlobals.FILE_LIST_DELETE = New List(Of String)
-        ' The windows' background textures belong to the program folder (here the test runner's).
+        ' The windows' background textures belong to the program folder (here the test's build folder).
         Dim dir As String = IO.Path.Combine(Application.StartupPath, "images", "textures")
         IO.Directory.CreateDirectory(dir)
         For Each t In {"Texture_white2", "Texture0102", "texture_sybelix", "texture_sybelix2", "texture_yellow2"}

@@ -1,18 +1,9 @@
 ' Issue 12: the administration's jobs (customers, receipts, code lists, authentication code) behind the login, on the stand-ins.
 Public Class AdminTests
-    Implements IDisposable
-
-    ''' <summary>The program reads its date texts (dd.MM.yyyy) as a German installation does.</summary>
-    Private ReadOnly Kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Prepare()
         glb_Par.User = "1" : glb_Par.UserKennung = "TEST" : glb_Par.Firmen_Nummer = "05000" : glb_Par.ProgrammStatus = 0 : glb_Par.Systemzeit = Now
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Threading.Thread.CurrentThread.CurrentCulture = Kultur
     End Sub
 
     Private Shared Function C(Of T As Control)(ByVal f As Control, ByVal Name As String) As T

@@ -150,6 +150,27 @@ Public Class AdminTests
         w.Close()
     End Sub
 
+    ''' <summary>Appointments in ASP_Termine show in the calendar (MinDate "1.1.2009" to MaxDate "20.3.2009", read in German culture) on their day, from their start slot.</summary>
+    <Fact>
+    Public Sub Appointments_ShowInTheCalendar()
+        Dim conn As New Type_Conn
+        For Each t In {({"2", "3", "08:30", "Alpha GmbH"}), ({"3", "20", "14:00", "Beta KG"})}
+            Dim fl() As Type_FldVal = Nothing
+            TypeFldVal_Set(fl, "Jahr", 2009) : TypeFldVal_Set(fl, "Monat", t(0)) : TypeFldVal_Set(fl, "Tag", t(1))
+            TypeFldVal_Set(fl, "Beginn", t(2)) : TypeFldVal_Set(fl, "Ende", "15:30") : TypeFldVal_Set(fl, "PLZ", "80331") : TypeFldVal_Set(fl, "Firma", t(3))
+            Using DB_Open(0, False, conn)
+                Table_RecInsert(conn, "ASP_Termine", fl, False)
+            End Using
+        Next
+        WinFunctions.OEM_TerminKalender(Nothing, Nothing)
+        Dim w = Application.OpenForms.OfType(Of SYRIROTermine).Last, g = C(Of DataGridView)(w, "dgv")
+        Dim Tag = Function(i As Integer) CString(g.Rows(i).Cells("Termine").Value) ' rows: month, its days, next month ...
+        Assert.Equal(6, Tag(35).IndexOf(".")) ' 3 February, from 08:30
+        Assert.EndsWith("(80331) Alpha GmbH", Tag(35).TrimEnd)
+        Assert.Contains("(80331) Beta KG", Tag(81)) ' 20 March, the last day
+        w.Close()
+    End Sub
+
     ''' <summary>The administration writes customers on the server, the login still finds no partner for a serial number and no licence.</summary>
     <Fact>
     Public Sub Login_StillFindsNoPartnerNorLicence()

@@ -61,7 +61,7 @@ Public Class SYRIROTermine
                 cnt = cnt * 6
                 Klasse = Klasse - (4 * 24)
                 cnt = cnt - (4 * 24)
-                Dim str As String = String_Fill(Firma, "."c, cnt - Klasse + 1)
+                Dim str As String = String_Fill(Firma, "."c, cnt - Klasse)
                 ' Later rows overwrite earlier ones where appointments overlap.
                 For j As Integer = 0 To cnt - Klasse - 1
                     X(Klasse + j) = str(j)

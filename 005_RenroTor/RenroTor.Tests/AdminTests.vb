@@ -1,18 +1,9 @@
 ' Issue 12: the administration's jobs (customers, receipts, code lists, authentication code) behind the login, on the stand-ins.
 Public Class AdminTests
-    Implements IDisposable
-
-    ''' <summary>The program reads its date texts (dd.MM.yyyy) as a German installation does.</summary>
-    Private ReadOnly Kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Prepare()
         glb_Par.User = "1" : glb_Par.UserKennung = "TEST" : glb_Par.Firmen_Nummer = "05000" : glb_Par.ProgrammStatus = 0 : glb_Par.Systemzeit = Now
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Threading.Thread.CurrentThread.CurrentCulture = Kultur
     End Sub
 
     Private Shared Function C(Of T As Control)(ByVal f As Control, ByVal Name As String) As T
@@ -156,6 +147,27 @@ Public Class AdminTests
         Dim g As New Form With {.MdiParent = f} : g.Show() : w.Activate()
         Application.DoEvents()
         Assert.Contains(Betreff, C(Of DataGridView)(w, "dgvMyMessages").Rows.Cast(Of DataGridViewRow).Select(Function(r) CString(r.Cells("Betreff").Value)))
+        w.Close()
+    End Sub
+
+    ''' <summary>Appointments in ASP_Termine show in the calendar (MinDate "1.1.2009" to MaxDate "20.3.2009", read in German culture) on their day, from their start slot.</summary>
+    <Fact>
+    Public Sub Appointments_ShowInTheCalendar()
+        Dim conn As New Type_Conn
+        For Each t In {({"2", "3", "08:30", "Alpha GmbH"}), ({"3", "20", "14:00", "Beta KG"})}
+            Dim fl() As Type_FldVal = Nothing
+            TypeFldVal_Set(fl, "Jahr", 2009) : TypeFldVal_Set(fl, "Monat", t(0)) : TypeFldVal_Set(fl, "Tag", t(1))
+            TypeFldVal_Set(fl, "Beginn", t(2)) : TypeFldVal_Set(fl, "Ende", "15:30") : TypeFldVal_Set(fl, "PLZ", "80331") : TypeFldVal_Set(fl, "Firma", t(3))
+            Using DB_Open(0, False, conn)
+                Table_RecInsert(conn, "ASP_Termine", fl, False)
+            End Using
+        Next
+        WinFunctions.OEM_TerminKalender(Nothing, Nothing)
+        Dim w = Application.OpenForms.OfType(Of SYRIROTermine).Last, g = C(Of DataGridView)(w, "dgv")
+        Dim Tag = Function(i As Integer) CString(g.Rows(i).Cells("Termine").Value) ' rows: month, its days, next month ...
+        Assert.Equal(6, Tag(35).IndexOf(".")) ' 3 February, from 08:30
+        Assert.EndsWith("(80331) Alpha GmbH", Tag(35).TrimEnd)
+        Assert.Contains("(80331) Beta KG", Tag(81)) ' 20 March, the last day
         w.Close()
     End Sub
 

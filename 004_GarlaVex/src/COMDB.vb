@@ -2761,9 +2761,13 @@ Public Class COMDB
     End Function
 
 
+    Private Shared LastTextAutoID As DateTime ' the time of the last text ID handed out: no ID twice in one process
+
     Shared Function Field_GetTextAutoID(ByVal TimeAkt As DateTime, ByVal Pos As Integer) As String
         Dim refms As Integer
         TimeAkt = TimeAkt.AddMilliseconds(Pos)
+        If TimeAkt.Ticks \ TimeSpan.TicksPerMillisecond <= LastTextAutoID.Ticks \ TimeSpan.TicksPerMillisecond Then TimeAkt = LastTextAutoID.AddMilliseconds(1)
+        LastTextAutoID = TimeAkt
         refms = TimeAkt.Millisecond
         Return glb_Par.LizenzNummer & "/" & _
                TimeAkt.ToString("yyyy.MM.dd HH:mm:ss") & " " & _

@@ -166,10 +166,11 @@ Public Class ComplianceTests
     End Sub
 
     <Fact>
-    Public Sub ListCheck_OfASavedCsvSource_ReportsTheOneListedAddress()
+    Public Sub ListCheck_OfASavedCsvSource_ReportsAndStoresTheListedAddresses()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath, "ComplianceTests")
         IO.Directory.CreateDirectory(dir)
-        IO.File.WriteAllLines(IO.Path.Combine(dir, "adressen.csv"), {"Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien", "Anna Unbekannt;Lindenweg 2;12345;Irgendwo;Deutschland", "Beispiel Baeckerei GmbH;Markt 1;54321;Musterstadt;Deutschland"})
+        IO.File.WriteAllLines(IO.Path.Combine(dir, "adressen.csv"), {"Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien", "Anna Unbekannt;Lindenweg 2;12345;Irgendwo;Deutschland", "Boris Beispielow;Musterweg 1;10101;Fiktivgrad;Utopien",
+                                                                    "Beispiel Baeckerei GmbH;Markt 1;54321;Musterstadt;Deutschland", "Felix Fantasio;Traumallee 3;;Traumstadt;Utopien"})
         ' The source as WINDataSource saves it: local flag | table (none for a file) | file.
         Dim fl() As Type_FldVal = Nothing, conn As New Type_Conn, wh() As Type_FldVal = Nothing
         TypeFldVal_Set(wh, "VorgangsID", "COMPLIANCE_%", W(7000), " LIKE ")
@@ -186,17 +187,17 @@ Public Class ComplianceTests
             WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
             Using w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
                 Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageListenpruefung")
-                Assert.Equal(3, Ctl(Of DataGridView)(w, "dgvDataSource").Rows.Count)
+                Assert.Equal(5, Ctl(Of DataGridView)(w, "dgvDataSource").Rows.Count)
                 Dim shown = Messages(Sub() w.Call_Fkt(81000))
-                Assert.Equal("Ähnlichkeiten gefunden, 1 Treffer.", shown.Last)
+                Assert.Equal("Ähnlichkeiten gefunden, 3 Treffer.", shown.Last)
                 Dim Ergebnis As DataGridView = Ctl(Of DataGridView)(w, "dgvErgebnisListe")
                 Assert.Equal({"Exempla Trading Ltd", "EXEMPLA TRADING LTD"}, {Ergebnis.Rows(0).Cells(1).Value, Ergebnis.Rows(0).Cells(2).Value})
                 Messages(AddressOf Application.OpenForms.OfType(Of WinPDF).Last.Close)
             End Using
             Using DB_Open(DB_HDL_DATA, True, conn)
                 Dim s As DataRow = Table_Select(conn, "SELECT * FROM Compliance_CheckList WHERE Sachbearbeiter = 'TEST' ORDER BY ID DESC").Rows(0)
-                Assert.Equal({COMPLIANCE_CHECK_MULTI, 1}, {CInt(s("Prüfart")), CInt(s("Anzahl Treffer"))})
-                Assert.Equal("Hafenstrasse 99", Table_Select(conn, "SELECT Strasse FROM Compliance_CheckListHits WHERE IDMain = '" & CStr(s("ID")) & "'").Rows(0)(0))
+                Assert.Equal({COMPLIANCE_CHECK_MULTI, 3}, {CInt(s("Prüfart")), CInt(s("Anzahl Treffer"))})
+                Assert.Equal({"Hafenstrasse 99", "Musterweg 1", "Traumallee 3"}, Table_Select(conn, "SELECT Strasse FROM Compliance_CheckListHits WHERE IDMain = '" & CStr(s("ID")) & "' ORDER BY ID").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
             End Using
         Finally
             Using DB_Open(DB_HDL_DATA, True, conn)

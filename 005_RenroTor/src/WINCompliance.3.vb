@@ -241,8 +241,8 @@ Partial Public Class WinCompliance
                                         dgvErgebnisListe.Refresh()
 
                                         ' The session is created on the first hit only, so a list
-                                        ' run without hits writes no session. The hit count stored
-                                        ' with it is AnzTreffer at that moment, which is always 1.
+                                        ' run without hits writes no session. Its hit count is set
+                                        ' to the run's AnzTreffer after the loop.
                                         If SessIndex = "" Then
                                             Dim Liste As Int32 = GetPruefListen(chkCFSP.Checked, chkCLT.Checked, chkDPL.Checked, chkSDN.Checked)
                                             Dim Bereich As Int32 = GetPruefBereich(chkPerson.Checked, chkOrganisation.Checked)
@@ -266,6 +266,7 @@ Partial Public Class WinCompliance
                                 End If
 
                             Next
+                            If SessIndex <> "" Then OEM_SetDBValue(conn_DATA, "Compliance_CheckList", SessIndex, "Anzahl Treffer", AnzTreffer, W(7001))
                         End Using
                     End Using
 

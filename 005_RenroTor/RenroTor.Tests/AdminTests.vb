@@ -48,6 +48,20 @@ Public Class AdminTests
         k.Close()
     End Sub
 
+    <Fact>
+    Public Sub CustomerInfo_ConfigurationTab_ListsTheImportFields()
+        Dim k As New SYRIROKundensuche With {.TableName = "ASP_Firmen"}
+        k.Show()
+        k.Call_Fkt(4210)
+        C(Of TextBox)(k, "txtFirmenNummer").Text = "01001"
+        Assert.Equal("Muster Maschinenbau GmbH", C(Of TextBox)(k, "txtFirma").Text)
+        Dim Info = k.InfoFensterKunden
+        C(Of TabControl)(Info, "TabControl1").SelectedTab = C(Of TabPage)(Info, "TabPage7")
+        ' IMPORT_AM's fields after the first (the invoice number), each with its column and no length (CSV).
+        Assert.Equal({"Warennummer|2|", "Warenbezeichnung|3|"}, C(Of DataGridView)(Info, "dgvImportConfig").Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CString(c.Value)))))
+        k.Close()
+    End Sub
+
     Private Shared Function Beleg(ByVal Art As String, ByVal Nr As String, ByVal AusAngebot As Boolean) As SYRIROBelegVerwaltung
         Dim b As New SYRIROBelegVerwaltung
         b.EditBeleg("ASP_Firmen", Nothing, Nothing, "FVN", Art, "K1001", "01001", "Muster Maschinenbau GmbH", "", "Industriestr. 1", "12345", "Musterstadt", "Herr", "Muster", "max.muster@example.com", Nr, 0, "", "", AusAngebot)

@@ -1327,7 +1327,7 @@ Public Class SYRIROWinInfo
             Pos = ExtractItem(1, Row(RowIndex), "()", True)
             Laenge = "xx"
 
-            dgvImportConfig.Rows.Add({FeldName, Laenge, ExtractItem(0, Pos, ",", True), ExtractItem(1, Pos, ",", True)})
+            dgvImportConfig.Rows.Add({FeldName, ExtractItem(0, Pos, ",", True), ExtractItem(1, Pos, ",", True)})
 
         Next
 

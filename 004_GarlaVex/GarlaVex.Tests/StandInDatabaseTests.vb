@@ -86,10 +86,14 @@ Public Class StandInDatabaseTests
 
     <Fact>
     Public Sub WrongTableName_GivesNothingAndTheServersMessage()
-        Dim conn As New Type_Conn
+        Dim conn As New Type_Conn, srv As New Type_Conn
         Using DB_Open(DB_HDL_DATA, True, conn)
+            conn.SendErrorMessageToServer = True ' as the AES list does: the failed statement is reported to the server
             Assert.Null(Table_Select(conn, "Dokumentx", False, Nothing, Where("ID", "1")))
             Assert.Contains("Dokumentx", conn.ErrorMessage)
+        End Using
+        Using DB_Open(DB_HDL_DATA, False, srv)
+            Assert.Contains("Dokumentx", CString(Table_Select(srv, "ASP_ErrorMsg", False, Nothing, Nothing).Rows(0)("SQL")))
         End Using
     End Sub
 

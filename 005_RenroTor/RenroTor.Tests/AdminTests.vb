@@ -156,6 +156,8 @@ Public Class AdminTests
         Dim g As New Form With {.MdiParent = f} : g.Show() : w.Activate()
         Application.DoEvents()
         Assert.Contains(Betreff, C(Of DataGridView)(w, "dgvMyMessages").Rows.Cast(Of DataGridViewRow).Select(Function(r) CString(r.Cells("Betreff").Value)))
+        Dim Typen = GetType(WinMessenger).GetProperty("ComboBox1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w)
+        Assert.Equal({"Nachricht"}, CType(Typen, ComboBox).Items.Cast(Of String)) ' the editor's message types (its page is hidden in this mode)
         w.Close()
     End Sub
 

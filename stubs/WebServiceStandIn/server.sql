@@ -23,7 +23,7 @@ CREATE TABLE ASP_AES_TIA (ID TEXT, Vorgangsnummer INTEGER, Firmennummer TEXT, Us
 CREATE TABLE ASP_MessengerMessages (ID TEXT, UserID INTEGER, BodyID TEXT, Betreff TEXT, Typ INTEGER, Zeit_Angelegt DATETIME);
 CREATE TABLE ASP_MessengerMessagesPublished (ID INTEGER, ItemId TEXT, UserID INTEGER, Wichtigkeit INTEGER, Status INTEGER, Gelesen INTEGER, WannGelesen DATETIME, Zeitpunkt DATETIME);
 CREATE TABLE ASP_MessengerBody (TextID TEXT, Text TEXT);
-CREATE TABLE ASP_MessengerMessageType (ID INTEGER, Name TEXT);
+CREATE TABLE ASP_MessengerMessageType (TypID INTEGER, Beschreibung TEXT);
 CREATE TABLE ASP_MessengerUserName (ID INTEGER, PartnerNr TEXT, Firmennummer TEXT, Username TEXT, Name TEXT, Vorname TEXT, UserTyp INTEGER);
 CREATE TABLE ASP_MessengerUserType (ID INTEGER, Name TEXT);
 CREATE TABLE ASP_MessengerGroups (Gruppennummer INTEGER, Name TEXT);
@@ -40,6 +40,8 @@ CREATE TABLE ASP_ProformaRechnungPositionen (ID TEXT PRIMARY KEY, IDMain TEXT, P
 CREATE TABLE ASP_OffenePosten (ID TEXT PRIMARY KEY, RGNr TEXT, Firmennummer TEXT, Firma TEXT, Datum TEXT, BetragBrutto REAL, DatumErinnerung TEXT, DatumMahnung1 TEXT, DatumMahnung2 TEXT, DatumRA TEXT);
 CREATE TABLE [ASP_Wartungsverträge] (Vertragsnummer TEXT, Firmennummer TEXT, Firma TEXT, Zusatz TEXT, Strasse TEXT, PLZ TEXT, Ort TEXT, Beginn DATETIME, Lizenzen TEXT, [Monatsgebühr] REAL, Bemerkungen TEXT, Prozent REAL, Lizenzwert REAL);
 CREATE TABLE ASP_Sendungsprotokoll (ID TEXT, Firmennummer TEXT, Username TEXT, Tabelle TEXT, Typ INTEGER, Meldung TEXT, Zeit_Angelegt DATETIME);
+-- The errors the program reports (COMDB.Error_Send: the failed statement, its message, the time as German text).
+CREATE TABLE ASP_ErrorMsg (Firmennummer TEXT, Username TEXT, SQL TEXT, Message TEXT, Zeit_Angelegt TEXT);
 CREATE TABLE ASP_PreisModell (Modell TEXT, Bezeichnung TEXT, PreisMonat REAL, PreisPos1 REAL, PreisPosN REAL, PreisP50 REAL, PreisP100 REAL, PreisP500 REAL, PreisP500Plus REAL);
 CREATE TABLE ASP_Artikel (Artikelnummer TEXT, Artikelcode TEXT, Artikelbezeichnung TEXT, Preis REAL);
 CREATE TABLE ASP_Termine (ID INTEGER PRIMARY KEY, Jahr INTEGER, Monat INTEGER, Tag INTEGER, Beginn TEXT, Ende TEXT, PLZ TEXT, Firma TEXT);

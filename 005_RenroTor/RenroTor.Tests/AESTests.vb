@@ -93,9 +93,9 @@ Public Class AESTests
         Return CType(Feld(w, "dtFehler"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Feldname")) & ": " & CStr(r("Fehlerbeschreibung")))
     End Function
 
-    ''' <summary>The list of the declarations as menu 110 opens it, once it has taken the status from the server, filtered by Bezug.</summary>
-    Private Function Liste() As WinAESList
-        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, True)
+    ''' <summary>The list of the declarations as menu 110 opens it (2101: on the server), once it has taken the status from the server, filtered by Bezug.</summary>
+    Private Function Liste(Optional ByVal LocalHost As Boolean = True) As WinAESList
+        WinFunctions.OEM_OpenAESList("Ausfuhranmeldungen", Panel, Nothing, LocalHost)
         Dim l = Panel.Documents.OfType(Of WinAESList).Last
         Dim bw = CType(Feld(l, "BackgroundWorker1"), ComponentModel.BackgroundWorker)
         Do While bw.IsBusy : Application.DoEvents() : Loop
@@ -202,6 +202,9 @@ Public Class AESTests
         Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListUnversendet"))
         Dim Kopie = Db(True, "AM", "Bezugsnummer", Bezug).Select("Zollstatus = '--' AND EmpfaengerName = 'Acme Inc.'").Single
         Assert.Equal(2, Db(True, "AMPositionen", "IDMain", CStr(Kopie("ID"))).Rows.Count)
+        ' The current list on the server (Hauptmenü 2101) shows the sent one.
+        l = Liste(False)
+        Assert.Equal({"Acme Inc."}, Zeilen("dgvAESListHistorie"))
     End Sub
 
     <Fact>

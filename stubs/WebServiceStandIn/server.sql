@@ -64,6 +64,9 @@ INSERT INTO ASP_Tabellen VALUES (1, 'ADMIN', 'Verwaltung', -1, 380, 0, 0, 1), (2
 CREATE TABLE AES (ID TEXT, PartnerNr TEXT, Mandantennummer TEXT, Firmennummer TEXT, Username TEXT, Vorgangsnummer INTEGER, Bezugsnummer TEXT, MRN TEXT, Zollstatus TEXT, Statustext TEXT, EmpfaengerName TEXT, AnmelderName TEXT, Positionen INTEGER, XML TEXT, Stornierungsart TEXT, Stornierungsgrund TEXT, Stornierungsdatum DATETIME, ABD BLOB, Ausfuhrnachweis BLOB, User_angelegt TEXT, Zeit_angelegt DATETIME, User_geaendert TEXT, Zeit_geaendert DATETIME);
 CREATE TABLE AESDEMO AS SELECT * FROM AES WHERE 0;
 CREATE TABLE AESTEST AS SELECT * FROM AES WHERE 0;
+-- The current declarations on the server as the list reads them (table AM, Hauptmenü 2101): the sent ones of the three tables above.
+CREATE VIEW AM AS SELECT ID, Firmennummer, Username, Vorgangsnummer, Bezugsnummer, MRN, Zollstatus, Statustext, NULL AS Empfaenger, EmpfaengerName, AnmelderName,
+ Positionen, 0 AS [Anzahl Fehler], 0 AS PlausiStatus, NULL AS Checken, Zeit_angelegt, Zeit_geaendert FROM (SELECT * FROM AES UNION ALL SELECT * FROM AESDEMO UNION ALL SELECT * FROM AESTEST);
 -- The messenger: the vendor's administration as its user, the text of the ATLAS activation (MessengerMessage.ATLAS_AKTIVIERUNG).
 INSERT INTO ASP_MessengerUserName VALUES (1, 'SYRIRO', '00000', 'ADMIN', 'Verwaltung', '', 0);
 INSERT INTO ASP_MessengerBody VALUES ('400', 'Ihr ATLAS-Zugang ist freigeschaltet.');

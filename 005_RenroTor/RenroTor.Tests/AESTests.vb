@@ -294,7 +294,9 @@ Public Class AESTests
         Antwort = "Yes"
         l.Call_Fkt(3505)
         Assert.Contains("Löschbestätigung" & vbCrLf & "1 Datensätze löschen, sind Sie sicher ?", Meldungen)
-        Assert.Empty(Db(True, "AM", "ID", IDb).Rows)
+        For Each t In {"AM", "AMPositionen", "AMPositionenPackstuecke"} ' the declaration of two positions whole
+            Assert.Empty(Db(True, t, If(t = "AM", "ID", "IDMain"), IDb).Rows)
+        Next
         Assert.Equal(1, Db(True, "AM", "ID", IDa).Rows.Count)
     End Sub
 

@@ -393,6 +393,11 @@ Public Module WinFunctions
             TypeFldVal_Set(whd, W(2078), ExtractItem(1, s, ";", True))
             Using DB_Open(CInteger(ExtractItem(5, s, ";", True)), ExtractItem(6, s, ";", True) <> "0", conn) ' the data's database (2 and 3: the forms')
                 If TblName = "Document" Then Table_RecDelete(conn, "DocumentDetails", whd)
+                If TblName = W(1044) Then ' a declaration's positions with their lines, its seals and errors
+                    For Each t As String In New String() {"AMPositionen", "AMPositionenPackstuecke", "AMPositionenUnterlagen", "AMPositionenVorpapier", "AMPositionenContainer", "AMVerschluesse", "AMFehlerprotokoll"}
+                        Table_RecDelete(conn, t, whd)
+                    Next
+                End If
                 Table_RecDelete(conn, TblName, wh)
             End Using
         Next

@@ -23,7 +23,7 @@ CREATE TABLE ASP_AES_TIA (ID TEXT, Vorgangsnummer INTEGER, Firmennummer TEXT, Us
 CREATE TABLE ASP_MessengerMessages (ID TEXT, UserID INTEGER, BodyID TEXT, Betreff TEXT, Typ INTEGER, Zeit_Angelegt DATETIME);
 CREATE TABLE ASP_MessengerMessagesPublished (ID INTEGER, ItemId TEXT, UserID INTEGER, Wichtigkeit INTEGER, Status INTEGER, Gelesen INTEGER, WannGelesen DATETIME, Zeitpunkt DATETIME);
 CREATE TABLE ASP_MessengerBody (TextID TEXT, Text TEXT);
-CREATE TABLE ASP_MessengerMessageType (ID INTEGER, Name TEXT);
+CREATE TABLE ASP_MessengerMessageType (TypID INTEGER, Beschreibung TEXT);
 CREATE TABLE ASP_MessengerUserName (ID INTEGER, PartnerNr TEXT, Firmennummer TEXT, Username TEXT, Name TEXT, Vorname TEXT, UserTyp INTEGER);
 CREATE TABLE ASP_MessengerUserType (ID INTEGER, Name TEXT);
 CREATE TABLE ASP_MessengerGroups (Gruppennummer INTEGER, Name TEXT);
@@ -40,6 +40,8 @@ CREATE TABLE ASP_ProformaRechnungPositionen (ID TEXT PRIMARY KEY, IDMain TEXT, P
 CREATE TABLE ASP_OffenePosten (ID TEXT PRIMARY KEY, RGNr TEXT, Firmennummer TEXT, Firma TEXT, Datum TEXT, BetragBrutto REAL, DatumErinnerung TEXT, DatumMahnung1 TEXT, DatumMahnung2 TEXT, DatumRA TEXT);
 CREATE TABLE [ASP_Wartungsverträge] (Vertragsnummer TEXT, Firmennummer TEXT, Firma TEXT, Zusatz TEXT, Strasse TEXT, PLZ TEXT, Ort TEXT, Beginn DATETIME, Lizenzen TEXT, [Monatsgebühr] REAL, Bemerkungen TEXT, Prozent REAL, Lizenzwert REAL);
 CREATE TABLE ASP_Sendungsprotokoll (ID TEXT, Firmennummer TEXT, Username TEXT, Tabelle TEXT, Typ INTEGER, Meldung TEXT, Zeit_Angelegt DATETIME);
+-- The errors the program reports (COMDB.Error_Send: the failed statement, its message, the time as German text).
+CREATE TABLE ASP_ErrorMsg (Firmennummer TEXT, Username TEXT, SQL TEXT, Message TEXT, Zeit_Angelegt TEXT);
 CREATE TABLE ASP_PreisModell (Modell TEXT, Bezeichnung TEXT, PreisMonat REAL, PreisPos1 REAL, PreisPosN REAL, PreisP50 REAL, PreisP100 REAL, PreisP500 REAL, PreisP500Plus REAL);
 CREATE TABLE ASP_Artikel (Artikelnummer TEXT, Artikelcode TEXT, Artikelbezeichnung TEXT, Preis REAL);
 CREATE TABLE ASP_Termine (ID INTEGER PRIMARY KEY, Jahr INTEGER, Monat INTEGER, Tag INTEGER, Beginn TEXT, Ende TEXT, PLZ TEXT, Firma TEXT);
@@ -62,6 +64,9 @@ INSERT INTO ASP_Tabellen VALUES (1, 'ADMIN', 'Verwaltung', -1, 380, 0, 0, 1), (2
 CREATE TABLE AES (ID TEXT, PartnerNr TEXT, Mandantennummer TEXT, Firmennummer TEXT, Username TEXT, Vorgangsnummer INTEGER, Bezugsnummer TEXT, MRN TEXT, Zollstatus TEXT, Statustext TEXT, EmpfaengerName TEXT, AnmelderName TEXT, Positionen INTEGER, XML TEXT, Stornierungsart TEXT, Stornierungsgrund TEXT, Stornierungsdatum DATETIME, ABD BLOB, Ausfuhrnachweis BLOB, User_angelegt TEXT, Zeit_angelegt DATETIME, User_geaendert TEXT, Zeit_geaendert DATETIME);
 CREATE TABLE AESDEMO AS SELECT * FROM AES WHERE 0;
 CREATE TABLE AESTEST AS SELECT * FROM AES WHERE 0;
+-- The current declarations on the server as the list reads them (table AM, Hauptmenü 2101): the sent ones of the three tables above.
+CREATE VIEW AM AS SELECT ID, Firmennummer, Username, Vorgangsnummer, Bezugsnummer, MRN, Zollstatus, Statustext, NULL AS Empfaenger, EmpfaengerName, AnmelderName,
+ Positionen, 0 AS [Anzahl Fehler], 0 AS PlausiStatus, NULL AS Checken, Zeit_angelegt, Zeit_geaendert FROM (SELECT * FROM AES UNION ALL SELECT * FROM AESDEMO UNION ALL SELECT * FROM AESTEST);
 -- The messenger: the vendor's administration as its user, the text of the ATLAS activation (MessengerMessage.ATLAS_AKTIVIERUNG).
 INSERT INTO ASP_MessengerUserName VALUES (1, 'SYRIRO', '00000', 'ADMIN', 'Verwaltung', '', 0);
 INSERT INTO ASP_MessengerBody VALUES ('400', 'Ihr ATLAS-Zugang ist freigeschaltet.');

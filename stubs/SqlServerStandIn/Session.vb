@@ -369,12 +369,13 @@ Friend Class Session
     End Sub
 
     ' The TDS type of a column from its declared SQLite type, or for an expression from its first value (whole numbers go
-    ' as int when they fit, as COUNT's would).
+    ' as int when they fit, as COUNT's would; text in the stored date form as datetime, as MIN() of a date column gives).
     Private Shared Function MapType(decl As String, sample As Object) As Col
         Dim d = decl.ToUpperInvariant()
         If d = "" AndAlso TypeOf sample Is Long Then d = If(CLng(sample) > Integer.MaxValue OrElse CLng(sample) < Integer.MinValue, "BIGINT", "INT")
         If d = "" AndAlso TypeOf sample Is Double Then d = "FLOAT"
         If d = "" AndAlso TypeOf sample Is Byte() Then d = "BLOB"
+        If d = "" AndAlso TypeOf sample Is String AndAlso Regex.IsMatch(CStr(sample), "^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d(\.\d+)?$") Then d = "DATETIME"
         Dim m = Regex.Match(d, "\(\s*(\d+)\s*(,\s*(\d+))?"), size = If(m.Success, CLng(m.Groups(1).Value), 0L)
         If d.Contains("BIGINT") Then Return New Col With {.T = &H26, .Size = 8}
         If d.Contains("INT") Then Return New Col With {.T = &H26, .Size = 4}

@@ -210,7 +210,7 @@ Public Class FormsTests
         Dim Datei As String = IO.Path.Combine(PATH_DB, "Listen", "ZD4.pdf"), Inhalt() As Byte = Text.Encoding.ASCII.GetBytes("%PDF-1.4 ZD4")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Datei)) : IO.File.WriteAllBytes(Datei, Inhalt)
         Leeren("Document", "ID = 'ZD4'") : Leeren("DocumentDetails", "ParentID = 'ZD4'")
-        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp) VALUES ('ZD4', 'Protokoll', 'ZD4 Protokoll', 'ZB-4714', 2)",
+        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp, Zeit_angelegt, Zeit_geaendert) VALUES ('ZD4', 'Protokoll', 'ZD4 Protokoll', 'ZB-4714', 2, '2024-05-04 10:00:00', '2024-05-04 10:00:00')",
                    "INSERT INTO DocumentDetails (ParentID, Feldname, Feldinhalt) VALUES ('ZD4', 'PDF', 'Listen\ZD4.pdf')")
         Dim p As DockPanel = Panel()
         WinFunctions.OEM_SearchDocument("Dokumentverwaltung", p, Nothing)
@@ -270,7 +270,7 @@ Public Class FormsTests
     <Fact>
     Public Sub Document0733_OpensFromTheDocumentListAndPrintsToAPdfThatHoldsItsValues()
         Leeren("DocumentDetails", "IDMain = 'ZD6'") : Leeren("Document", "ID = 'ZD6'")
-        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp) VALUES ('ZD6', '0733', 'ZD6 Ausfuhr', 'ZB-4716', 1)",
+        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp, Zeit_angelegt, Zeit_geaendert) VALUES ('ZD6', '0733', 'ZD6 Ausfuhr', 'ZB-4716', 1, '2024-05-06 10:00:00', '2024-05-06 10:00:00')",
                    "INSERT INTO DocumentDetails (IDMain, ParentID, Feldname, Feldinhalt, Typ) VALUES ('ZD6', 'ZD6', '33 Warennummer', '84713000', 0)")
         glb_Par.ProgrammModule = New DataTable ' the licence's modules as the login reads them: the form's own
         glb_Par.ProgrammModule.Columns.Add("Modulname") : glb_Par.ProgrammModule.Columns.Add("Grenzdatum") : glb_Par.ProgrammModule.Rows.Add("0733")

@@ -333,6 +333,8 @@ Partial Public Class COMFormProps
     Public ZuSpeichern As Boolean
     Public XMLPath As String = ""
     Public XMLKill As Boolean
+    ''' <summary>The reference numbers a new document is saved with.</summary>
+    Public Bezugsnummer1, Bezugsnummer2 As String
     ''' <summary>The form keeps its records as documents (Document, DocumentDetails): a form of the form list other than a table.</summary>
     Private Dokument As Boolean
     Public IsLoaded As Boolean
@@ -546,14 +548,18 @@ Partial Public Class COMFormProps
         std.UserTimeInsert = GetSystemTime() : std.UserTimeLastChange = std.UserTimeInsert
         Dim ID As Object
         Using DB_Open(RecDef.DBHandle, If(RecDef.LocalHost, 0, RecDef.ServerHandle), conn)
-            If Not Neu Then
-                For Each dt As DataTable In List_Details.Tables
-                    Dim wh() As Type_FldVal = Nothing
-                    TypeFldVal_Set(wh, W(If(dt.TableName = MainTableName(), DBF_ID, FLD.IDMAIN)), RecDef.IDRec, ID_GetTypeFromValue(RecDef.IDRec))
-                    Table_RecDelete(conn, dt.TableName, wh)
-                Next
+            If Dokument Then
+                ID = Data_SaveDocument(conn, RecDef, Neu, std)
+            Else
+                If Not Neu Then
+                    For Each dt As DataTable In List_Details.Tables
+                        Dim wh() As Type_FldVal = Nothing
+                        TypeFldVal_Set(wh, W(If(dt.TableName = MainTableName(), DBF_ID, FLD.IDMAIN)), RecDef.IDRec, ID_GetTypeFromValue(RecDef.IDRec))
+                        Table_RecDelete(conn, dt.TableName, wh)
+                    Next
+                End If
+                ID = Data_SaveDataSet(conn, If(Neu, Nothing, RecDef.IDRec), Neu, std, AnzErrSemantik)
             End If
-            ID = Data_SaveDataSet(conn, If(Neu, Nothing, RecDef.IDRec), Neu, std, AnzErrSemantik)
         End Using
         If Not ID_IsValid(ID) Then
             ErrNumber = conn.ErrorCode
@@ -562,6 +568,31 @@ Partial Public Class COMFormProps
         End If
         RecDef.IDRec = ID
         Return List_Details
+    End Function
+
+    ''' <summary>
+    ''' Saves the main table's row as document RecDef, as Data_LoadRecord reads it: a new one gets its header in Document
+    ''' (name, reference numbers, template), a stored one its change mark; each filled field becomes a text row of DocumentDetails.
+    ''' </summary>
+    Private Function Data_SaveDocument(ByVal conn As Type_Conn, ByVal RecDef As Type_RecDefine, ByVal Neu As Boolean, ByVal std As Type_DBStandardValues) As Object
+        Dim ID As Object = RecDef.IDRec, wh() As Type_FldVal = Nothing
+        If Neu Then
+            ID = Data_AddHeaderDokument(conn, DB_IDX_HEADER, FrmName, DATATYPE.FORMULAR_NORMAL, CString(RecDef.DokumentName), CString(Bezugsnummer1), CString(Bezugsnummer2), FormatVorlageAkt, "", std, Nothing, IDS.TEXTSET)
+            If Not ID_IsValid(ID) Then Return Nothing
+        Else
+            Dim fl() As Type_FldVal = Nothing
+            TypeFldVal_Set(wh, W(DBF_ID), ID)
+            TypeFldVal_Set(fl, W(DBF_USERNAME_GEAENDERT), std.UserLastChange)
+            TypeFldVal_Set(fl, W(DBF_ZEIT_LETZTEAENDERUNG), std.UserTimeLastChange, W(7006))
+            Table_RecUpdate(conn, TBL.DOCUMENT, fl, wh)
+            wh(0).Name = W(FLD.IDMAIN)
+            Table_RecDelete(conn, TBL.DOCUMENTDETAILS, wh)
+        End If
+        Dim row As DataRow = List_Details.Tables(MainTableName).Rows(0)
+        For Each c As DataColumn In row.Table.Columns
+            If Data_AddDetailDokument(conn, DB_IDX_DETAIL, ID, IDS.TEXTSET, c.ColumnName, CString(row(c)), "") <> ERR_SUCCESS Then Return Nothing
+        Next
+        Return ID
     End Function
 
     ''' <summary>Saves the record shown (List_Details) as RecDef(RecPtr) (Data_SaveRecord); False, with a message unless Still, when that failed.</summary>

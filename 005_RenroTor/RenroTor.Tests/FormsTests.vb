@@ -20,6 +20,8 @@ Public Class FormsTests
         Public Antworten() As String
         ''' <summary>Fills and sends the mail window when it comes up (outside the timer's tick).</summary>
         Public Mail As Action(Of WinSendMailToServer)
+        ''' <summary>The name typed into the dialog that asks for a document's name.</summary>
+        Public Name As String
         Private WithEvents T As New Timer With {.Interval = 200, .Enabled = True}
         Public Sub New(ByVal ParamArray Antworten() As String)
             Me.Antworten = Antworten
@@ -32,12 +34,13 @@ Public Class FormsTests
                 End If
                 Dim txt As Reflection.FieldInfo = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(txt Is Nothing, f.Text, CStr(txt.GetValue(f))))
-                Dim b As Button = Knoepfe(f).FirstOrDefault(Function(k) Antworten.Any(Function(a) k.Text.Replace("&", "").StartsWith(a)))
+                If TypeOf f Is WinDocumentSave AndAlso Name IsNot Nothing Then Steuerelemente(f).OfType(Of ComboBox).First.Text = Name
+                Dim b As Button = Steuerelemente(f).OfType(Of Button).FirstOrDefault(Function(k) Antworten.Any(Function(a) k.Text.Replace("&", "").StartsWith(a)))
                 If b IsNot Nothing Then b.PerformClick() Else f.Close()
             Next
         End Sub
-        Private Shared Function Knoepfe(ByVal c As Control) As IEnumerable(Of Button)
-            Return c.Controls.OfType(Of Button).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Knoepfe(x)))
+        Private Shared Function Steuerelemente(ByVal c As Control) As IEnumerable(Of Control)
+            Return c.Controls.Cast(Of Control).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Steuerelemente(x)))
         End Function
         Public Sub Dispose() Implements IDisposable.Dispose
             T.Dispose()
@@ -299,6 +302,47 @@ Public Class FormsTests
         Dim p2 As DockPanel = Panel()
         WinFunctions.OEM_DocumentsOpenXML(glb_AutoSaveDir, p2, True)
         Assert.Equal({"ZB-4717", "ZB-4717"}, p2.Documents.OfType(Of WinFormular).Select(Function(f) f.Controls.Find("7 Bezugsnummer", True)(0).Text))
+    End Sub
+
+    <Fact>
+    Public Sub FormUZ_OpenedFromTheFormList_IsSavedAsDocument_FoundReopenedAndSavedUnderASecondName()
+        Ausfuehren("DELETE FROM DocumentDetails WHERE IDMain IN (SELECT ID FROM Document WHERE Maskenname = 'UZ')", "DELETE FROM Document WHERE Maskenname = 'UZ'")
+        Dim p As DockPanel = Panel(), Felder() As String = {"Absender/1", "Empfänger/1", "Ursprungsland/1", "Warenbeschreibung/1", "Menge/1"}
+        Dim Werte_() As String = {"Muster GmbH", "Kunde AG", "DE", "Zuchtpferde", "2 Stück"}
+        WinFunctions.OEM_SearchFormular("Formularverwaltung", p, False, Nothing)
+        Dim s As WinDocumentSearch = p.Documents.OfType(Of WinDocumentSearch).Single
+        s.Search_Refresh(False, False)
+        Dim g As DataGridView = s.Controls.Find("DataGridView1", True).OfType(Of DataGridView).Single
+        Assert.Equal({"0733", "0734", "ATR", "EUR1", "UZ"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Name").Value)).OrderBy(Function(x) x))
+        g.ClearSelection() : g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Name").Value) = "UZ").Selected = True
+        s.Call_Fkt(3100, "")
+        Dim w As WinFormular = p.Documents.OfType(Of WinFormular).Single
+        For i As Integer = 0 To 4 : Eingeben(w, Felder(i), Werte_(i)) : Next
+        Using d As New Dialoge("Archivieren") With {.Name = "ZU Muster"}
+            w.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+        End Using
+        ' The document list finds it and opens it with the values; the explorer shows it under UZ.
+        WinFunctions.OEM_SearchDocument("Dokumentverwaltung", p, Nothing)
+        Dim ds As WinDocumentSearch = p.Documents.OfType(Of WinDocumentSearch).Last
+        ds.Controls.Find("txtDokumentName", True)(0).Text = "ZU Muster"
+        ds.Search_Refresh(False, False)
+        ds.Controls.Find("DataGridView1", True).OfType(Of DataGridView).Single.Rows(0).Selected = True
+        ds.Call_Fkt(3000, "")
+        Dim w2 As WinFormular = p.Documents.OfType(Of WinFormular).Last
+        Assert.NotSame(w, w2)
+        Assert.Equal(Werte_, Felder.Select(Function(f) w2.Controls.Find(f, True)(0).Text))
+        WinFunctions.OEM_Explorer("Explorer", p, Nothing)
+        Dim t As TreeView = p.Documents.OfType(Of WINExplorer).Single.Controls.OfType(Of TreeView).Single
+        Assert.Equal({"ZU Muster"}, t.Nodes("UZ").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Using d As New Dialoge("Archivieren") With {.Name = "ZU Muster 2"}
+            w2.Call_Fkt(FKT.FORMULAR_SPEICHERNUNTER, "")
+        End Using
+        Eingeben(w2, "Menge/1", "3 Stück") ' saved again: the second document's values change
+        w2.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+        Assert.Equal({"ZU Muster", "ZU Muster 2"}, Werte("Document", "Satzname", "Maskenname = 'UZ' ORDER BY Satzname"))
+        Assert.Equal({"2 Stück", "3 Stück"}, Werte("DocumentDetails", "Feldinhalt", "Feldname = 'Menge/1' AND IDMain IN (SELECT ID FROM Document WHERE Maskenname = 'UZ') ORDER BY Feldinhalt"))
+        Assert.Equal(5, Werte("DocumentDetails", "Feldinhalt", "IDMain IN (SELECT ID FROM Document WHERE Satzname = 'ZU Muster 2')").Length)
+        p.Documents.OfType(Of WinFormular).ToList.ForEach(Sub(f) f.Close()) ' their drafts go with them
     End Sub
 
 End Class

@@ -54,6 +54,7 @@ Partial Public Class WinFormular
             Case FKT.FORMULAR_NEU : Formular_Neu()
             Case FKT.FORMULAR_AENDERN : FieldMode = E_FieldMode.FIELD_NEW : Form_SetFieldMode(False) : ControlMenuItemsStatus()
             Case FKT.FORMULAR_SPEICHERN : Formular_Save(FKT.FORMULAR_SPEICHERN)
+            Case FKT.FORMULAR_SPEICHERNUNTER : Formular_Save(FKT.FORMULAR_SPEICHERNUNTER)
             Case FKT.MDI_DOKUMENT_LOESCHEN : Formular_Loeschen()
             Case FKT.FORMULAR_FILTERN
                 ' Search: the emptied fields take patterns (LoadFilteredRecord); a second click ends it.
@@ -123,11 +124,19 @@ Partial Public Class WinFormular
         If OEM_WinInfoCount(_Container, InfoWin) > 0 Then InfoFenster = InfoWin
     End Sub
 
-    ''' <summary>Saves the shown records and lists them anew; False (with the faults shown) when a field's check or saving failed.</summary>
+    ''' <summary>
+    ''' Saves the shown records and lists them anew (Speichern unter: as a new record; a new document is named first);
+    ''' False (with the faults shown) when a field's check or saving failed or the naming was cancelled.
+    ''' </summary>
     Private Function Formular_Save(ByVal Func As FKT) As Boolean
         Dim ErrList As New List(Of Type_Error)
         CheckBedingungen(ErrList)
         If ErrList.Count > 0 Then ShowMessage(String.Join(vbCrLf, ErrList.Select(Function(e) e.FieldName & ": " & F.GetErrMessage(e.FeldInhalt, e.Code)))) : Return False
+        If F.FormTyp <> FORMULARTYP.TABELLE AndAlso (Func = FKT.FORMULAR_SPEICHERNUNTER OrElse Not ID_IsValid(F.RecDef(F.RecPtr).IDRec)) Then
+            If Not Dokument_Benennen() Then Return False
+        ElseIf Func = FKT.FORMULAR_SPEICHERNUNTER Then
+            F.RecDef(F.RecPtr).IDRec = ID_Init(F.IDType)
+        End If
         If Not F.DB_Save(False) Then Return False
         Form_AutoSaveKill(False)
         F.ZuSpeichern = False
@@ -135,6 +144,16 @@ Partial Public Class WinFormular
         FieldMode = E_FieldMode.FIELD_SHOW : Form_SetFieldMode(False)
         ShowAllRecords()
         ControlMenuItemsStatus()
+        Return True
+    End Function
+
+    ''' <summary>Asks for the name, reference numbers and template of the document to be saved as a new one; False when cancelled.</summary>
+    Private Function Dokument_Benennen() As Boolean
+        Dim Name As String = F.RecDef(F.RecPtr).DokumentName, Vorlage As String = F.FormatVorlageAkt, dt As DataTable = Nothing
+        Call New WinDocumentSave().GetDocumentName(F.FrmName, DATATYPE.DOCUMENT, dt, Name, F.Bezugsnummer1, F.Bezugsnummer2, Vorlage, TBL.DOCUMENT)
+        If Name = "" Then Return False
+        F.RecDef(F.RecPtr).DokumentName = Name : F.RecDef(F.RecPtr).IDRec = ID_Init(IDS.TEXTSET) : F.FormatVorlageAkt = Vorlage
+        TabText = GetTabText()
         Return True
     End Function
 

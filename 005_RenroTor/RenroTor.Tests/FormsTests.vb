@@ -190,6 +190,16 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub Intrastat_TheListsShowTheMovementsByDirection_TheDeclarationAllOfThem()
+        Ausfuehren("DELETE FROM INTRASTAT", "INSERT INTO INTRASTAT (Versendung, Warennummer, Mitgliedstaat) VALUES (1, '84713000', 'FR'), (0, '84713000', 'NL'), (1, '01012100', 'NL')")
+        Dim p As DockPanel = Panel()
+        WinFunctions.OEM_OpenINTRAList("INTRASTAT (Versendung)", p, Nothing, True)
+        WinFunctions.OEM_OpenINTRAList("INTRASTAT (Eingang)", p, Nothing, False)
+        WinFunctions.OEM_MakeINTRAFiles("INTRASTAT (Meldungen)", p, Nothing)
+        Assert.Equal({"FR NL", "NL", "FR NL NL"}, p.Documents.OfType(Of WinQuery).Select(Function(q) String.Join(" ", q.dt_query.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Mitgliedstaat"))))))
+    End Sub
+
+    <Fact>
     Public Sub DocumentSearch_FiltersByReferenceNumberAndDocumentType()
         Leeren("Document", "ID LIKE 'ZD%'")
         Ausfuehren("INSERT INTO Document (ID, Firmennummer, Maskenname, Satzname, Bezugsnummer1, Datentyp, User_angelegt, Zeit_angelegt, User_geaendert, Zeit_geaendert) VALUES " &

@@ -45,3 +45,5 @@ ALTER TABLE AM ADD NachweiseSendenAn NVARCHAR(255);
 CREATE TABLE DatenLesen (ID INTEGER PRIMARY KEY AUTOINCREMENT);
 -- The run messages of the data imports (Service_SaveMessage).
 CREATE TABLE ServiceMeldungen (ID INTEGER PRIMARY KEY, IDService INTEGER, IDGruppe NVARCHAR(30), Titel NVARCHAR(60), Meldung NTEXT, Zeit DATETIME);
+-- The INTRASTAT movements (Hauptmenü 3000/3002: dispatches Versendung = 1 / arrivals 0 in the query window, 3001 all of them).
+CREATE TABLE INTRASTAT (ID INTEGER PRIMARY KEY AUTOINCREMENT, Versendung BIT DEFAULT 1, Jahr INTEGER, Monat INTEGER, Bezugsnummer NVARCHAR(35), Warennummer NVARCHAR(11), Warenbezeichnung NVARCHAR(280), Mitgliedstaat NVARCHAR(2), Ursprungsland NVARCHAR(2), Bundesland NVARCHAR(2), [Art des Geschaefts] NVARCHAR(2), Verkehrszweig NVARCHAR(2), Eigenmasse FLOAT, [Besondere Masseinheit] FLOAT, Rechnungsbetrag FLOAT, [Statistischer Wert] FLOAT, Firmennummer NVARCHAR(5), User_angelegt NVARCHAR(20), Zeit_angelegt DATETIME, User_geaendert NVARCHAR(20), Zeit_geaendert DATETIME);

@@ -200,6 +200,20 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub MakeTableAM_BuildsTheDeclarationWithTheTextColumnsOfItsFields()
+        Ausfuehren("ALTER TABLE AM RENAME TO AM_vorher")
+        Try
+            WinFunctions.OEM_MakeTable("AM", 0, True)
+            Dim conn As New Type_Conn
+            Using DB_Open(0, True, conn)
+                Assert.Equal({"nvarchar(17)", "nvarchar(22)"}, {"AnmelderTIN", "Bezugsnummer"}.Select(Function(c) COMDBSchema.Schema_GetColumnInfoText(conn, "AM", c, DB_TYP.ADO_Sql2000)))
+            End Using
+        Finally
+            Ausfuehren("DROP TABLE AM", "ALTER TABLE AM_vorher RENAME TO AM")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DocumentSearch_FiltersByReferenceNumberAndDocumentType()
         Leeren("Document", "ID LIKE 'ZD%'")
         Ausfuehren("INSERT INTO Document (ID, Firmennummer, Maskenname, Satzname, Bezugsnummer1, Datentyp, User_angelegt, Zeit_angelegt, User_geaendert, Zeit_geaendert) VALUES " &

@@ -20,6 +20,8 @@ Public Class FormsTests
         Public Antworten() As String
         ''' <summary>Fills and sends the mail window when it comes up (outside the timer's tick).</summary>
         Public Mail As Action(Of WinSendMailToServer)
+        ''' <summary>The name typed into the dialog that asks for a document's name.</summary>
+        Public Name As String
         Private WithEvents T As New Timer With {.Interval = 200, .Enabled = True}
         Public Sub New(ByVal ParamArray Antworten() As String)
             Me.Antworten = Antworten
@@ -32,12 +34,13 @@ Public Class FormsTests
                 End If
                 Dim txt As Reflection.FieldInfo = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(txt Is Nothing, f.Text, CStr(txt.GetValue(f))))
-                Dim b As Button = Knoepfe(f).FirstOrDefault(Function(k) Antworten.Any(Function(a) k.Text.Replace("&", "").StartsWith(a)))
+                If TypeOf f Is WinDocumentSave AndAlso Name IsNot Nothing Then Steuerelemente(f).OfType(Of ComboBox).First.Text = Name
+                Dim b As Button = Steuerelemente(f).OfType(Of Button).FirstOrDefault(Function(k) Antworten.Any(Function(a) k.Text.Replace("&", "").StartsWith(a)))
                 If b IsNot Nothing Then b.PerformClick() Else f.Close()
             Next
         End Sub
-        Private Shared Function Knoepfe(ByVal c As Control) As IEnumerable(Of Button)
-            Return c.Controls.OfType(Of Button).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Knoepfe(x)))
+        Private Shared Function Steuerelemente(ByVal c As Control) As IEnumerable(Of Control)
+            Return c.Controls.Cast(Of Control).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Steuerelemente(x)))
         End Function
         Public Sub Dispose() Implements IDisposable.Dispose
             T.Dispose()
@@ -187,6 +190,30 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub Intrastat_TheListsShowTheMovementsByDirection_TheDeclarationAllOfThem()
+        Ausfuehren("DELETE FROM INTRASTAT", "INSERT INTO INTRASTAT (Versendung, Warennummer, Mitgliedstaat) VALUES (1, '84713000', 'FR'), (0, '84713000', 'NL'), (1, '01012100', 'NL')")
+        Dim p As DockPanel = Panel()
+        WinFunctions.OEM_OpenINTRAList("INTRASTAT (Versendung)", p, Nothing, True)
+        WinFunctions.OEM_OpenINTRAList("INTRASTAT (Eingang)", p, Nothing, False)
+        WinFunctions.OEM_MakeINTRAFiles("INTRASTAT (Meldungen)", p, Nothing)
+        Assert.Equal({"FR NL", "NL", "FR NL NL"}, p.Documents.OfType(Of WinQuery).Select(Function(q) String.Join(" ", q.dt_query.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Mitgliedstaat"))))))
+    End Sub
+
+    <Fact>
+    Public Sub MakeTableAM_BuildsTheDeclarationWithTheTextColumnsOfItsFields()
+        Ausfuehren("ALTER TABLE AM RENAME TO AM_vorher")
+        Try
+            WinFunctions.OEM_MakeTable("AM", 0, True)
+            Dim conn As New Type_Conn
+            Using DB_Open(0, True, conn)
+                Assert.Equal({"nvarchar(17)", "nvarchar(22)"}, {"AnmelderTIN", "Bezugsnummer"}.Select(Function(c) COMDBSchema.Schema_GetColumnInfoText(conn, "AM", c, DB_TYP.ADO_Sql2000)))
+            End Using
+        Finally
+            Ausfuehren("DROP TABLE AM", "ALTER TABLE AM_vorher RENAME TO AM")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DocumentSearch_FiltersByReferenceNumberAndDocumentType()
         Leeren("Document", "ID LIKE 'ZD%'")
         Ausfuehren("INSERT INTO Document (ID, Firmennummer, Maskenname, Satzname, Bezugsnummer1, Datentyp, User_angelegt, Zeit_angelegt, User_geaendert, Zeit_geaendert) VALUES " &
@@ -210,7 +237,7 @@ Public Class FormsTests
         Dim Datei As String = IO.Path.Combine(PATH_DB, "Listen", "ZD4.pdf"), Inhalt() As Byte = Text.Encoding.ASCII.GetBytes("%PDF-1.4 ZD4")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Datei)) : IO.File.WriteAllBytes(Datei, Inhalt)
         Leeren("Document", "ID = 'ZD4'") : Leeren("DocumentDetails", "ParentID = 'ZD4'")
-        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp) VALUES ('ZD4', 'Protokoll', 'ZD4 Protokoll', 'ZB-4714', 2)",
+        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp, Zeit_angelegt, Zeit_geaendert) VALUES ('ZD4', 'Protokoll', 'ZD4 Protokoll', 'ZB-4714', 2, '2024-05-04 10:00:00', '2024-05-04 10:00:00')",
                    "INSERT INTO DocumentDetails (ParentID, Feldname, Feldinhalt) VALUES ('ZD4', 'PDF', 'Listen\ZD4.pdf')")
         Dim p As DockPanel = Panel()
         WinFunctions.OEM_SearchDocument("Dokumentverwaltung", p, Nothing)
@@ -270,7 +297,7 @@ Public Class FormsTests
     <Fact>
     Public Sub Document0733_OpensFromTheDocumentListAndPrintsToAPdfThatHoldsItsValues()
         Leeren("DocumentDetails", "IDMain = 'ZD6'") : Leeren("Document", "ID = 'ZD6'")
-        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp) VALUES ('ZD6', '0733', 'ZD6 Ausfuhr', 'ZB-4716', 1)",
+        Ausfuehren("INSERT INTO Document (ID, Maskenname, Satzname, Bezugsnummer1, Datentyp, Zeit_angelegt, Zeit_geaendert) VALUES ('ZD6', '0733', 'ZD6 Ausfuhr', 'ZB-4716', 1, '2024-05-06 10:00:00', '2024-05-06 10:00:00')",
                    "INSERT INTO DocumentDetails (IDMain, ParentID, Feldname, Feldinhalt, Typ) VALUES ('ZD6', 'ZD6', '33 Warennummer', '84713000', 0)")
         glb_Par.ProgrammModule = New DataTable ' the licence's modules as the login reads them: the form's own
         glb_Par.ProgrammModule.Columns.Add("Modulname") : glb_Par.ProgrammModule.Columns.Add("Grenzdatum") : glb_Par.ProgrammModule.Rows.Add("0733")
@@ -299,6 +326,47 @@ Public Class FormsTests
         Dim p2 As DockPanel = Panel()
         WinFunctions.OEM_DocumentsOpenXML(glb_AutoSaveDir, p2, True)
         Assert.Equal({"ZB-4717", "ZB-4717"}, p2.Documents.OfType(Of WinFormular).Select(Function(f) f.Controls.Find("7 Bezugsnummer", True)(0).Text))
+    End Sub
+
+    <Fact>
+    Public Sub FormUZ_OpenedFromTheFormList_IsSavedAsDocument_FoundReopenedAndSavedUnderASecondName()
+        Ausfuehren("DELETE FROM DocumentDetails WHERE IDMain IN (SELECT ID FROM Document WHERE Maskenname = 'UZ')", "DELETE FROM Document WHERE Maskenname = 'UZ'")
+        Dim p As DockPanel = Panel(), Felder() As String = {"Absender/1", "Empfänger/1", "Ursprungsland/1", "Warenbeschreibung/1", "Menge/1"}
+        Dim Werte_() As String = {"Muster GmbH", "Kunde AG", "DE", "Zuchtpferde", "2 Stück"}
+        WinFunctions.OEM_SearchFormular("Formularverwaltung", p, False, Nothing)
+        Dim s As WinDocumentSearch = p.Documents.OfType(Of WinDocumentSearch).Single
+        s.Search_Refresh(False, False)
+        Dim g As DataGridView = s.Controls.Find("DataGridView1", True).OfType(Of DataGridView).Single
+        Assert.Equal({"0733", "0734", "ATR", "EUR1", "UZ"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Name").Value)).OrderBy(Function(x) x))
+        g.ClearSelection() : g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Name").Value) = "UZ").Selected = True
+        s.Call_Fkt(3100, "")
+        Dim w As WinFormular = p.Documents.OfType(Of WinFormular).Single
+        For i As Integer = 0 To 4 : Eingeben(w, Felder(i), Werte_(i)) : Next
+        Using d As New Dialoge("Archivieren") With {.Name = "ZU Muster"}
+            w.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+        End Using
+        ' The document list finds it and opens it with the values; the explorer shows it under UZ.
+        WinFunctions.OEM_SearchDocument("Dokumentverwaltung", p, Nothing)
+        Dim ds As WinDocumentSearch = p.Documents.OfType(Of WinDocumentSearch).Last
+        ds.Controls.Find("txtDokumentName", True)(0).Text = "ZU Muster"
+        ds.Search_Refresh(False, False)
+        ds.Controls.Find("DataGridView1", True).OfType(Of DataGridView).Single.Rows(0).Selected = True
+        ds.Call_Fkt(3000, "")
+        Dim w2 As WinFormular = p.Documents.OfType(Of WinFormular).Last
+        Assert.NotSame(w, w2)
+        Assert.Equal(Werte_, Felder.Select(Function(f) w2.Controls.Find(f, True)(0).Text))
+        WinFunctions.OEM_Explorer("Explorer", p, Nothing)
+        Dim t As TreeView = p.Documents.OfType(Of WINExplorer).Single.Controls.OfType(Of TreeView).Single
+        Assert.Equal({"ZU Muster"}, t.Nodes("UZ").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Using d As New Dialoge("Archivieren") With {.Name = "ZU Muster 2"}
+            w2.Call_Fkt(FKT.FORMULAR_SPEICHERNUNTER, "")
+        End Using
+        Eingeben(w2, "Menge/1", "3 Stück") ' saved again: the second document's values change
+        w2.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+        Assert.Equal({"ZU Muster", "ZU Muster 2"}, Werte("Document", "Satzname", "Maskenname = 'UZ' ORDER BY Satzname"))
+        Assert.Equal({"2 Stück", "3 Stück"}, Werte("DocumentDetails", "Feldinhalt", "Feldname = 'Menge/1' AND IDMain IN (SELECT ID FROM Document WHERE Maskenname = 'UZ') ORDER BY Feldinhalt"))
+        Assert.Equal(5, Werte("DocumentDetails", "Feldinhalt", "IDMain IN (SELECT ID FROM Document WHERE Satzname = 'ZU Muster 2')").Length)
+        p.Documents.OfType(Of WinFormular).ToList.ForEach(Sub(f) f.Close()) ' their drafts go with them
     End Sub
 
 End Class

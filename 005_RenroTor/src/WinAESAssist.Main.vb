@@ -328,6 +328,7 @@ Partial Public Class WinAESAssist
     Private Sub LoadThemaMenu(ByVal ThemaNr As Integer, ByVal Aufbauen As Boolean, ByVal Checken As Boolean)
         If Not Aufbauen Then Exit Sub
         RemoveControls()
+        KeyPressedList = New ArrayList ' the fields typed into on this page (cmb_KeyDown, fld_KeyPress)
         Dim y As Integer = yTopField, ti As Integer = 0, lbl As Label = Nothing
         Select Case ThemaNr
             Case 0
@@ -373,6 +374,8 @@ Partial Public Class WinAESAssist
                 Exit Sub
         End Select
         Dim Gruppe As Integer = If(Thema(ThemaNr).StartsWith("Pos."), 12, ThemaNr)
+        ' Combo boxes without a code table (the handlers keep them as such): their lists hold the values entered before, as those of the names do.
+        Dim Listenfelder() As String = {"Incoterm", "Lieferbedingung Ort", "Lieferbedingung Text", "Artikelnummer", "Warennummer", "Verfahren 2", "Ursprungsbundesland"}
         For Each r As DataRow In f.List_Fields.Select("Gruppennummer = " & Gruppe.ToString, "Taborder")
             Dim fn As String = CString(r(W(2032)))
             Dim Bez As String = MakeFeldBezeichnung(fn, CString(r("FeldBeschreibung")))
@@ -380,7 +383,7 @@ Partial Public Class WinAESAssist
             Dim Typ As String = CString(r(W(2077))).ToUpper
             If Typ = "DATE" Or Typ = "DATETIME" Then
                 InsertDateTimePicker(Bez, fn, 10, 220, y, 200, ti, lbl)
-            ElseIf CString(r("Ressourcecode")) <> "" Then
+            ElseIf CString(r("Ressourcecode")) <> "" OrElse Array.IndexOf(Listenfelder, fn) >= 0 OrElse fn.EndsWith("Name") Then
                 InsertComboBox(Pan, Bez, fn, 10, 220, y, Len, 400, ti, lbl, CString(r("KeyVerweise")), Nothing, "", False)
             Else
                 InsertTextbox(Bez, fn, 10, 220, y, Len, 400, yAdd, False, ti, lbl)
@@ -390,6 +393,17 @@ Partial Public Class WinAESAssist
             If fn = "Ausgangszollstelle" Then lblInfoEXT = InsertLabel(Pan, InfoEXT, 630, y) : lblOeffEXT = InsertLabel(Pan, OeffEXT, 830, y)
             y += yAdd
         Next
+        ' The controls the handlers use for the fields of this page (Nothing where it has none): the party of pages 3 to 6,
+        ' the recipient, the terms of delivery and the fields of a position.
+        Dim Art As String = If(Gruppe >= 3 AndAlso Gruppe <= 6, {"Anmelder", "AnmelderVertreter", "Ausfuehrer", "Subunternehmer"}(Gruppe - 3), "-")
+        txtBeteiligterTIN = FindField(Art & "TIN") : txtBeteiligterName = FindField(Art & "Name") : txtBeteiligterStrasse = FindField(Art & "Strasse")
+        txtBeteiligterPlz = FindField(Art & "PLZ") : txtBeteiligterOrt = FindField(Art & "Ort") : txtBeteiligterLand = FindField(Art & "Land")
+        txtEmpfaengerTIN = FindField("EmpfaengerTIN") : txtEmpfaengerName = FindField("EmpfaengerName") : txtEmpfaengerStrasse = FindField("EmpfaengerStrasse")
+        txtEmpfaengerPlz = FindField("EmpfaengerPLZ") : txtEmpfaengerOrt = FindField("EmpfaengerOrt") : txtEmpfaengerLand = FindField("EmpfaengerLand")
+        txtBestimmungsLand = FindField("Bestimmungsland") : cmbIncoterm = FindField("Incoterm")
+        cmbOrt = FindField("Lieferbedingung Ort") : lblOrt = FindField("lblLieferbedingung Ort") : cmbText = FindField("Lieferbedingung Text") : lblText = FindField("lblLieferbedingung Text")
+        txtArtNr = FindField("Artikelnummer") : txtWNr = FindField("Warennummer") : txtWBez = FindField("Warenbezeichnung") : txtEigenmasse = FindField("Eigenmasse")
+        txtVerfahren1 = FindField("Verfahren 1") : txtVerfahren2 = FindField("Verfahren 2") : txtUL = FindField("Ursprungsland") : txtULBL = FindField("Ursprungsbundesland")
         ' The recipient's and the subcontractor's sanction-list check is switched on here (CheckBox_CheckedChanged, Lost_Focus).
         If Gruppe = 6 Then chkComplianceSubUnternehmer = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungSubunternehmer", 10, y, ti) : chkComplianceSubUnternehmer.Checked = ModeComplianceSubunternehmer : y += yAdd
         If Gruppe = 7 Then chkComplianceEmpfaenger = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungEmpfänger", 10, y, ti) : chkComplianceEmpfaenger.Checked = ModeComplianceEmpfaenger : y += yAdd

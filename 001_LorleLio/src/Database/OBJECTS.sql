@@ -115,3 +115,5 @@ INSERT INTO RessourceSuchfelder (ID,Nummer,Suchfeld,Beschreibung,Feldlaenge) VAL
 UPDATE FormularFelder SET Ressourcecode = 'Länder' WHERE Formularname = 'AM' AND Feldname IN ('AnmelderLand','AnmelderVertreterLand','AusfuehrerLand','SubunternehmerLand','EmpfaengerLand','Bestimmungsland','Nationalitaet Befoerderungsmittel','Ursprungsland');
 UPDATE FormularFelder SET Ressourcecode = 'Zollstellen' WHERE Formularname = 'AM' AND Feldname IN ('Ausfuhrzollstelle','Ausgangszollstelle','Ausfuhrzollstelle eAM');
 UPDATE FormularFelder SET Ressourcecode = 'Verfahren' WHERE Formularname = 'AM' AND Feldname = 'Verfahren 1';
+-- The recipient's name lists the stored recipients (KeyVerweise "database.table.field"; typing a stored one takes its address, LadeEmpfaenger).
+UPDATE FormularFelder SET KeyVerweise = '0.AESEmpfaenger.EmpfaengerName' WHERE Formularname = 'AM' AND Feldname = 'EmpfaengerName';

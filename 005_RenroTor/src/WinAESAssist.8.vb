@@ -520,6 +520,7 @@ Partial Public Class WinAESAssist
         Dim dg As DataGridView = CType(sender, DataGridView)
 
         CursorInField = False
+        dgvAkt = dg
 
         ' A read-only cell returns before FeldNameAktGrid is set, so the previous field name stays
         ' current.

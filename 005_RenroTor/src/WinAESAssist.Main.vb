@@ -234,10 +234,13 @@ Partial Public Class WinAESAssist
         dtUnterlagen = SubTable("AMPositionenUnterlagen", Pos)
         dtVorpapiere = SubTable("AMPositionenVorpapier", Pos)
         dtContainer = SubTable("AMPositionenContainer", Pos)
+        ' Binding a grid anew enters its first cell (DataGridView_CellEnter), which is no move of the cursor: the field it is in stays current.
+        Dim InFeld As Boolean = CursorInField, dgv As DataGridView = dgvAkt
         If dgvPackstuecke IsNot Nothing Then dgvPackstuecke.DataSource = dtPackstuecke
         If dgvUnterlagen IsNot Nothing Then dgvUnterlagen.DataSource = dtUnterlagen
         If dgvVorpapiere IsNot Nothing Then dgvVorpapiere.DataSource = dtVorpapiere
         If dgvContainer IsNot Nothing Then dgvContainer.DataSource = dtContainer
+        CursorInField = InFeld : dgvAkt = dgv
     End Sub
 
     Private Function SubTable(ByVal TblName As String, ByVal Pos As Integer) As DataTable
@@ -250,11 +253,26 @@ Partial Public Class WinAESAssist
         Return dt
     End Function
 
-    ''' <summary>Writes the lines of a grid (named after its table) back as the lines of the position.</summary>
+    ''' <summary>Writes the lines of a grid of the position's lines (named after its table AMPositionen...) back as the lines of the position.</summary>
     Private Sub SavePos(ByVal Pos As Integer, ByVal dgv As DataGridView)
-        If Pos < 1 OrElse dgv Is Nothing OrElse Not f.List_Details.Tables.Contains(dgv.Name) OrElse dgv.Name = "AMPositionen" Then Exit Sub
+        If Pos < 1 OrElse dgv Is Nothing OrElse Not dgv.Name.StartsWith("AMPositionen") OrElse dgv.Name = "AMPositionen" Then Exit Sub
         ClearSubPos(f.List_Details.Tables(dgv.Name), PosID(Pos))
         CopySubTable(dgv.Name, CType(dgv.DataSource, DataTable), PosID(Pos))
+    End Sub
+
+    ''' <summary>A value typed into a grid of the position's lines goes into the grid's table at once (Mono commits a new line only when another is chosen) and the lines are stored with the position.</summary>
+    Private Sub DataGridView_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        Dim dg As DataGridView = CType(sender, DataGridView)
+        dg.BindingContext(dg.DataSource).EndCurrentEdit()
+        ZuSpeichern = True
+        SavePos(SelectedPos, dg)
+        ControlMenuItems()
+    End Sub
+
+    ''' <summary>Leaving a grid of the position's lines checks the position again, as the Delete key does (WinAESAssist_KeyUp).</summary>
+    Private Sub DataGridView_Leave(ByVal sender As Object, ByVal e As EventArgs)
+        RenameNodePosition2(SelectedPos, CheckPos2(SelectedPos, CType(sender, DataGridView).Name, True))
+        ControlMenuItems()
     End Sub
 #End Region
 
@@ -443,7 +461,12 @@ Partial Public Class WinAESAssist
             Breiten(i) = 100
         Next
         ti += 1
-        Return InsertDataGrid(Pan, Name, Spalten.ToArray, Spalten.ToArray, Breiten, 10, y, 820, 120, ti, dt, Not AMLocked, Not AMLocked, Color.LightGray, 20)
+        Dim dgv As DataGridView = InsertDataGrid(Pan, Name, Spalten.ToArray, Spalten.ToArray, Breiten, 10, y, 820, 120, ti, dt, Not AMLocked, Not AMLocked, Color.LightGray, 20)
+        AddHandler dgv.CellEnter, AddressOf DataGridView_CellEnter ' the cursor in a grid of the declaration (not in the error list or a search)
+        If Name = "AMPositionen" Then Return dgv
+        AddHandler dgv.CellEndEdit, AddressOf DataGridView_CellEndEdit
+        AddHandler dgv.Leave, AddressOf DataGridView_Leave
+        Return dgv
     End Function
 
     ''' <summary>A grid of the columns FeldNamen (headers FeldBez, widths FeldWid; width 0 hides) on dt.</summary>
@@ -464,7 +487,6 @@ Partial Public Class WinAESAssist
             End If
         Next
         AddHandler dgv.CellClick, AddressOf DataGridView_CellClick
-        AddHandler dgv.CellEnter, AddressOf DataGridView_CellEnter
         AddHandler dgv.DoubleClick, AddressOf DataGridView_DoubleClick
         Return dgv
     End Function

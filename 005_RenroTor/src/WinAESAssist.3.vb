@@ -90,11 +90,13 @@ Partial Public Class WinAESAssist
             Return False
         End If
 
-        ' After a plain save or a save to file, a copied declaration becomes the edited one, so
-        ' the next save updates this record instead of copying again.
-        If (Modus = 0 Or Modus = 2) And AMSearchMode = MODE.AM_COPY Then
+        ' After a plain save or a save to file, a new or copied declaration becomes the edited one,
+        ' so the next save updates this record instead of storing another; stored, it counts as
+        ' loaded (LadeAM) and may be sent.
+        If (Modus = 0 Or Modus = 2) And (AMSearchMode = MODE.AM_COPY Or AMSearchMode = MODE.AM_NEW) Then
             AMSearchMode = MODE.AM_EDIT
         End If
+        RecLoaded = True
         f.ZuSpeichern = False
         ControlMenuItems()
 

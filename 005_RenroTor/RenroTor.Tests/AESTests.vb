@@ -343,4 +343,85 @@ Public Class AESTests
         Assert.Contains(Meldungen, Function(m) m.Contains("BEISPIELOW, BORIS"))
         Assert.Equal(0, Pruefen("Muster GmbH"))
     End Sub
+
+    Private Shared Sub Ruf(ByVal c As Control, ByVal Methode As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>Types into the fields of the page shown as a user does ("Name=Text"): into the field, a key, the text, out of it.</summary>
+    Private Shared Sub Tippen(ByVal w As WinAESAssist, ByVal ParamArray NameText() As String)
+        For Each nt In NameText
+            Dim c = Ctl(w, nt.Split("="c)(0))
+            Ruf(c, "OnGotFocus", EventArgs.Empty)
+            If TypeOf c Is ComboBox Then Ruf(c, "OnKeyUp", New KeyEventArgs(Keys.D1)) Else Ruf(c, "OnKeyPress", New KeyPressEventArgs("1"c))
+            c.Text = nt.Split("="c)(1)
+            Ruf(c, "OnLostFocus", EventArgs.Empty)
+        Next
+    End Sub
+
+    ''' <summary>In field Name, once the check that the last input started (Timer1) has run, picks Code from the field's "Codeliste" (60300).</summary>
+    Private Sub Codeliste(ByVal w As WinAESAssist, ByVal Name As String, ByVal Code As String)
+        Ruf(Ctl(w, Name), "OnGotFocus", EventArgs.Empty)
+        Do While CInt(Feld(w, "EingabeZaehler")) < 0 AndAlso CType(Feld(w, "Timer1"), Timer).Enabled : Application.DoEvents() : Loop
+        Antwort = "Übernehmen" : Eingabe = Code
+        w.Call_Fkt(60300, "")
+        Ruf(Ctl(w, Name), "OnLostFocus", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Types a line into grid Grid of the page as a user does ("Spalte=Text"): into its empty last line, cell by cell, then out of the grid.</summary>
+    Private Shared Sub Zeile(ByVal w As WinAESAssist, ByVal Grid As String, ByVal ParamArray SpalteText() As String)
+        Dim g = CType(Ctl(w, Grid), DataGridView)
+        g.CurrentCell = g.Rows(g.NewRowIndex).Cells(SpalteText(0).Split("="c)(0))
+        For Each st In SpalteText
+            g.CurrentCell = g.Rows(g.CurrentCell.RowIndex).Cells(st.Split("="c)(0))
+            g.BeginEdit(True)
+            g.EditingControl.Text = st.Split("="c)(1)
+            g.EndEdit()
+        Next
+        Ruf(g, "OnLeave", EventArgs.Empty)
+    End Sub
+
+    Private Shared Function Menue(ByVal w As WinAESAssist, ByVal ID As Long) As ToolStripItem
+        Return CType(Feld(w, "mnu"), WINMenu).Function_GetToolStripItem(ID)
+    End Function
+
+    <Fact>
+    Public Sub Assistent_NeueAnmeldungGetipptGespeichertUndGesendet()
+        Dim w = Seite("Ich möchte_0") ' "eine neue Ausfuhranmeldung erstellen", then "Weiter" through the pages
+        w.Call_Fkt(60201, "")
+        Tippen(w, "AnmelderTIN=DE4711000000001", "AnmelderName=Musterwerk Kugellager GmbH", "AnmelderStrasse=Werkstr. 5", "AnmelderPLZ=97421", "AnmelderOrt=Schweinfurt", "AnmelderLand=DE")
+        w.Call_Fkt(60201, "")
+        Tippen(w, "EmpfaengerName=Acme Bearings Inc.", "EmpfaengerStrasse=5th Avenue 1", "EmpfaengerPLZ=10001", "EmpfaengerOrt=New York", "EmpfaengerLand=US")
+        w.Call_Fkt(60201, "")
+        Tippen(w, "Bezugsnummer=" & Bezug)
+        Codeliste(w, "Ausfuhrzollstelle", "DE004500")
+        Codeliste(w, "Ausgangszollstelle", "DE004501")
+        w.Call_Fkt(60201, "")
+        Tippen(w, "Bestimmungsland=US", "Art des Geschaefts=11", "Incoterm=FCA", "Lieferbedingung Ort=Schweinfurt", "Rechnungsbetrag=12500", "Waehrung=EUR")
+        w.Call_Fkt(60201, "")
+        Tippen(w, "Verkehrszweig Inland=3", "Verkehrszweig Grenze=4", "Art Befoerderungsmittel=41", "Nationalitaet Befoerderungsmittel=DE")
+        w.Call_Fkt(60201, "")
+        Tippen(w, "Warennummer=84821010", "Warenbezeichnung=Rillenkugellager 6204", "Ursprungsbundesland=09", "Ursprungsland=DE", "Rohmasse=120", "Eigenmasse=100",
+               "Statistischer Wert=8000", "Statistische Menge=400", "Vorpapierart=OHNE")
+        Zeile(w, "AMPositionenPackstuecke", "Anzahl=4", "Packstückart=CT", "Zeichen=MKG")
+        Codeliste(w, "Verfahren 1", "1000")
+        w.Call_Fkt(60201, "") ' the second position
+        Tippen(w, "Warennummer=84822000", "Warenbezeichnung=Kegelrollenlager 30205", "Verfahren 1=1000", "Ursprungsbundesland=09", "Ursprungsland=DE",
+               "Rohmasse=80,5", "Eigenmasse=70,25", "Statistischer Wert=4500", "Statistische Menge=200", "Vorpapierart=OHNE")
+        Zeile(w, "AMPositionenPackstuecke", "Anzahl=2", "Packstückart=CT", "Zeichen=MKG")
+        ' Saved once, then sent without reopening: one declaration, on the server with its two positions and their packages.
+        Menue(w, 60007).PerformClick()
+        Assert.True(Menue(w, 60006).Enabled, String.Join(vbLf, Fehlerliste(w)))
+        Menue(w, 60006).PerformClick()
+        Assert.Empty(Fehlerliste(w))
+        Dim am = Db(True, "AM", "Bezugsnummer", Bezug)
+        Assert.Equal(1, am.Rows.Count)
+        Dim ID As String = CStr(am.Rows(0)("ID"))
+        Assert.Equal({80.5, 70.25}, {CDbl(Daten(w).Tables("AMPositionen").Rows(1)("Rohmasse")), CDbl(Daten(w).Tables("AMPositionen").Rows(1)("Eigenmasse"))})
+        Dim srv = Db(False, "AES", "ID", ID), x As New DataSet
+        Assert.Equal({"01", "2"}, {CString(srv.Rows(0)("Zollstatus")), CString(srv.Rows(0)("Positionen"))})
+        x.ReadXml(New IO.StringReader(CString(srv.Rows(0)("XML"))))
+        Assert.Equal({"4", "2"}, x.Tables("AMPositionenPackstuecke").Select("Zeichen = 'MKG'").Select(Function(r) CStr(r("Anzahl"))))
+        Assert.Empty(Fehler)
+    End Sub
 End Class

@@ -234,10 +234,13 @@ Partial Public Class WinAESAssist
         dtUnterlagen = SubTable("AMPositionenUnterlagen", Pos)
         dtVorpapiere = SubTable("AMPositionenVorpapier", Pos)
         dtContainer = SubTable("AMPositionenContainer", Pos)
+        ' Binding a grid anew enters its first cell (DataGridView_CellEnter), which is no move of the cursor: the field it is in stays current.
+        Dim InFeld As Boolean = CursorInField, dgv As DataGridView = dgvAkt
         If dgvPackstuecke IsNot Nothing Then dgvPackstuecke.DataSource = dtPackstuecke
         If dgvUnterlagen IsNot Nothing Then dgvUnterlagen.DataSource = dtUnterlagen
         If dgvVorpapiere IsNot Nothing Then dgvVorpapiere.DataSource = dtVorpapiere
         If dgvContainer IsNot Nothing Then dgvContainer.DataSource = dtContainer
+        CursorInField = InFeld : dgvAkt = dgv
     End Sub
 
     Private Function SubTable(ByVal TblName As String, ByVal Pos As Integer) As DataTable
@@ -250,11 +253,26 @@ Partial Public Class WinAESAssist
         Return dt
     End Function
 
-    ''' <summary>Writes the lines of a grid (named after its table) back as the lines of the position.</summary>
+    ''' <summary>Writes the lines of a grid of the position's lines (named after its table AMPositionen...) back as the lines of the position.</summary>
     Private Sub SavePos(ByVal Pos As Integer, ByVal dgv As DataGridView)
-        If Pos < 1 OrElse dgv Is Nothing OrElse Not f.List_Details.Tables.Contains(dgv.Name) OrElse dgv.Name = "AMPositionen" Then Exit Sub
+        If Pos < 1 OrElse dgv Is Nothing OrElse Not dgv.Name.StartsWith("AMPositionen") OrElse dgv.Name = "AMPositionen" Then Exit Sub
         ClearSubPos(f.List_Details.Tables(dgv.Name), PosID(Pos))
         CopySubTable(dgv.Name, CType(dgv.DataSource, DataTable), PosID(Pos))
+    End Sub
+
+    ''' <summary>A value typed into a grid of the position's lines goes into the grid's table at once (Mono commits a new line only when another is chosen) and the lines are stored with the position.</summary>
+    Private Sub DataGridView_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        Dim dg As DataGridView = CType(sender, DataGridView)
+        dg.BindingContext(dg.DataSource).EndCurrentEdit()
+        ZuSpeichern = True
+        SavePos(SelectedPos, dg)
+        ControlMenuItems()
+    End Sub
+
+    ''' <summary>Leaving a grid of the position's lines checks the position again, as the Delete key does (WinAESAssist_KeyUp).</summary>
+    Private Sub DataGridView_Leave(ByVal sender As Object, ByVal e As EventArgs)
+        RenameNodePosition2(SelectedPos, CheckPos2(SelectedPos, CType(sender, DataGridView).Name, True))
+        ControlMenuItems()
     End Sub
 #End Region
 
@@ -328,6 +346,7 @@ Partial Public Class WinAESAssist
     Private Sub LoadThemaMenu(ByVal ThemaNr As Integer, ByVal Aufbauen As Boolean, ByVal Checken As Boolean)
         If Not Aufbauen Then Exit Sub
         RemoveControls()
+        KeyPressedList = New ArrayList ' the fields typed into on this page (cmb_KeyDown, fld_KeyPress)
         Dim y As Integer = yTopField, ti As Integer = 0, lbl As Label = Nothing
         Select Case ThemaNr
             Case 0
@@ -373,6 +392,8 @@ Partial Public Class WinAESAssist
                 Exit Sub
         End Select
         Dim Gruppe As Integer = If(Thema(ThemaNr).StartsWith("Pos."), 12, ThemaNr)
+        ' Combo boxes without a code table (the handlers keep them as such): their lists hold the values entered before, as those of the names do.
+        Dim Listenfelder() As String = {"Incoterm", "Lieferbedingung Ort", "Lieferbedingung Text", "Artikelnummer", "Warennummer", "Verfahren 2", "Ursprungsbundesland"}
         For Each r As DataRow In f.List_Fields.Select("Gruppennummer = " & Gruppe.ToString, "Taborder")
             Dim fn As String = CString(r(W(2032)))
             Dim Bez As String = MakeFeldBezeichnung(fn, CString(r("FeldBeschreibung")))
@@ -380,7 +401,7 @@ Partial Public Class WinAESAssist
             Dim Typ As String = CString(r(W(2077))).ToUpper
             If Typ = "DATE" Or Typ = "DATETIME" Then
                 InsertDateTimePicker(Bez, fn, 10, 220, y, 200, ti, lbl)
-            ElseIf CString(r("Ressourcecode")) <> "" Then
+            ElseIf CString(r("Ressourcecode")) <> "" OrElse Array.IndexOf(Listenfelder, fn) >= 0 OrElse fn.EndsWith("Name") Then
                 InsertComboBox(Pan, Bez, fn, 10, 220, y, Len, 400, ti, lbl, CString(r("KeyVerweise")), Nothing, "", False)
             Else
                 InsertTextbox(Bez, fn, 10, 220, y, Len, 400, yAdd, False, ti, lbl)
@@ -390,6 +411,17 @@ Partial Public Class WinAESAssist
             If fn = "Ausgangszollstelle" Then lblInfoEXT = InsertLabel(Pan, InfoEXT, 630, y) : lblOeffEXT = InsertLabel(Pan, OeffEXT, 830, y)
             y += yAdd
         Next
+        ' The controls the handlers use for the fields of this page (Nothing where it has none): the party of pages 3 to 6,
+        ' the recipient, the terms of delivery and the fields of a position.
+        Dim Art As String = If(Gruppe >= 3 AndAlso Gruppe <= 6, {"Anmelder", "AnmelderVertreter", "Ausfuehrer", "Subunternehmer"}(Gruppe - 3), "-")
+        txtBeteiligterTIN = FindField(Art & "TIN") : txtBeteiligterName = FindField(Art & "Name") : txtBeteiligterStrasse = FindField(Art & "Strasse")
+        txtBeteiligterPlz = FindField(Art & "PLZ") : txtBeteiligterOrt = FindField(Art & "Ort") : txtBeteiligterLand = FindField(Art & "Land")
+        txtEmpfaengerTIN = FindField("EmpfaengerTIN") : txtEmpfaengerName = FindField("EmpfaengerName") : txtEmpfaengerStrasse = FindField("EmpfaengerStrasse")
+        txtEmpfaengerPlz = FindField("EmpfaengerPLZ") : txtEmpfaengerOrt = FindField("EmpfaengerOrt") : txtEmpfaengerLand = FindField("EmpfaengerLand")
+        txtBestimmungsLand = FindField("Bestimmungsland") : cmbIncoterm = FindField("Incoterm")
+        cmbOrt = FindField("Lieferbedingung Ort") : lblOrt = FindField("lblLieferbedingung Ort") : cmbText = FindField("Lieferbedingung Text") : lblText = FindField("lblLieferbedingung Text")
+        txtArtNr = FindField("Artikelnummer") : txtWNr = FindField("Warennummer") : txtWBez = FindField("Warenbezeichnung") : txtEigenmasse = FindField("Eigenmasse")
+        txtVerfahren1 = FindField("Verfahren 1") : txtVerfahren2 = FindField("Verfahren 2") : txtUL = FindField("Ursprungsland") : txtULBL = FindField("Ursprungsbundesland")
         ' The recipient's and the subcontractor's sanction-list check is switched on here (CheckBox_CheckedChanged, Lost_Focus).
         If Gruppe = 6 Then chkComplianceSubUnternehmer = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungSubunternehmer", 10, y, ti) : chkComplianceSubUnternehmer.Checked = ModeComplianceSubunternehmer : y += yAdd
         If Gruppe = 7 Then chkComplianceEmpfaenger = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungEmpfänger", 10, y, ti) : chkComplianceEmpfaenger.Checked = ModeComplianceEmpfaenger : y += yAdd
@@ -429,7 +461,12 @@ Partial Public Class WinAESAssist
             Breiten(i) = 100
         Next
         ti += 1
-        Return InsertDataGrid(Pan, Name, Spalten.ToArray, Spalten.ToArray, Breiten, 10, y, 820, 120, ti, dt, Not AMLocked, Not AMLocked, Color.LightGray, 20)
+        Dim dgv As DataGridView = InsertDataGrid(Pan, Name, Spalten.ToArray, Spalten.ToArray, Breiten, 10, y, 820, 120, ti, dt, Not AMLocked, Not AMLocked, Color.LightGray, 20)
+        AddHandler dgv.CellEnter, AddressOf DataGridView_CellEnter ' the cursor in a grid of the declaration (not in the error list or a search)
+        If Name = "AMPositionen" Then Return dgv
+        AddHandler dgv.CellEndEdit, AddressOf DataGridView_CellEndEdit
+        AddHandler dgv.Leave, AddressOf DataGridView_Leave
+        Return dgv
     End Function
 
     ''' <summary>A grid of the columns FeldNamen (headers FeldBez, widths FeldWid; width 0 hides) on dt.</summary>
@@ -450,7 +487,6 @@ Partial Public Class WinAESAssist
             End If
         Next
         AddHandler dgv.CellClick, AddressOf DataGridView_CellClick
-        AddHandler dgv.CellEnter, AddressOf DataGridView_CellEnter
         AddHandler dgv.DoubleClick, AddressOf DataGridView_DoubleClick
         Return dgv
     End Function

@@ -147,10 +147,6 @@ Public Class AdminTests
         m.Publish(New List(Of Long) From {1}, MESSAGEPRIORITAET.SOFORT, MESSAGESTATUS.NEU)
         Dim Neu = New Messenger("ADMIN", {0L}).Messages.ToMeNew
         Assert.Contains(Betreff, Neu.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Betreff"))))
-        Dim Texturen = IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, "images", "textures")).FullName ' the window's textures belong to the program folder (here the test's build folder)
-        For Each t In {"Texture_yellow2", "Texture_white2", "Texture0102"}
-            Using b As New Drawing.Bitmap(2, 2) : b.Save(IO.Path.Combine(Texturen, t & ".jpg"), Drawing.Imaging.ImageFormat.Jpeg) : End Using
-        Next
         Dim f As New Form With {.IsMdiContainer = True}, p As New WeifenLuo.WinFormsUI.DockPanel With {.Parent = f}
         f.Show()
         WinFunctions.OEM_OpenMessenger("Nachrichten-Center", p, Nothing, New Messenger("ADMIN", {0L}), True)

@@ -14,14 +14,6 @@ Public Class ComplianceTests
         glb_Par.ProgrammModule = m
         glb_ComplianceFreigeschaltet = Modul_ComplianceFreigeschaltet()
         WINModuleGlobals.FILE_LIST_DELETE = New List(Of String)
-        ' The windows' background textures belong to the program folder (here the test's build folder).
-        Dim dir As String = IO.Path.Combine(Application.StartupPath, "images", "textures")
-        IO.Directory.CreateDirectory(dir)
-        For Each t In {"Texture_white2", "Texture0102", "texture_sybelix", "texture_sybelix2", "texture_yellow2"}
-            If Not IO.File.Exists(IO.Path.Combine(dir, t & ".jpg")) Then
-                Using b As New Drawing.Bitmap(2, 2) : b.Save(IO.Path.Combine(dir, t & ".jpg"), Drawing.Imaging.ImageFormat.Jpeg) : End Using
-            End If
-        Next
     End Sub
 
     ''' <summary>Runs act, closing each message box it shows (as the user's OK); returns their texts.</summary>

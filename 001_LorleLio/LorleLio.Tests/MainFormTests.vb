@@ -130,7 +130,7 @@ Public Class MainFormTests
     End Function
 
     <Fact>
-    Public Sub InvoiceFilesInTheImportFolder_BecomeDeclarationsWhoseGoodsGetTheirDescriptions()
+    Public Sub InvoiceFilesInTheImportFolder_BecomeNewDeclarationsWhoseGoodsGetTheirDescriptions()
         Einloggen("AESNORMAL")
         Antworten("Yes")
         Dim Ordner As String = IO.Path.Combine(IO.Path.GetTempPath, "Rechnungen" & Now.Ticks), Nr As String = "RE" & Now.Ticks Mod 100000000
@@ -147,15 +147,24 @@ Public Class MainFormTests
         Try
             IO.Directory.CreateDirectory(Ordner)
             IO.File.WriteAllText(IO.Path.Combine(Ordner, "1.csv"), Nr & "-1;84713000;" & vbCrLf & Nr & "-1;01012100;Pferd" & vbCrLf)
-            IO.File.WriteAllText(IO.Path.Combine(Ordner, "2.csv"), Nr & "-2;84713000;Notebook" & vbCrLf)
+            IO.File.WriteAllText(IO.Path.Combine(Ordner, "2.csv"), Nr & "-2;84713000;Notebook" & vbCrLf & Nr & "-2;;Schrauben" & vbCrLf)
             Dim mf As LorleLio.MainForm = Hauptfenster()
             mf.Show()
             Warten(Function() Waren(Nr & "-2").Length > 0 AndAlso Waren(Nr & "-1").All(Function(w) Not w.EndsWith("=")), 20000)
+            ' Hauptmenü 100 lists them as new declarations of the user's company.
+            Klick(Alle(mf.frmExpand).OfType(Of TaskItem).Single(Function(t) CInt(t.Tag) = 100))
+            Dim l As WinAESList = mf.frmMDI.Documents.OfType(Of WinAESList).Single
+            l.Controls.Find("cmbBezugsnummer", True)(0).Text = Nr
+            l.SetAESLists(-1)
+            Assert.Equal({Nr & "-1", Nr & "-2"}, CType(l.Controls.Find("dgvAESListUnversendet", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Bezugsnummer").Value)).OrderBy(Function(x) x))
+            Using DB_Open(0, True, conn)
+                Assert.Equal({"04711 --"}, Zeilen(conn, "AM", "Bezugsnummer", Nr & "-2").Select(Function(r) CString(r("Firmennummer")) & " " & CString(r("Zollstatus"))))
+            End Using
             mf.Close()
             Assert.Empty(IO.Directory.GetFiles(Ordner))
             ' The user's own description wins, the catalogue's fills only a blank one.
             Assert.Equal({"01012100=Zuchtpferde (eigene)", "84713000=Tragbare Datenverarbeitungsmaschinen bis 10 kg"}, Waren(Nr & "-1"))
-            Assert.Equal({"84713000=Notebook"}, Waren(Nr & "-2"))
+            Assert.Equal({"=Schrauben", "84713000=Notebook"}, Waren(Nr & "-2")) ' no goods number, no description looked up
         Finally
             v(0).Value = Schema
             Using DB_Open(0, True, conn)

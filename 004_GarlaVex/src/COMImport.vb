@@ -787,7 +787,7 @@ Public Class COMImport
 
         Dim rbp As Type_DBStandardValues = glb_Par.RecMarkDefault
         ' Nested records get the main ID, the parent ID and a position number counting up within
-        ' the main record. The main record resets Pos and stamps the user and time.
+        ' the main record. The main record resets Pos and stamps the user's company, the user and time.
         If Tiefe > 0 Then
             Dim SubRecIDTyp As String = W(7001)
             If IDType = IDS.TEXTSET Then
@@ -808,6 +808,7 @@ Public Class COMImport
             rbp = New Type_DBStandardValues
         Else
             Pos = 0
+            rbp.FirmenNummer = glb_Par.Firmen_Nummer
             rbp.UserInsert = glb_Par.User
             rbp.UserTimeInsert = GetSystemTime()
             rbp.UserLastChange = glb_Par.User

@@ -271,6 +271,7 @@ Public Class MessengerUser
         Dim GeneralValue As Long = 0
         Dim FldVal() As Type_FldVal
         TypeFldVal_Set(FldVal, "UserName", UserName)
+        _Username = UserName
         _ID = CLong(OEM_GetDBValue(False, "ASP_MessengerUserName", FldVal, W(2006)))
         _Name = CString(OEM_GetDBValue(False, "ASP_MessengerUserName", FldVal, W(2007)))
         _Vorname = CString(OEM_GetDBValue(False, "ASP_MessengerUserName", FldVal, "Vorname"))

@@ -313,7 +313,9 @@ Public Class AESTests
         Markieren(l, 3, "dgvAESListUnversendet", 0, 1)
         l.Call_Fkt(3555)
         Dim ID As String = CStr(Db(True, "AM", "Bezugsnummer", Bezug).Rows.Cast(Of DataRow).Single()("ID"))
-        Assert.Equal(4, Db(True, "AMPositionen", "ParentID", ID).Rows.Count)
+        Assert.Equal({"1", "2", "3", "4"}, Db(True, "AMPositionen", "ParentID", ID).Rows.Cast(Of DataRow).Select(Function(r) CString(r("Position"))).OrderBy(Function(x) x))
+        Dim am = Db(True, "AM", "ID", ID).Rows(0) ' the totals of all four, as the assistant's save leaves them
+        Assert.Equal({14.0, 10.0, 4800.0}, {CDouble(am("GesamtRohmasse")), CDouble(am("GesamtEigenmasse")), CDouble(am("GesamtStatWert"))})
         ' "Senden" (3503) hands it to the server and writes the protocol; "Protokoll" (3506) prints it.
         Markieren(l, 3, "dgvAESListUnversendet", 0)
         l.Call_Fkt(3503)
@@ -324,6 +326,15 @@ Public Class AESTests
         l.Call_Fkt(3506)
         Dim pdf = IO.Path.Combine(PATH_DB, "AES\Protokoll", COMDataToServer.AES_GetPDFName(ID) & ".PDF")
         Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(pdf), 0, 4))
+    End Sub
+
+    <Fact>
+    Public Sub EntwurfDesAssistenten_OeffnetBeimStartKeinFormularfenster()
+        Neu() ' its draft AM 0.XML in the autosave folder, as a start after a crash finds it
+        Assert.True(IO.File.Exists(IO.Path.Combine(glb_AutoSaveDir, "AM 0.XML")))
+        WinFunctions.OEM_DocumentsOpenXML(glb_AutoSaveDir, Panel, True)
+        Assert.Empty(Panel.Documents.OfType(Of WinFormular))
+        Assert.Empty(Fehler)
     End Sub
 
     <Fact>

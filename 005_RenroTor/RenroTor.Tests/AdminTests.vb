@@ -151,6 +151,7 @@ Public Class AdminTests
         f.Show()
         WinFunctions.OEM_OpenMessenger("Nachrichten-Center", p, Nothing, New Messenger("ADMIN", {0L}), True)
         Dim w = Application.OpenForms.OfType(Of WinMessenger).Last
+        Assert.Equal("Guten Tag ADMIN (Verwaltung)", C(Of Label)(w, "lblUser").Text)
         For Each b In {"2", "3"} ' more arrive while the window is open, then the user comes back to it
             Call New MessengerMessage(400) With {.Id = COMModulMessenger.Messenger_ItemSave(Nothing, 1, 400, Betreff & b, "", 0)}.Publish(New List(Of Long) From {1}, MESSAGEPRIORITAET.SOFORT, MESSAGESTATUS.NEU)
         Next

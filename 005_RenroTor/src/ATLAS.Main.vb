@@ -308,8 +308,9 @@ Partial Public Module ATLAS
 #End Region
 
 #Region "Goods"
-    ''' <summary>The official description of a commodity code (table Warenbezeichnung of database DBHandle).</summary>
+    ''' <summary>The official description of a commodity code (table Warenbezeichnung of database DBHandle); none without a code.</summary>
     Public Function GetWarennummerBezeichnung(ByVal Warennummer As String, ByVal DBHandle As Integer) As String
+        If Warennummer = "" Then Return "" ' an empty condition is dropped, so any row would match
         Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
         TypeFldVal_Set(wh, "Code", Warennummer)
         Using DB_Open(DBHandle, True, conn)

@@ -46,7 +46,8 @@ Partial Public Class WinAESList
 
     ''' <summary>
     ''' Merges the marked declarations of one recipient (GetAnzEmpfaenger) into the first: the
-    ''' positions of the others move to it, then the others are deleted.
+    ''' positions of the others move to it, then the others are deleted. As a save in the assistant
+    ''' leaves it, its positions are numbered 1..n and its totals are those of all its positions.
     ''' </summary>
     Private Sub RechnungenZusammenfassen()
         If AnzEmpfaengerVerschieden <> 1 OrElse IDsEmpfaenger Is Nothing OrElse IDsEmpfaenger.Length < 2 Then
@@ -56,6 +57,17 @@ Partial Public Class WinAESList
         If GetYesNoStorno("Rechnungen zusammenfassen", "Die " & IDsEmpfaenger.Length.ToString & " Sendungen an " & ComprEmpfaenger & " (" & String.Join(", ", ComprRGs) & ") werden zu einer Ausfuhranmeldung zusammengefasst, sind Sie sicher ?") <> MsgBoxResult.Yes Then Exit Sub
         Dim conn As Type_Conn = Nothing
         Using COMDB.DB_Open(0, LH(), conn)
+            Dim Nr As Integer = 0, ord() As Type_FldVal = Nothing
+            TypeFldVal_Set(ord, W(2071))
+            For Each ID As String In IDsEmpfaenger
+                Dim wh() As Type_FldVal = Nothing
+                TypeFldVal_Set(wh, W(2078), ID)
+                For Each r As DataRow In Table_Select(conn, "AMPositionen", False, Nothing, wh, ord).Rows
+                    Dim v() As Type_FldVal = Nothing, k() As Type_FldVal = Nothing
+                    Nr += 1 : TypeFldVal_Set(v, W(2071), Nr, W(7001)) : TypeFldVal_Set(k, W(2006), r(W(2006)))
+                    Table_RecUpdate(conn, "AMPositionen", v, k)
+                Next
+            Next
             For i As Integer = 1 To IDsEmpfaenger.Length - 1
                 For Each Tbl As String In New String() {"AMPositionen", "AMPositionenPackstuecke", "AMPositionenUnterlagen", "AMPositionenVorpapier", "AMPositionenContainer"}
                     Dim v() As Type_FldVal = Nothing, wh() As Type_FldVal = Nothing
@@ -68,6 +80,14 @@ Partial Public Class WinAESList
                 TypeFldVal_Set(k, W(2006), IDsEmpfaenger(i))
                 Table_RecDelete(conn, W(1044), k)
             Next
+            Dim wm() As Type_FldVal = Nothing, am() As Type_FldVal = Nothing, g() As Type_FldVal = Nothing
+            TypeFldVal_Set(wm, W(2078), IDsEmpfaenger(0)) : TypeFldVal_Set(am, W(2006), IDsEmpfaenger(0))
+            Dim Pos As DataRow() = Table_Select(conn, "AMPositionen", False, Nothing, wm).Select() ' summed as the assistant does, masses in thousandths
+            Dim Summe = Function(c As String, n As Double) (Pos.Sum(Function(r) CLong(CDouble(r(c)) * n)) / n).ToString(Globalization.CultureInfo.InvariantCulture)
+            TypeFldVal_Set(g, "GesamtRohmasse", Summe("Rohmasse", 1000), W(7007))
+            TypeFldVal_Set(g, "GesamtEigenmasse", Summe("Eigenmasse", 1000), W(7007))
+            TypeFldVal_Set(g, "GesamtStatWert", Summe("Statistischer Wert", 1), W(7001))
+            Table_RecUpdate(conn, W(1044), g, am)
         End Using
         SetAESLists(AMArt)
     End Sub

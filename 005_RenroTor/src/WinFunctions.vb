@@ -474,12 +474,12 @@ Public Module WinFunctions
         Next
     End Sub
 
-    ''' <summary>Opens the autosaved documents (XML, header table PriraLioHeader) of a folder again.</summary>
+    ''' <summary>Opens the autosaved documents (XML, header table PriraLioHeader) of a folder again; the assistant's draft (AM 0.XML) is no form window's and stays.</summary>
     Public Sub OEM_DocumentsOpenXML(ByVal Dir As String, ByVal Container As Object, ByVal Lokal As Boolean)
         If Not IO.Directory.Exists(Dir) Then Exit Sub
         For Each f As String In IO.Directory.GetFiles(Dir, "*.XML").OrderBy(Function(x) x)
             Dim n As String = XMLFormName(f)
-            If n <> "" Then OEM_FormularOpenLocal(n, Container, "", "", Lokal, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False, f)
+            If n <> "" AndAlso IO.Path.GetFileName(f) <> W(1044) & " 0.XML" Then OEM_FormularOpenLocal(n, Container, "", "", Lokal, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False, f)
         Next
     End Sub
 

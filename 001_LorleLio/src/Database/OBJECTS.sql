@@ -103,6 +103,9 @@ CREATE TABLE ImportConfig (ID INTEGER PRIMARY KEY, SchemaName NVARCHAR(60), Typ 
 CREATE TABLE ImportRecordConfig (ID INTEGER PRIMARY KEY, ParentID INTEGER, Name NVARCHAR(60), Tabellenname NVARCHAR(60), RecDef NTEXT);
 INSERT INTO ImportConfig (ID,SchemaName,Typ,Schema) VALUES (1,'RECHNUNGEN',2,'AM;Rechnung(Ware)');
 INSERT INTO ImportRecordConfig (ID,ParentID,Name,Tabellenname,RecDef) VALUES (1,1,'Rechnung','AM','#Rechnungsnummer(Bezugsnummer)'),(2,1,'Ware','Warenbezeichnungen','Warennummer(Warennummer);Warenbezeichnung(Warenbezeichnung)');
+-- The rules of the forms (BeachteRegeln): on importing (Ereignis Importieren), an invoice's declaration (AM) is a new one (Zollstatus --), as the AES list shows it.
+CREATE TABLE FormularRegeln (ID INTEGER PRIMARY KEY AUTOINCREMENT, Formularname NVARCHAR(60), Ereignis NVARCHAR(60), Feldname NVARCHAR(255), Wert NVARCHAR(255), Feldtyp NVARCHAR(20), Tabellenname NVARCHAR(60));
+INSERT INTO FormularRegeln (Formularname,Ereignis,Feldname,Wert,Feldtyp,Tabellenname) VALUES ('AM','Importieren','Zollstatus','--','TEXT','AM');
 -- Code tables of the declaration's fields (FormularFelder.Ressourcecode, the assistant's code look-up 60300): countries, customs offices, procedures.
 CREATE TABLE [Länder] (ID INTEGER PRIMARY KEY AUTOINCREMENT, ISO NVARCHAR(2), Bezeichnung NVARCHAR(255), [Offizielle Bezeichnung] NVARCHAR(255));
 INSERT INTO [Länder] (ISO,Bezeichnung,[Offizielle Bezeichnung]) VALUES ('DE','Deutschland','Bundesrepublik Deutschland'),('FR','Frankreich','Französische Republik'),('NL','Niederlande','Königreich der Niederlande'),('CH','Schweiz','Schweizerische Eidgenossenschaft'),('TR','Türkei','Republik Türkei'),('CN','China','Volksrepublik China'),('US','Vereinigte Staaten','Vereinigte Staaten von Amerika');

@@ -184,4 +184,24 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ''' <summary>Issue 25: 2104, a code list's row changed in its grid is marked changed ("G") and "Veröffentlichen (alle)" sends it.</summary>
+    <Fact>
+    Public Sub Codelisten_ChangedRow_IsMarkedAndPublished()
+        Einloggen("VERWALTUNG")
+        WinFunctions.OEM_CodelistVerwaltung("Codelisten-Verwaltung", Nothing, Nothing)
+        Using w As SYRIROCodelisten = Application.OpenForms.OfType(Of SYRIROCodelisten).Last
+            Dim tv As TreeView = Alle(w).OfType(Of TreeView).Single
+            tv.SelectedNode = tv.Nodes.Find("ASP_PreisModell", True)(0)
+            w.Call_Fkt(90010)
+            Dim g As DataGridView = Alle(w).OfType(Of DataGridView).Single(Function(x) x.Name = "dgv_ASP_PreisModell")
+            g.CurrentCell = g.Rows(0).Cells("Bezeichnung")
+            g.BeginEdit(True) : g.EditingControl.Text = "Geändert" : g.EndEdit() ' typed, the cell left
+            Assert.Equal("G", g.Rows(0).Cells("Status").Value)
+            w.Call_Fkt(90015)
+            Dim Datei As String = IO.Directory.GetFiles(Application.StartupPath, "*_ASP_PreisModell.XML", IO.SearchOption.AllDirectories).Max
+            Dim Gesendet As DataSet = WebService_ReadXML(2, "C:\Inetpub\Www_root\App_Executables\" & File_GetInfo(IO.Path.Combine(Application.StartupPath, "LorleLio.exe"), 0) & "\00000\XML\" & IO.Path.GetFileName(Datei))
+            Assert.Equal({"AES Standard", "Geändert"}, {Gesendet.Tables("RowsToDelete"), Gesendet.Tables("RowsToInsert")}.Select(Function(t) CStr(t.Rows.Cast(Of DataRow).Single()("Bezeichnung"))))
+        End Using
+    End Sub
+
 End Class

@@ -198,6 +198,57 @@ Public Class ComplianceTests
         End Try
     End Sub
 
+    ''' <summary>Issue 25: the positions typed into a new CSV source's field grid, the last (Land) too, are stored with it.</summary>
+    <Fact>
+    Public Sub DataSource_NewCsvSource_StoresEveryTypedPosition()
+        Dim Datei As String = IO.Path.Combine(IO.Path.GetTempPath, "ComplianceTests", "neu.csv"), conn As New Type_Conn, wh() As Type_FldVal = Nothing
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Datei))
+        IO.File.WriteAllLines(Datei, {"Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien"})
+        TypeFldVal_Set(wh, "Beschreibung", "Adressen neu")
+        Try
+            WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+            Dim w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageOptions")
+            Ctl(Of ComboBox)(w, "cmbDataSourceSelect").SelectedItem = "<Neue Datenquelle festlegen>"
+            Dim grp As GroupBox = Ctl(Of GroupBox)(w, "Datenquelle für Sanktionslistenprüfung bestimmen")
+            Ctl(Of ComboBox)(grp, "cmbDataSource").SelectedItem = WINDataSource.DATASOURCE_CSV
+            Ctl(Of TextBox)(grp, "txtDataSourceOpenString").Text = Datei
+            Dim g As DataGridView = Ctl(Of DataGridView)(grp, "dgvDataSource")
+            For Each fp In {"Firmenname=1", "Straße=2", "Ort=4", "Land=5"} ' each typed, the cell left
+                g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Feldname").Value) = fp.Split("="c)(0)).Cells("Position")
+                g.BeginEdit(True) : g.EditingControl.Text = fp.Split("="c)(1) : g.EndEdit()
+            Next
+            Remark("Adressen neu", AddressOf w.Close) ' closing saves the source under the description asked for
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Assert.Equal("Firmenname(1);Straße(2);Ort(4);Land(5)", CStr(Table_Select(conn, TBL.TBL_COM_CONFIG, False, Nothing, wh).Rows(0)("Felder")))
+            End Using
+        Finally
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_RecDelete(conn, TBL.TBL_COM_CONFIG, wh)
+            End Using
+        End Try
+    End Sub
+
+    ''' <summary>Issue 25: a comment typed into a check's "Kommentar" cell of the overview is stored with the check.</summary>
+    <Fact>
+    Public Sub Overview_CommentTypedIntoTheList_IsStored()
+        WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+        Using w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Ctl(Of TextBox)(w, "txtName").Text = "Exempla Trading Ltd"
+            Assert.Equal({"Ähnlichkeit gefunden."}, Messages(Sub() w.Call_Fkt(80000)))
+            Messages(AddressOf Application.OpenForms.OfType(Of WinPDF).Last.Close)
+            Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageListe")
+            w.Call_Fkt(82000) ' "Filter aufheben"
+            Dim Liste As DataGridView = Ctl(Of DataGridView)(w, "Compliance_CheckList")
+            Liste.CurrentCell = Liste.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Prüfdaten").Value) = "Exempla Trading Ltd").Cells("Kommentar")
+            Liste.BeginEdit(True) : Liste.EditingControl.Text = "Rückfrage läuft" : Liste.EndEdit()
+            Dim conn As New Type_Conn
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Assert.Equal("Rückfrage läuft", Table_Select(conn, "SELECT Kommentar FROM Compliance_CheckList WHERE ID = '" & CStr(Liste.CurrentRow.Cells("ID").Value) & "'").Rows(0)(0))
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Catalogue_SearchFindsTheGoodsNumber_AndASavedLayoutReopens()
         WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)

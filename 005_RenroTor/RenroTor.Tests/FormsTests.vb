@@ -135,6 +135,41 @@ Public Class FormsTests
         End Using
     End Sub
 
+    ''' <summary>Issue 25: a line typed into a grid of a form changes the form, so closing it asks to save. The grid: Textbausteine's detail lines (DocumentDetails) as the form designer adds one.</summary>
+    <Fact>
+    Public Sub FormGrid_LineTyped_AsksToSaveOnClosing()
+        Dim Objekte As Action(Of String) = Sub(s)
+                                               Dim conn As New Type_Conn
+                                               Using DB_Open(DB_HDL_OBJECTS, True, conn)
+                                                   Table_ExecuteNonQuery(conn, s, "FormsTests")
+                                               End Using
+                                           End Sub
+        Leeren("Textbausteine", "ID = 'ZG1'") : Leeren("DocumentDetails", "IDMain = 'ZG1'")
+        Ausfuehren("INSERT INTO Textbausteine (ID, Kuerzel, Text) VALUES ('ZG1', 'ZG1', 'mit Zeilen')", "INSERT INTO DocumentDetails (ID, IDMain, ParentID, Position, Feldname, Feldinhalt) VALUES (9901, 'ZG1', 'ZG1', 1, 'Zeile', 'alt')")
+        Objekte("INSERT INTO FormularGrids (ID, Formularname, Objektnummer, Seitennummer, X1, Y1, Länge, Höhe, Tabellenname, ParentTbl) VALUES (9901, 'Textbausteine', 2, 1, 10, 440, 730, 100, 'DocumentDetails', 'Textbausteine')")
+        Objekte("INSERT INTO FormularFelder (Formularname, Objektnummer, Seitennummer, Taborder, x1, y1, Länge, Höhe, Feldname, FeldBeschreibung, FeldTyp, Schriftart, GridVerweis) VALUES ('Textbausteine', 9901, 1, 9, 400, 10, 100, 22, 'Feldinhalt', 'Zeile', 'STEXT(255)', 4, '9901;0')")
+        Try
+            Dim w As WinFormular = Textbausteine()
+            Dim Klick As Action(Of Control) = Sub(c) GetType(Control).GetMethod("OnGotFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+            Dim Liste As DataGridView = w.Controls.Find("SEARCH", True).OfType(Of DataGridView).Single
+            Klick(Liste) ' the record chosen from the form's list
+            Liste.ClearSelection() : Liste.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Kuerzel").Value) = "ZG1").Selected = True
+            w.Call_Fkt(FKT.FORMULAR_AENDERN, "")
+            Dim g As DataGridView = w.Controls.Find("DocumentDetails", True).OfType(Of DataGridView).Single
+            Klick(g)
+            g.CurrentCell = g.Rows(0).Cells("Feldinhalt")
+            g.BeginEdit(True) : g.EditingControl.Text = "neu" : g.EndEdit() ' typed, the cell left
+            Using d As New Dialoge("No")
+                w.Close()
+                Assert.Equal({"Daten wurden noch nicht gespeichert" & vbCrLf & "jetzt speichern ?"}, d.Meldungen)
+            End Using
+        Finally
+            Objekte("DELETE FROM FormularFelder WHERE GridVerweis = '9901;0'")
+            Objekte("DELETE FROM FormularGrids WHERE ID = 9901")
+            Leeren("DocumentDetails", "IDMain = 'ZG1'") : Leeren("Textbausteine", "ID = 'ZG1'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Textbausteine_RequiredFieldLeftEmpty_IsRefusedWithItsMessage()
         Leeren("Textbausteine", "Text = 'ZT ohne Kürzel'")

@@ -189,6 +189,7 @@ Public Class SYRIROCodelisten
     Private Sub DataGridView_CellValueChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         Dim dgv As DataGridView = DirectCast(sender, DataGridView)
         If dgv.CurrentCell.ColumnIndex = 0 Then Exit Sub
+        If dgv.IsCurrentCellInEditMode Then dgv.CurrentCell.Value = dgv.CurrentCell.ParseFormattedValue(dgv.CurrentCell.EditedFormattedValue, dgv.CurrentCell.InheritedStyle, Nothing, Nothing) ' Mono raises CellValidated before it commits the edit
         Dim Ndx As Integer = dgv.CurrentCell.RowIndex
         Dim colName As String = dgv.Columns(dgv.CurrentCell.ColumnIndex).Name
 

@@ -508,6 +508,8 @@ Partial Public Class WINDataSource
 
 #Region "dgvDataSource Events & Functions"
     Private Sub dgvDataSource_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+        Dim dgv As DataGridView = sender
+        If dgv.IsCurrentCellInEditMode Then dgv.CurrentCell.Value = dgv.CurrentCell.ParseFormattedValue(dgv.CurrentCell.EditedFormattedValue, dgv.CurrentCell.InheritedStyle, Nothing, Nothing) ' Mono raises CellValidated before it commits the edit
         Call dgvAdaptWidth(sender)
 
         ' Every edited cell regenerates the field string and the change flag.

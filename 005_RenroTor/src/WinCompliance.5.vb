@@ -520,7 +520,7 @@ Partial Public Class WinCompliance
             Using conn As DbConnection = DB_Open(DBHandleDATA, LocalHostDATA, CLI)
                 OEM_SetDBValue(CLI, "Compliance_CheckList", _
                                 ZKomp, "Kommentar", _
-                                CString(dgv.CurrentCell.Value), W(7000))
+                                CString(dgv.CurrentCell.EditedFormattedValue), W(7000)) ' the typed text: Mono raises CellValidated before it commits the edit
             End Using
 
         End If

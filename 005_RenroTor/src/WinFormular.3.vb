@@ -512,6 +512,7 @@ Partial Public Class WinFormular
         Dim dgv As DataGridView
         dgv = CType(sender, DataGridView)
         If dgv_HasName(dgv, NAME_SEARCH_ERROR) Then Return
+        If dgv.IsCurrentCellInEditMode Then dgv.CurrentCell.Value = dgv.CurrentCell.ParseFormattedValue(dgv.CurrentCell.EditedFormattedValue, dgv.CurrentCell.InheritedStyle, Nothing, Nothing) ' Mono raises CellValidated before it commits the edit
 
         Dim zustemp As Boolean = F.ZuSpeichern
         ' The dirty flag is recomputed only after a key press or a grid click. The menus are

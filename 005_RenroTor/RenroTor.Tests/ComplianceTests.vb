@@ -249,6 +249,28 @@ Public Class ComplianceTests
         End Using
     End Sub
 
+    ''' <summary>The text of a PDF's first page as its content stream writes it.</summary>
+    Private Shared Function PdfText(ByVal Datei As String) As String
+        Return Text.Encoding.GetEncoding(1252).GetString(New iTextSharp.text.pdf.PdfReader(Datei).GetPageContent(1))
+    End Function
+
+    ''' <summary>Issue 26: the goods number list of the SOVA tab is a PDF with its header and the goods found.</summary>
+    <Fact>
+    Public Sub Catalogue_SovaGoodsNumberList_IsAPdfWithHeaderAndGoods()
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
+        Using k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+            Ctl(Of TabControl)(k, "TabControl1").SelectedIndex = 1
+            k.Call_Fkt(15005, -1, "")
+            Ctl(Of TextBox)(k, "txtWarennummer").Text = "847130"
+            Messages(Sub() k.Call_Fkt(15006, -1, ""))
+            Dim pdf As WinPDF = Application.OpenForms.OfType(Of WinPDF).Last
+            Dim Inhalt As String = PdfText(pdf.FullPath)
+            Assert.Contains("Warennr.", Inhalt)
+            Assert.Contains("(84713000)", Inhalt)
+            Messages(AddressOf pdf.Close)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Catalogue_SearchFindsTheGoodsNumber_AndASavedLayoutReopens()
         WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
@@ -357,7 +379,7 @@ Public Class ComplianceTests
             Zeile("84713000").Selected = True
             Messages(Sub() k.Call_Fkt(15006, -1, ""))
             Dim pdf As WinPDF = Application.OpenForms.OfType(Of WinPDF).Last
-            Assert.True(IO.File.Exists(pdf.FullPath))
+            Assert.Contains("(84713000)", PdfText(pdf.FullPath))
             Messages(AddressOf pdf.Close)
             ' Deleted, the number leaves the list and the next check; closing saves the list.
             Eigene.ClearSelection()

@@ -966,6 +966,8 @@ Public Class WinWarenKatalog
                     Call TypeFldVal_Set(fv, "Code")
                     dtt = DataTable_Select(dtt, Nothing, Nothing, fv, False)
 
+                    hdb.FntName = FntName
+                    hdb.FntHgt = FntHgt
                     hdb.Txt = "Pos.  Warennr. Maßeinheit           Warenbeschreibung"
                     hdb.FntSchnitt = 1
                     hdb.x1 = Margin

@@ -198,6 +198,79 @@ Public Class ComplianceTests
         End Try
     End Sub
 
+    ''' <summary>Issue 25: the positions typed into a new CSV source's field grid, the last (Land) too, are stored with it.</summary>
+    <Fact>
+    Public Sub DataSource_NewCsvSource_StoresEveryTypedPosition()
+        Dim Datei As String = IO.Path.Combine(IO.Path.GetTempPath, "ComplianceTests", "neu.csv"), conn As New Type_Conn, wh() As Type_FldVal = Nothing
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Datei))
+        IO.File.WriteAllLines(Datei, {"Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien"})
+        TypeFldVal_Set(wh, "Beschreibung", "Adressen neu")
+        Try
+            WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+            Dim w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageOptions")
+            Ctl(Of ComboBox)(w, "cmbDataSourceSelect").SelectedItem = "<Neue Datenquelle festlegen>"
+            Dim grp As GroupBox = Ctl(Of GroupBox)(w, "Datenquelle für Sanktionslistenprüfung bestimmen")
+            Ctl(Of ComboBox)(grp, "cmbDataSource").SelectedItem = WINDataSource.DATASOURCE_CSV
+            Ctl(Of TextBox)(grp, "txtDataSourceOpenString").Text = Datei
+            Dim g As DataGridView = Ctl(Of DataGridView)(grp, "dgvDataSource")
+            For Each fp In {"Firmenname=1", "Straße=2", "Ort=4", "Land=5"} ' each typed, the cell left
+                g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Feldname").Value) = fp.Split("="c)(0)).Cells("Position")
+                g.BeginEdit(True) : g.EditingControl.Text = fp.Split("="c)(1) : g.EndEdit()
+            Next
+            Remark("Adressen neu", AddressOf w.Close) ' closing saves the source under the description asked for
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Assert.Equal("Firmenname(1);Straße(2);Ort(4);Land(5)", CStr(Table_Select(conn, TBL.TBL_COM_CONFIG, False, Nothing, wh).Rows(0)("Felder")))
+            End Using
+        Finally
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_RecDelete(conn, TBL.TBL_COM_CONFIG, wh)
+            End Using
+        End Try
+    End Sub
+
+    ''' <summary>Issue 25: a comment typed into a check's "Kommentar" cell of the overview is stored with the check.</summary>
+    <Fact>
+    Public Sub Overview_CommentTypedIntoTheList_IsStored()
+        WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+        Using w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Ctl(Of TextBox)(w, "txtName").Text = "Exempla Trading Ltd"
+            Assert.Equal({"Ähnlichkeit gefunden."}, Messages(Sub() w.Call_Fkt(80000)))
+            Messages(AddressOf Application.OpenForms.OfType(Of WinPDF).Last.Close)
+            Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageListe")
+            w.Call_Fkt(82000) ' "Filter aufheben"
+            Dim Liste As DataGridView = Ctl(Of DataGridView)(w, "Compliance_CheckList")
+            Liste.CurrentCell = Liste.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Prüfdaten").Value) = "Exempla Trading Ltd").Cells("Kommentar")
+            Liste.BeginEdit(True) : Liste.EditingControl.Text = "Rückfrage läuft" : Liste.EndEdit()
+            Dim conn As New Type_Conn
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Assert.Equal("Rückfrage läuft", Table_Select(conn, "SELECT Kommentar FROM Compliance_CheckList WHERE ID = '" & CStr(Liste.CurrentRow.Cells("ID").Value) & "'").Rows(0)(0))
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>The text of a PDF's first page as its content stream writes it.</summary>
+    Private Shared Function PdfText(ByVal Datei As String) As String
+        Return Text.Encoding.GetEncoding(1252).GetString(New iTextSharp.text.pdf.PdfReader(Datei).GetPageContent(1))
+    End Function
+
+    ''' <summary>Issue 26: the goods number list of the SOVA tab is a PDF with its header and the goods found.</summary>
+    <Fact>
+    Public Sub Catalogue_SovaGoodsNumberList_IsAPdfWithHeaderAndGoods()
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
+        Using k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+            Ctl(Of TabControl)(k, "TabControl1").SelectedIndex = 1
+            k.Call_Fkt(15005, -1, "")
+            Ctl(Of TextBox)(k, "txtWarennummer").Text = "847130"
+            Messages(Sub() k.Call_Fkt(15006, -1, ""))
+            Dim pdf As WinPDF = Application.OpenForms.OfType(Of WinPDF).Last
+            Dim Inhalt As String = PdfText(pdf.FullPath)
+            Assert.Contains("Warennr.", Inhalt)
+            Assert.Contains("(84713000)", Inhalt)
+            Messages(AddressOf pdf.Close)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Catalogue_SearchFindsTheGoodsNumber_AndASavedLayoutReopens()
         WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
@@ -306,7 +379,7 @@ Public Class ComplianceTests
             Zeile("84713000").Selected = True
             Messages(Sub() k.Call_Fkt(15006, -1, ""))
             Dim pdf As WinPDF = Application.OpenForms.OfType(Of WinPDF).Last
-            Assert.True(IO.File.Exists(pdf.FullPath))
+            Assert.Contains("(84713000)", PdfText(pdf.FullPath))
             Messages(AddressOf pdf.Close)
             ' Deleted, the number leaves the list and the next check; closing saves the list.
             Eigene.ClearSelection()

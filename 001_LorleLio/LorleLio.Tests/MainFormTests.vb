@@ -193,7 +193,7 @@ Public Class MainFormTests
         End Using
     End Sub
 
-    ''' <summary>Issue 25: 2104, a code list's row changed in its grid is marked changed ("G") and "Veröffentlichen (alle)" sends it.</summary>
+    ''' <summary>Issue 25: 2104, a code list's row changed in its grid is marked changed ("G") and "Veröffentlichen (alle)" sends it: the server row changes.</summary>
     <Fact>
     Public Sub Codelisten_ChangedRow_IsMarkedAndPublished()
         Einloggen("VERWALTUNG")
@@ -207,9 +207,13 @@ Public Class MainFormTests
             g.BeginEdit(True) : g.EditingControl.Text = "Geändert" : g.EndEdit() ' typed, the cell left
             Assert.Equal("G", g.Rows(0).Cells("Status").Value)
             w.Call_Fkt(90015)
-            Dim Datei As String = IO.Directory.GetFiles(Application.StartupPath, "*_ASP_PreisModell.XML", IO.SearchOption.AllDirectories).Max
+            Dim Datei As String = IO.Directory.GetFiles(Application.StartupPath, "*_ASP_PreisModell.XML", IO.SearchOption.AllDirectories).OrderBy(AddressOf IO.File.GetLastWriteTime).Last
             Dim Gesendet As DataSet = WebService_ReadXML(2, "C:\Inetpub\Www_root\App_Executables\" & File_GetInfo(IO.Path.Combine(Application.StartupPath, "LorleLio.exe"), 0) & "\00000\XML\" & IO.Path.GetFileName(Datei))
             Assert.Equal({"AES Standard", "Geändert"}, {Gesendet.Tables("RowsToDelete"), Gesendet.Tables("RowsToInsert")}.Select(Function(t) CStr(t.Rows.Cast(Of DataRow).Single()("Bezeichnung"))))
+            Dim conn As New Type_Conn
+            Using DB_Open(0, False, conn)
+                Assert.Equal({"Geändert", "1,5"}, Table_Select(conn, "SELECT Bezeichnung, PreisP50 FROM ASP_PreisModell WHERE Modell = 'A'").Rows.Cast(Of DataRow).Single().ItemArray.Select(Function(x) CString(x)))
+            End Using
         End Using
     End Sub
 

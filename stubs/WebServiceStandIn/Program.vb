@@ -214,6 +214,8 @@ Public Module Program
                 Directory.CreateDirectory(Path.GetDirectoryName(f))
                 File.WriteAllBytes(f, If(PBytes("b"), {}))
                 If P("LastWriteTime") IsNot Nothing Then File.SetLastWriteTime(f, PDate("LastWriteTime"))
+                Dim pub = Regex.Match(Path.GetFileName(f), "_\d*0A_(\w+)\.XML$", RegexOptions.IgnoreCase)
+                If pub.Success AndAlso Scal("SELECT name FROM sqlite_master WHERE type = 'table' AND name = @p0", pub.Groups(1).Value) IsNot Nothing Then Publish(f, pub.Groups(1).Value)
                 R("")
             Case "File_Download"
                 Dim f = MapPath(P("path"))
@@ -294,6 +296,32 @@ Public Module Program
         End Select
         If E("ErrMsg") IsNot Nothing Then Outs.Add({"ErrMsg", "", Nothing})
     End Sub
+
+    ' A code list published for one of the server's own tables (database attribute "<handle>0A", as the code list window
+    ' uploads it): its deleted rows (matched on every column) leave the table, its new rows (the grid's text, in the
+    ' server's culture) join it.
+    Sub Publish(f As String, table As String)
+        Dim ds As New DataSet, t = Sel("SELECT * FROM [" & table & "] WHERE 0").Tables(0)
+        ds.ReadXml(f)
+        For Each row As DataRow In ds.Tables("RowsToDelete").Rows
+            Dim cols = row.Table.Columns.Cast(Of DataColumn)().Where(Function(c) Not IsDBNull(row(c))).ToArray()
+            Exec("DELETE FROM [" & table & "] WHERE " & String.Join(" AND ", cols.Select(Function(c, i) "[" & c.ColumnName & "] = @p" & i)),
+                 cols.Select(Function(c) Inv(row(c))).ToArray())
+        Next
+        For Each row As DataRow In ds.Tables("RowsToInsert").Rows
+            Dim n = t.NewRow(), cols = row.Table.Columns.Cast(Of DataColumn)().ToArray()
+            For Each c In cols
+                n(c.ColumnName) = If(CStr(If(IsDBNull(row(c)), "", row(c))) = "", DBNull.Value, row(c))
+            Next
+            Exec("INSERT INTO [" & table & "] (" & String.Join(", ", cols.Select(Function(c) "[" & c.ColumnName & "]")) & ") VALUES (" &
+                 String.Join(", ", cols.Select(Function(c, i) "@p" & i)) & ")", cols.Select(Function(c) Inv(n(c.ColumnName))).ToArray())
+        Next
+    End Sub
+
+    ' A value as SQLite's column affinity reads it (a number in invariant form: the data set's REAL columns are Single).
+    Function Inv(v As Object) As Object
+        Return If(IsDBNull(v), v, Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))
+    End Function
 
     ' TIA: the entry of the goods number in files\tia\wn.xml, or the empty answer ("0000" = no sensitivity, "" = no measure).
     Sub Tia()

@@ -184,4 +184,47 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StartWithUpdIni_OnAnOlderData_RebuildsTheDeclarationAndDocumentTables_TheNextUpgradeKeepsThem()
+        Einloggen("AESNORMAL")
+        Dim Ini As String = IO.Path.Combine(Application.StartupPath, "upd.ini"), conn As New Type_Conn, mf As LorleLio.MainForm = Nothing
+        Dim Spalten = Function(t As String) COMDBSchema.Schema_GetColumnNames(conn, t).OrderBy(Function(c) c).ToArray
+        Dim AM(), Dok() As String, Neu() As Type_FldVal = Nothing
+        TypeFldVal_Set(Neu, "ID", "ZU-AM") : TypeFldVal_Set(Neu, "Adressaten-Konstellation", "0") : TypeFldVal_Set(Neu, "NachweiseSendenAn", "zoll@example.com")
+        Using DB_Open(0, True, conn)
+            AM = Spalten("AM") : Dok = Spalten("Document").Concat(Spalten("DocumentDetails")).ToArray ' as they ship
+            Table_ExecuteNonQuery(conn, "ALTER TABLE AM DROP COLUMN NachweiseSendenAn") ' the older layout
+            Table_ExecuteNonQuery(conn, "ALTER TABLE Document DROP COLUMN Maskenname")
+        End Using
+        For Runde As Integer = 1 To 2
+            IO.File.WriteAllText(Ini, "")
+            Antworten("Yes")
+            mf = Hauptfenster()
+            mf.Show()
+            Using DB_Open(0, True, conn)
+                Assert.Equal(AM, Spalten("AM"))
+                Assert.Equal(Dok, Spalten("Document").Concat(Spalten("DocumentDetails")))
+                If Runde = 1 Then Table_RecInsert(conn, "AM", Neu, False, False, Nothing) Else Assert.Equal(1, Table_Select(conn, "SELECT * FROM AM WHERE ID = 'ZU-AM'").Rows.Count)
+            End Using
+            If Runde = 1 Then mf.Close()
+        Next
+        ' Its sending is logged, though the rebuilt table leaves Vorgangsnummer empty (no default).
+        WinFunctions.OEM_SendungsProtokollUpdate(New List(Of Type_SaveProt) From {New Type_SaveProt With {.ID = "ZU-AM", .Ok = True}}, True, True)
+        Using DB_Open(0, True, conn)
+            Assert.Equal(0L, Table_Select(conn, "SELECT Vorgangsnummer FROM AMProtokoll WHERE IDMain = 'ZU-AM'").Rows(0)(0))
+        End Using
+        ' A form of the form list saves as a document again.
+        WinFunctions.OEM_FormularOpenLocal("UZ", mf.frmMDI, "", "", True, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False)
+        Dim w As WinFormular = mf.frmMDI.Documents.OfType(Of WinFormular).Single
+        w.F.RecDef(w.F.RecPtr).DokumentName = "ZU nach Upgrade"
+        Antworten("Archivieren")
+        w.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+        Using DB_Open(0, True, conn)
+            Assert.Equal(1, Table_Select(conn, "SELECT * FROM Document WHERE Maskenname = 'UZ' AND Satzname = 'ZU nach Upgrade'").Rows.Count)
+        End Using
+        Antworten("Yes")
+        w.Close()
+        mf.Close()
+    End Sub
+
 End Class

@@ -160,15 +160,15 @@ Public Class MainForm
             'convert existing columns
             Table_ModifyColumnType(conn, "AM", "Empfaenger", "text(15)")
 
-            'Create new Tables!
-            MakeDocumentTable(MnuItemProgress)
-
             ' Both tables get W(2006) as char(34) before CheckTable and the table drops that
             ' follow.
             UpdateTable_LongIdToTextId(conn, TBL.Tabelle1034_CodeTabelle)
             UpdateTable_LongIdToTextId(conn, "Warenbezeichnungen")
 
             CheckTable(conn, W(1035))
+
+            'Create new Tables!
+            MakeDocumentTable(MnuItemProgress) ' after CheckTable, which drops the document tables of the old layout
 
             'Alte, unbenutzte Tabellen löschen 
             DeleteAMTable()

@@ -265,10 +265,10 @@ Public Module WinFunctions
         If f IsNot Nothing Then DB_MakeTable(conn, f)
     End Sub
 
-    ''' <summary>Creates the document tables (header and details) from the table definitions where they are missing.</summary>
+    ''' <summary>Creates the document tables (header and details) where they are missing, from the table definitions (TableDefs holds those of DATA).</summary>
     Public Sub MakeDocumentTable(ByVal Progress As ToolStripItem)
-        DB_MakeTables_Alt(0, TBL.DOCUMENT)
-        DB_MakeTables_Alt(0, TBL.DOCUMENTDETAILS)
+        ' With database 0 and a table handle DB_MakeTables_Alt makes nothing; without a handle it makes every definition.
+        DB_MakeTables_Alt(0, 0)
     End Sub
 #End Region
 
@@ -599,7 +599,7 @@ Public Module WinFunctions
                 Dim am As DataTable = Table_Select(conn, W(1044), False, Nothing, wh, Nothing, Nothing)
                 TypeFldVal_Set(f, W(2078), CString(p.ID))
                 If Not DataTable_IsEmpty(am) Then
-                    TypeFldVal_Set(f, "Vorgangsnummer", CLng(am.Rows(0)("Vorgangsnummer")), W(7001))
+                    TypeFldVal_Set(f, "Vorgangsnummer", CLong(am.Rows(0)("Vorgangsnummer")), W(7001))
                     For Each c As String In {"Bezugsnummer", "MRN", "Zollstatus", "EmpfaengerName", "AnmelderName"}
                         TypeFldVal_Set(f, c, CString(am.Rows(0)(c)))
                     Next

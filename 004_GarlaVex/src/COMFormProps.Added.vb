@@ -441,10 +441,11 @@ Partial Public Class COMFormProps
         Table_RecInsert(conn, TBL.USERFELDFORMATE, fl, True, False)
     End Sub
 
-    ''' <summary>Text as field type FeldTyp shows it: numbers and dates in the format FormatHandle (table Feldformate) or the type's own (N2, d ...).</summary>
-    Public Function Field_FormatText(ByVal Text As String, ByVal FormatHandle As Integer, ByVal MultiLine As Boolean, ByVal FeldTyp As String) As String
+    ''' <summary>Text as field type FeldTyp shows it: numbers and dates in the format FormatHandle (table Feldformate) or the type's own (N2, d ...); an empty one is no value (DBNull).</summary>
+    Public Function Field_FormatText(ByVal Text As String, ByVal FormatHandle As Integer, ByVal MultiLine As Boolean, ByVal FeldTyp As String) As Object
         Dim attr As New Type_FieldAttr
         Format_GetAttr(Me, "", -1, CString(FeldTyp), attr)
+        If Not attr.IstTextFeld AndAlso CString(Text).Trim = "" Then Return DBNull.Value
         Dim fmt As String = If(FormatHandle <> 0, FieldFormat_Get(FormatHandle), CString(attr.Formatierung))
         If fmt = "" OrElse CString(Text).Trim = "" Then Return Text
         If fmt.StartsWith("N") AndAlso IsNumeric(Text) Then Return CDbl(Text).ToString(fmt)

@@ -426,7 +426,54 @@ Public Class AESTests
         Dim srv = Db(False, "AES", "ID", ID), x As New DataSet
         Assert.Equal({"01", "2"}, {CString(srv.Rows(0)("Zollstatus")), CString(srv.Rows(0)("Positionen"))})
         x.ReadXml(New IO.StringReader(CString(srv.Rows(0)("XML"))))
-        Assert.Equal({"4", "2"}, x.Tables("AMPositionenPackstuecke").Select("Zeichen = 'MKG'").Select(Function(r) CStr(r("Anzahl"))))
+        Assert.Equal({"4", "2"}, x.Tables("AMPositionenPackstuecke").Rows.Cast(Of DataRow).Select(Function(r) CString(r("Anzahl")))) ' the lines typed, none empty
         Assert.Empty(Fehler)
+    End Sub
+
+    <Fact>
+    Public Sub Positionsseite_ZeigtNurDatenspaltenUndLeereMasseIstPflichtfeldfehler()
+        Dim w = Seite("Rohmasse")
+        Zeile(w, "AMPositionenPackstuecke", "Anzahl=1", "Packstückart=CT", "Zeichen=NL")
+        Assert.Equal({"Anzahl", "Packstückart", "Zeichen"}, CType(Ctl(w, "AMPositionenPackstuecke"), DataGridView).Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Name))
+        Tippen(w, "Rohmasse=12", "Rohmasse=") ' emptied again; the check the input starts (Timer1) runs
+        Do While CInt(Feld(w, "EingabeZaehler")) < 0 AndAlso CType(Feld(w, "Timer1"), Timer).Enabled : Application.DoEvents() : Loop
+        Assert.Contains("Rohmasse: Pflichtfeld ist nicht ausgefüllt", Fehlerliste(w))
+    End Sub
+
+    <Fact>
+    Public Sub Codeliste_ListetDieVerfahrenAuchNachDemStartDesHauptfensters()
+        glb_RessList.Clear() : GetAESRessources(True) ' as the main window does at the program's start
+        Dim w = Seite("Verfahren 1")
+        Codeliste(w, "Verfahren 1", "3151")
+        Assert.Equal("3151", CString(Daten(w).Tables("AMPositionen").Rows(0)("Verfahren 1")))
+    End Sub
+
+    ''' <summary>Stores a record through the form of Hauptmenü 14 (AESBeteiligte) or 16 (AESArtikel), its fields as "Feld=Text".</summary>
+    Private Sub Stammsatz(ByVal Formular As String, ByVal ParamArray FeldText() As String)
+        WinFunctions.OEM_FormularOpenLocal(Formular, Panel, "", "", True, glb_Par.Firmen_Nummer, glb_Par.User, Nothing, False)
+        Dim f = Panel.Documents.OfType(Of WinFormular).Last
+        For Each ft In FeldText : f.Controls.Find(ft.Split("="c)(0), True).Single.Text = ft.Split("="c)(1) : Next
+        f.Call_Fkt(FKT.FORMULAR_SPEICHERN, "")
+    End Sub
+
+    <Fact>
+    Public Sub Stammdaten_BeteiligterAusDerListeUndArtikelFuellenDieAnmeldung()
+        Stammsatz("AESBeteiligte", "BeteiligterName=Fränkische Pumpenbau AG", "BeteiligterStrasse=Pumpenweg 3", "BeteiligterPlz=90402", "BeteiligterOrt=Nürnberg",
+                  "BeteiligterLand=DE", "BeteiligterTIN=DE1234567890123", "BeteiligterArt=1")
+        Stammsatz("AESArtikel", "Artikelnummer=NL-850", "Warennummer=84137035", "Warenbezeichnung=Kreiselpumpe NL 850", "Warennummer_TARIC=10", "Warennummer_Zusatz1=4711",
+                  "Warennummer_Zusatz2=4712", "Warennummer_nat=0815", "Verfahren 1=1000", "Ursprungsbundesland=09", "Ursprungsland=DE")
+        Dim w = Neu()
+        Ausfuellen(w)
+        Dim Baum = CType(Feld(w, "TreeView1"), TreeView)
+        Baum.SelectedNode = Baum.Nodes.Find("Anmelder", True)(0)
+        CType(Ctl(w, "AnmelderName"), ComboBox).SelectedItem = "Fränkische Pumpenbau AG"
+        Baum.SelectedNode = Baum.Nodes.Find("Pos. 1", True)(0)
+        Tippen(w, "Artikelnummer=NL-850")
+        w.Call_Fkt(60006, "")
+        Dim ID As String = CStr(Daten(w).Tables("AM").Rows(0)("ID")), x As New DataSet
+        Assert.Equal({"Fränkische Pumpenbau AG", "Nürnberg", "DE1234567890123"}, {"AnmelderName", "AnmelderOrt", "AnmelderTIN"}.Select(Function(c) CString(Db(True, "AM", "ID", ID).Rows(0)(c))))
+        x.ReadXml(New IO.StringReader(CString(Db(False, "AES", "ID", ID).Rows(0)("XML")))) ' sent: the declarant by its TIN, the article's codes
+        Assert.Equal("DE1234567890123", CString(x.Tables("AM").Rows(0)("AnmelderTIN")))
+        Assert.Equal({"84137035", "10", "4711", "4712", "0815"}, {"Warennummer", "Warennummer_TARIC", "Warennummer_Zusatz1", "Warennummer_Zusatz2", "Warennummer_nat"}.Select(Function(c) CString(x.Tables("AMPositionen").Rows(0)(c))))
     End Sub
 End Class

@@ -15,6 +15,7 @@ Partial Public Class WinAESAssist
     ''' value, generic term, then text cleanup. The steps rely on this order.
     ''' </summary>
     Private Sub Lost_Focus(ByVal ct As Control)
+        If ct.Parent Is Nothing Then Exit Sub ' under Mono a field of a page taken down loses the focus later, when the handlers already serve the next page
         Dim Rows() As DataRow
 
         If ct.Name = "Ausfuhrzollstelle" Then

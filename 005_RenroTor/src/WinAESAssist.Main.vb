@@ -209,6 +209,7 @@ Partial Public Class WinAESAssist
     Private Sub CopySubTable(ByVal TblName As String, ByVal Src As DataTable, ByVal Ref As Long)
         Dim dt As DataTable = f.List_Details.Tables(TblName)
         For Each s As DataRow In Src.Rows
+            If s.ItemArray.All(Function(v) CString(v) = "") Then Continue For ' a line with no value (Mono adds one where the new line is clicked) is no line of the position
             Dim r As DataRow = dt.NewRow
             For Each c As DataColumn In dt.Columns
                 If Src.Columns.Contains(c.ColumnName) Then r(c.ColumnName) = s(c.ColumnName)
@@ -325,6 +326,7 @@ Partial Public Class WinAESAssist
             ReadPos(SelectedPos)
         End If
         LoadThemaMenu(AktThema, True, False)
+        ControlsLoaded = True ' the handlers act from the first page on: a pick from a list, a stored article, the move on from a full field
         ControlMenuItems()
     End Sub
 
@@ -422,6 +424,10 @@ Partial Public Class WinAESAssist
         cmbOrt = FindField("Lieferbedingung Ort") : lblOrt = FindField("lblLieferbedingung Ort") : cmbText = FindField("Lieferbedingung Text") : lblText = FindField("lblLieferbedingung Text")
         txtArtNr = FindField("Artikelnummer") : txtWNr = FindField("Warennummer") : txtWBez = FindField("Warenbezeichnung") : txtEigenmasse = FindField("Eigenmasse")
         txtVerfahren1 = FindField("Verfahren 1") : txtVerfahren2 = FindField("Verfahren 2") : txtUL = FindField("Ursprungsland") : txtULBL = FindField("Ursprungsbundesland")
+        txtWNrTaric = FindField("Warennummer_TARIC") : txtWNrZus1 = FindField("Warennummer_Zusatz1") : txtWNrZus2 = FindField("Warennummer_Zusatz2") : txtWNrNat = FindField("Warennummer_nat")
+        ' A party's name looks the stored party up as it is typed (Suchmodus); a stored article fills the optional fields too unless only the required ones are asked (Pflichtfelder).
+        If Gruppe >= 3 AndAlso Gruppe <= 6 Then chkSuchMode = InsertCheckBox("Suchmodus", "Suchmodus", 10, y, ti) : chkSuchMode.Checked = SuchmodeBeteiligter : y += yAdd
+        If Gruppe = 12 Then chkPflichtfelder = InsertCheckBox("Pflichtfelder", "Pflichtfelder", 10, y, ti) : chkPflichtfelder.Checked = Not ShowFieldOptional : y += yAdd
         ' The recipient's and the subcontractor's sanction-list check is switched on here (CheckBox_CheckedChanged, Lost_Focus).
         If Gruppe = 6 Then chkComplianceSubUnternehmer = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungSubunternehmer", 10, y, ti) : chkComplianceSubUnternehmer.Checked = ModeComplianceSubunternehmer : y += yAdd
         If Gruppe = 7 Then chkComplianceEmpfaenger = InsertCheckBox("Sanktionslistenprüfung", "SanktionslistenprüfungEmpfänger", 10, y, ti) : chkComplianceEmpfaenger.Checked = ModeComplianceEmpfaenger : y += yAdd
@@ -454,7 +460,7 @@ Partial Public Class WinAESAssist
         If dt Is Nothing Then dt = f.List_Details.Tables(Name).Clone
         Dim Spalten As New List(Of String)
         For Each c As DataColumn In dt.Columns
-            If Array.IndexOf(New String() {W(2006), W(2078), W(2065), "PartnerNr", "Mandantennummer", "Firmennummer"}, c.ColumnName) < 0 Then Spalten.Add(c.ColumnName)
+            If Array.IndexOf(New String() {W(2006), W(2078), W(2065), "Position", "PartnerNr", "Mandantennummer", "Firmennummer"}, c.ColumnName) < 0 Then Spalten.Add(c.ColumnName)
         Next
         Dim Breiten(Spalten.Count - 1) As Integer
         For i As Integer = 0 To Breiten.Length - 1
@@ -478,6 +484,7 @@ Partial Public Class WinAESAssist
         dgv.ColumnHeadersDefaultCellStyle.BackColor = HeaderColor
         dgv.RowTemplate.Height = RowHeight
         Container.Controls.Add(dgv)
+        AddHandler dgv.ColumnAdded, Sub(s As Object, e As DataGridViewColumnEventArgs) e.Column.Visible = Array.IndexOf(FeldNamen, e.Column.Name) >= 0 ' also when bound anew (ReadPos)
         dgv.DataSource = dt
         For i As Integer = 0 To FeldNamen.Length - 1
             If dgv.Columns.Contains(FeldNamen(i)) Then

@@ -460,7 +460,7 @@ Partial Public Class WinAESAssist
         If dt Is Nothing Then dt = f.List_Details.Tables(Name).Clone
         Dim Spalten As New List(Of String)
         For Each c As DataColumn In dt.Columns
-            If Array.IndexOf(New String() {W(2006), W(2078), W(2065), "Position", "PartnerNr", "Mandantennummer", "Firmennummer"}, c.ColumnName) < 0 Then Spalten.Add(c.ColumnName)
+            If Array.IndexOf(New String() {W(2006), W(2078), W(2065), "PartnerNr", "Mandantennummer", "Firmennummer"}, c.ColumnName) < 0 AndAlso Not (c.ColumnName = "Position" AndAlso Name <> "AMPositionen") Then Spalten.Add(c.ColumnName) ' a line's position is a key, a goods position's number is shown
         Next
         Dim Breiten(Spalten.Count - 1) As Integer
         For i As Integer = 0 To Breiten.Length - 1

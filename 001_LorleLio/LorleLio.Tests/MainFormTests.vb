@@ -120,17 +120,17 @@ Public Class MainFormTests
         Return If(dt Is Nothing, {}, dt.Rows.Cast(Of DataRow).ToArray)
     End Function
 
-    ''' <summary>The goods of the declaration the import made from invoice Nr, as "code=description".</summary>
+    ''' <summary>The positions of the declaration the import made from invoice Nr, as "position code=description".</summary>
     Private Shared Function Waren(ByVal Nr As String) As String()
         Dim conn As New Type_Conn
         Using DB_Open(0, True, conn)
-            Return Zeilen(conn, "AM", "Bezugsnummer", Nr).SelectMany(Function(am) Zeilen(conn, "Warenbezeichnungen", "IDMain", CString(am("ID")))).
-                Select(Function(w) CString(w("Warennummer")) & "=" & CString(w("Warenbezeichnung"))).OrderBy(Function(x) x).ToArray
+            Return Zeilen(conn, "AM", "Bezugsnummer", Nr).SelectMany(Function(am) Zeilen(conn, "AMPositionen", "IDMain", CString(am("ID")))).
+                Select(Function(w) CString(w("Position")) & " " & CString(w("Warennummer")) & "=" & CString(w("Warenbezeichnung"))).OrderBy(Function(x) x).ToArray
         End Using
     End Function
 
     <Fact>
-    Public Sub InvoiceFilesInTheImportFolder_BecomeNewDeclarationsWhoseGoodsGetTheirDescriptions()
+    Public Sub InvoiceFilesInTheImportFolder_BecomeNewDeclarationsWithTheirGoodsAsPositions_MergedAndSentFromTheList()
         Einloggen("AESNORMAL")
         Antworten("Yes")
         Dim Ordner As String = IO.Path.Combine(IO.Path.GetTempPath, "Rechnungen" & Now.Ticks), Nr As String = "RE" & Now.Ticks Mod 100000000
@@ -151,20 +151,35 @@ Public Class MainFormTests
             Dim mf As LorleLio.MainForm = Hauptfenster()
             mf.Show()
             Warten(Function() Waren(Nr & "-2").Length > 0 AndAlso Waren(Nr & "-1").All(Function(w) Not w.EndsWith("=")), 20000)
+            ' The goods are its positions 1..n; the user's own description wins, the catalogue's fills only a blank one.
+            Assert.Equal({"1 84713000=Tragbare Datenverarbeitungsmaschinen bis 10 kg", "2 01012100=Zuchtpferde (eigene)"}, Waren(Nr & "-1"))
+            Assert.Equal({"1 84713000=Notebook", "2 =Schrauben"}, Waren(Nr & "-2")) ' no goods number, no description looked up
             ' Hauptmenü 100 lists them as new declarations of the user's company.
             Klick(Alle(mf.frmExpand).OfType(Of TaskItem).Single(Function(t) CInt(t.Tag) = 100))
-            Dim l As WinAESList = mf.frmMDI.Documents.OfType(Of WinAESList).Single
+            Dim l As WinAESList = mf.frmMDI.Documents.OfType(Of WinAESList).Single, g As DataGridView = CType(l.Controls.Find("dgvAESListUnversendet", True)(0), DataGridView)
             l.Controls.Find("cmbBezugsnummer", True)(0).Text = Nr
             l.SetAESLists(-1)
-            Assert.Equal({Nr & "-1", Nr & "-2"}, CType(l.Controls.Find("dgvAESListUnversendet", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Bezugsnummer").Value)).OrderBy(Function(x) x))
+            Assert.Equal({Nr & "-1", Nr & "-2"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Bezugsnummer").Value)).OrderBy(Function(x) x))
             Using DB_Open(0, True, conn)
                 Assert.Equal({"04711 --"}, Zeilen(conn, "AM", "Bezugsnummer", Nr & "-2").Select(Function(r) CString(r("Firmennummer")) & " " & CString(r("Zollstatus"))))
             End Using
+            ' Both (one recipient: none given) merged (3555) into one declaration of the positions 1..4, which is sent (3503).
+            CType(l.Controls.Find("TabControl1", True)(0), TabControl).SelectedIndex = 3
+            g.ClearSelection() : g.Rows(0).Selected = True : g.Rows(1).Selected = True
+            l.Call_Fkt(3555)
+            Assert.Equal({"1", "2", "3", "4"}, Waren(Nr & "-1").Concat(Waren(Nr & "-2")).Select(Function(w) w.Split(" "c)(0)))
+            l.SetAESLists(-1)
+            g.ClearSelection() : g.Rows(0).Selected = True
+            Dim ID As String = CStr(g.Rows(0).Cells("ID").Value)
+            l.Call_Fkt(3503)
+            Using DB_Open(0, True, conn)
+                Assert.Equal("Die Anmeldung wurde versendet.", CString(Zeilen(conn, "AMProtokoll", "IDMain", ID).Single()("Meldung")))
+            End Using
+            Using DB_Open(0, False, conn)
+                Assert.Equal("01 4", Zeilen(conn, glb_AMTblName, "ID", ID).Select(Function(r) CString(r("Zollstatus")) & " " & CString(r("Positionen"))).Single()) ' the server's table of the sent ones
+            End Using
             mf.Close()
             Assert.Empty(IO.Directory.GetFiles(Ordner))
-            ' The user's own description wins, the catalogue's fills only a blank one.
-            Assert.Equal({"01012100=Zuchtpferde (eigene)", "84713000=Tragbare Datenverarbeitungsmaschinen bis 10 kg"}, Waren(Nr & "-1"))
-            Assert.Equal({"=Schrauben", "84713000=Notebook"}, Waren(Nr & "-2")) ' no goods number, no description looked up
         Finally
             v(0).Value = Schema
             Using DB_Open(0, True, conn)

@@ -110,7 +110,7 @@ Public Class MainForm
                         If WB <> "" Then
                             Dim FVWHERE() As Type_FldVal = Nothing
                             ' Each update targets exactly one row, by its W(2006) value.
-                            TypeFldVal_Set(FVWHERE, W(2006), CString(dtDokumente.Rows(x).Item(W(2006))), W(7000))
+                            TypeFldVal_Set(FVWHERE, W(2006), CString(dtDokumente.Rows(x).Item(W(2006))), W(7001))
                             Dim FVSET() As Type_FldVal = Nothing
                             TypeFldVal_Set(FVSET, "Warenbezeichnung", WB)
                             Table_RecUpdate(conn, TBL.Tabelle1045_Warenbezeichnungen, FVSET, FVWHERE)

@@ -330,13 +330,13 @@ Partial Public Module ATLAS
         Dim wh() As Type_FldVal = Nothing, v() As Type_FldVal = Nothing
         TypeFldVal_Set(wh, "Kürzel", Warennummer)
         TypeFldVal_Set(v, "Text", Text)
-        If Table_GetRecCount(conn, TBL.Tabelle1045_Warenbezeichnungen, wh) > 0 Then
-            Table_RecUpdate(conn, TBL.Tabelle1045_Warenbezeichnungen, v, wh)
+        If Table_GetRecCount(conn, "Warenbezeichnungen", wh) > 0 Then
+            Table_RecUpdate(conn, "Warenbezeichnungen", v, wh)
         Else
             TypeFldVal_Set(v, "Kürzel", Warennummer)
             TypeFldVal_Set(v, "Warennummer", Warennummer)
             TypeFldVal_Set(v, W(2006), Field_GetTextAutoID(Now, 0))
-            Table_RecInsert(conn, TBL.Tabelle1045_Warenbezeichnungen, v, False, False, Nothing)
+            Table_RecInsert(conn, "Warenbezeichnungen", v, False, False, Nothing)
         End If
     End Sub
 #End Region

@@ -251,6 +251,7 @@ Public Class MainFormTests
             mf.Show()
             Using DB_Open(0, True, conn)
                 Assert.Equal(AM, Spalten("AM"))
+                Assert.Equal({"ID"}, COMDBSchema.Schema_GetPrimaryKeyColumnNames(conn, "AM"))
                 Assert.Equal(Dok, Spalten("Document").Concat(Spalten("DocumentDetails")))
                 If Runde = 1 Then Table_RecInsert(conn, "AM", Neu, False, False, Nothing) Else Assert.Equal(1, Table_Select(conn, "SELECT * FROM AM WHERE ID = 'ZU-AM'").Rows.Count)
             End Using

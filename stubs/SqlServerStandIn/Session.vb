@@ -263,7 +263,7 @@ Friend Class Session
             Dim after = Regex.Match(part, "\bSET\s+(\w+)\s+(ON|OFF)\s*$", RegexOptions.IgnoreCase)
             If after.Success Then part = part.Substring(0, after.Index)
             Try
-                Dim q = Translate(part)
+                Dim q = AddPrimaryKey(Translate(part))
                 If q.Trim <> "" AndAlso Not Regex.IsMatch(q, "^\s*SET\s", RegexOptions.IgnoreCase) AndAlso
                    Not (FmtOnly AndAlso Not Regex.IsMatch(q, "^\s*SELECT\b", RegexOptions.IgnoreCase)) Then
                     Using cmd As New SqliteCommand(q, Db)
@@ -298,6 +298,20 @@ Friend Class Session
         End If
         Done(0, 0, 0, If(rpc, &HFE, &HFD))
     End Sub
+
+    ' SQLite has no ALTER TABLE .. ADD PRIMARY KEY (the program's table builder sends it): the table is made anew with the key.
+    Private Function AddPrimaryKey(q As String) As String
+        Dim m = Regex.Match(q, "^\s*ALTER\s+TABLE\s+\[?(\w+)\]?\s+ADD\s+PRIMARY\s+KEY\s*(\(.+\))\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        If Not m.Success Then Return q
+        Dim t = m.Groups(1).Value, def As String
+        Using c As New SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = @t COLLATE NOCASE", Db)
+            c.Parameters.Add(New SqliteParameter("@t", t))
+            def = CStr(c.ExecuteScalar())
+        End Using
+        def = Regex.Replace(def, "^\s*CREATE\s+TABLE\s+(\[[^\]]+\]|""[^""]+""|\w+)", "CREATE TABLE [" & t & "_pk]", RegexOptions.IgnoreCase)
+        def = def.Substring(0, def.LastIndexOf(")")) & ", PRIMARY KEY " & m.Groups(2).Value & ")"
+        Return def & "; INSERT INTO [" & t & "_pk] SELECT * FROM [" & t & "]; DROP TABLE [" & t & "]; ALTER TABLE [" & t & "_pk] RENAME TO [" & t & "]"
+    End Function
 
     Private Sub SetOption(m As Match)
         Dim x = m.Groups(2).Value.ToUpper = "ON"

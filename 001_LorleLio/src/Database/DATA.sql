@@ -36,8 +36,6 @@ CREATE TABLE DB_Aenderungen (ID INTEGER PRIMARY KEY AUTOINCREMENT, Dateiname NVA
 INSERT INTO Datenquellen (VorgangsID,Beschreibung,Typ,Schema,Felder,Encoding,Firmennummer) VALUES ('COMPLIANCE','Adressen der Sanktionslistenprüfung (CSV)',1,'Import\*.csv','Name(1);Strasse(2);ZipCode(3);Ort(4);Land(5);LandISO(6);Referenznummer(7)',65001,'05000');
 -- The invoice import of the main window (data source IMPORT_AM, written as configured under RECHNUNGEN in OBJECTS): the CSV files in the folder Import/Rechnungen of the working folder; they are deleted once read.
 INSERT INTO Datenquellen (VorgangsID,Beschreibung,Typ,Schema,Felder,Encoding,GridName,Importieren,TabellennameZiel,BackUpPath) VALUES ('IMPORT_AM','Rechnungen (CSV)',1,'Import/Rechnungen/*.csv','Rechnungsnummer(1);Warennummer(2);Warenbezeichnung(3)',65001,'RECHNUNGEN',1,'AM','');
-ALTER TABLE Warenbezeichnungen ADD ParentID NVARCHAR(34);
-ALTER TABLE Warenbezeichnungen ADD Position INTEGER;
 -- The user's own descriptions of commodity codes; the invoice import prefers them to the catalogue's (OBJECTS).
 CREATE TABLE Warenbezeichnung (Code NVARCHAR(11), IDMasseinheit INTEGER, Bezeichnung NTEXT);
 -- What the schema upgrade (upd.ini beside the program) checks: AM with NachweiseSendenAn is of the current layout and is kept; DatenLesen gets its Firmennummer there.

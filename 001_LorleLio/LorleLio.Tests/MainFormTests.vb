@@ -150,7 +150,7 @@ Public Class MainFormTests
             IO.File.WriteAllText(IO.Path.Combine(Ordner, "2.csv"), Nr & "-2;84713000;Notebook" & vbCrLf & Nr & "-2;;Schrauben" & vbCrLf)
             Dim mf As LorleLio.MainForm = Hauptfenster()
             mf.Show()
-            Warten(Function() Waren(Nr & "-2").Length > 0 AndAlso Waren(Nr & "-1").All(Function(w) Not w.EndsWith("=")), 20000)
+            Warten(Function() Waren(Nr & "-2").Length = 2 AndAlso Waren(Nr & "-1").Contains("2 01012100=Zuchtpferde (eigene)"), 20000) ' the import works in the background, line by line
             ' The goods are its positions 1..n; the user's own description wins, the catalogue's fills only a blank one.
             Assert.Equal({"1 84713000=Tragbare Datenverarbeitungsmaschinen bis 10 kg", "2 01012100=Zuchtpferde (eigene)"}, Waren(Nr & "-1"))
             Assert.Equal({"1 84713000=Notebook", "2 =Schrauben"}, Waren(Nr & "-2")) ' no goods number, no description looked up

@@ -3,9 +3,6 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all LANG=de_DE.UTF-8
-# One X server for all test classes, started once: one started and stopped for each class once left a class without
-# a display on a busy machine.
-[ -n "${BUILD_XVFB:-}" ] || BUILD_XVFB=1 exec xvfb-run -a bash "$0" "$@"
 dotnet build LorleLio.sln -v q -nologo || exit 1
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472"
 # The stand-ins of SQL Server and of the vendor's web services, started on fresh data for each test class.
@@ -29,8 +26,14 @@ for dll in */*Tests/bin/Debug/*.Tests.dll; do
   # aborted while sorting, ends in an InvalidOperationException that would end the runner before its summary.
   sed -i 's#<runtime>#<runtime><legacyUnhandledExceptionPolicy enabled="1" />#' "$(dirname "$dll")/xunit.console.exe.config"
   for cls in $(grep -ho '^Public Class [A-Za-z0-9_]*Tests' "${dll%%/bin/*}"/*.vb | awk '{print $3}'); do
-    standins
-    out=$(timeout 300 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
+    # A class whose runner could not set up its connection to the X server (seen now and then, before any test ran
+    # in a window) runs once more.
+    for try in 1 2; do
+      standins
+      out=$(timeout 300 xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
+      echo "$out" | grep -q 'Could not open display' || break
+      echo "$cls: no connection to the X server, once more"
+    done
     echo "$out"
     line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
     t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')

@@ -31,7 +31,7 @@ for dll in */*Tests/bin/Debug/*.Tests.dll; do
     for try in 1 2; do
       standins
       out=$(timeout 300 xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -class "$(basename "$dll" .dll).$cls" 2>&1); code=$?
-      echo "$out" | grep -q 'Could not open display' || break
+      echo "$out" | grep -q 'Could not open display' && [ $try = 1 ] || break
       echo "$cls: no connection to the X server, once more"
     done
     echo "$out"

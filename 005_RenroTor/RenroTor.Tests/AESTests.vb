@@ -451,6 +451,28 @@ Public Class AESTests
         Assert.Contains("Rohmasse: Pflichtfeld ist nicht ausgefüllt", Fehlerliste(w))
     End Sub
 
+    ''' <summary>Issue 29: a package line typed into the new line stays in the grid when the grid is left, and so does the new line.</summary>
+    <Fact>
+    Public Sub Positionsseite_ZeigtDiePackstueckzeileNachDemVerlassenDesGrids()
+        Dim w = Seite("Rohmasse"), g = CType(Ctl(w, "AMPositionenPackstuecke"), DataGridView)
+        Zeile(w, "AMPositionenPackstuecke", "Anzahl=3", "Packstückart=CT")
+        Assert.Contains(g.Rows.Cast(Of DataGridViewRow), Function(r) CString(r.Cells("Anzahl").Value) = "3" AndAlso CString(r.Cells("Packstückart").Value) = "CT")
+        Assert.True(g.NewRowIndex >= 0)
+    End Sub
+
+    ''' <summary>Issue 29: after a click into the new line, nothing typed, and out of the grid, a package can still be typed into that line.</summary>
+    <Fact>
+    Public Sub Positionsseite_NimmtNachLeeremKlickInDieNeueZeileNochEinPackstueckAn()
+        Dim w = Seite("Rohmasse"), g = CType(Ctl(w, "AMPositionenPackstuecke"), DataGridView)
+        g.CurrentCell = g.Rows(g.NewRowIndex).Cells("Anzahl")
+        Ruf(g, "OnLeave", EventArgs.Empty)
+        g.CurrentCell = g.Rows(0).Cells("Anzahl")
+        g.BeginEdit(True) : g.EditingControl.Text = "2" : g.EndEdit()
+        Ruf(g, "OnLeave", EventArgs.Empty)
+        Assert.Equal({"2"}, Daten(w).Tables("AMPositionenPackstuecke").Rows.Cast(Of DataRow).Select(Function(r) CString(r("Anzahl"))))
+        Assert.DoesNotContain(Fehlerliste(w), Function(f) f.StartsWith("Anzahl: Fehler 8017"))
+    End Sub
+
     <Fact>
     Public Sub Codeliste_ListetDieVerfahrenAuchNachDemStartDesHauptfensters()
         glb_RessList.Clear() : GetAESRessources(True) ' as the main window does at the program's start

@@ -68,6 +68,8 @@ Partial Public Class WINDataSource
     ''' cancels the description prompt.
     ''' </summary>
     Public Function Save(ByVal Bereich As String) As String
+        ' A position still in its cell (Mono keeps the last line in edit mode after Return) is taken as typed.
+        If dgvDataSource IsNot Nothing AndAlso dgvDataSource.IsCurrentCellInEditMode Then dgvDataSource_CellValidated(dgvDataSource, Nothing)
         If Config.Saved Then
             Return Config.ID
         Else

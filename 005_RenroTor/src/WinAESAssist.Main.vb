@@ -231,18 +231,25 @@ Partial Public Class WinAESAssist
 
     ''' <summary>Reads the lines of a position into the tables its grids show.</summary>
     Private Sub ReadPos(ByVal Pos As Integer)
-        dtPackstuecke = SubTable("AMPositionenPackstuecke", Pos)
-        dtUnterlagen = SubTable("AMPositionenUnterlagen", Pos)
-        dtVorpapiere = SubTable("AMPositionenVorpapier", Pos)
-        dtContainer = SubTable("AMPositionenContainer", Pos)
         ' Binding a grid anew enters its first cell (DataGridView_CellEnter), which is no move of the cursor: the field it is in stays current.
         Dim InFeld As Boolean = CursorInField, dgv As DataGridView = dgvAkt
-        If dgvPackstuecke IsNot Nothing Then dgvPackstuecke.DataSource = dtPackstuecke
-        If dgvUnterlagen IsNot Nothing Then dgvUnterlagen.DataSource = dtUnterlagen
-        If dgvVorpapiere IsNot Nothing Then dgvVorpapiere.DataSource = dtVorpapiere
-        If dgvContainer IsNot Nothing Then dgvContainer.DataSource = dtContainer
+        dtPackstuecke = ReadLines(dgvPackstuecke, "AMPositionenPackstuecke", Pos)
+        dtUnterlagen = ReadLines(dgvUnterlagen, "AMPositionenUnterlagen", Pos)
+        dtVorpapiere = ReadLines(dgvVorpapiere, "AMPositionenVorpapier", Pos)
+        dtContainer = ReadLines(dgvContainer, "AMPositionenContainer", Pos)
         CursorInField = InFeld : dgvAkt = dgv
     End Sub
+
+    ''' <summary>
+    ''' The lines of position Pos in TblName, shown in grid dgv. The grid being left (dgvVerlassen) keeps its table, which holds
+    ''' them already (DataGridView_CellEndEdit): Mono's grid, bound anew while it is left, shows neither its lines nor a new line.
+    ''' </summary>
+    Private Function ReadLines(ByVal dgv As DataGridView, ByVal TblName As String, ByVal Pos As Integer) As DataTable
+        If dgv IsNot Nothing AndAlso dgv Is dgvVerlassen Then Return CType(dgv.DataSource, DataTable)
+        Dim dt As DataTable = SubTable(TblName, Pos)
+        If dgv IsNot Nothing Then dgv.DataSource = dt
+        Return dt
+    End Function
 
     Private Function SubTable(ByVal TblName As String, ByVal Pos As Integer) As DataTable
         Dim dt As DataTable = f.List_Details.Tables(TblName).Clone
@@ -270,9 +277,13 @@ Partial Public Class WinAESAssist
         ControlMenuItems()
     End Sub
 
+    Private dgvVerlassen As DataGridView
+
     ''' <summary>Leaving a grid of the position's lines checks the position again, as the Delete key does (WinAESAssist_KeyUp).</summary>
     Private Sub DataGridView_Leave(ByVal sender As Object, ByVal e As EventArgs)
-        RenameNodePosition2(SelectedPos, CheckPos2(SelectedPos, CType(sender, DataGridView).Name, True))
+        dgvVerlassen = CType(sender, DataGridView)
+        RenameNodePosition2(SelectedPos, CheckPos2(SelectedPos, dgvVerlassen.Name, True))
+        dgvVerlassen = Nothing
         ControlMenuItems()
     End Sub
 #End Region

@@ -198,67 +198,59 @@ Public Class ComplianceTests
         End Try
     End Sub
 
-    ''' <summary>The field grid of a new CSV source (Optionen, "<Neue Datenquelle festlegen>") in window w, on a file of the one line Zeile.</summary>
-    Private Shared Function CsvFelder(ByVal w As WinCompliance, ByVal Zeile As String) As DataGridView
-        Dim Datei As String = IO.Path.Combine(IO.Path.GetTempPath, "ComplianceTests", "neu.csv")
+    ''' <summary>
+    ''' A new CSV source on a file of the one line Zeile (Optionen, "<Neue Datenquelle festlegen>"): Tippen types into its field grid,
+    ''' closing the window saves it under the description Name. Returns its stored field list; the source is deleted again.
+    ''' </summary>
+    Private Shared Function NeueCsvQuelle(ByVal Zeile As String, ByVal Name As String, ByVal Tippen As Action(Of DataGridView)) As String
+        Dim Datei As String = IO.Path.Combine(IO.Path.GetTempPath, "ComplianceTests", "neu.csv"), conn As New Type_Conn, wh() As Type_FldVal = Nothing
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Datei))
         IO.File.WriteAllLines(Datei, {Zeile})
-        Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageOptions")
-        Ctl(Of ComboBox)(w, "cmbDataSourceSelect").SelectedItem = "<Neue Datenquelle festlegen>"
-        Dim grp As GroupBox = Ctl(Of GroupBox)(w, "Datenquelle für Sanktionslistenprüfung bestimmen")
-        Ctl(Of ComboBox)(grp, "cmbDataSource").SelectedItem = WINDataSource.DATASOURCE_CSV
-        Ctl(Of TextBox)(grp, "txtDataSourceOpenString").Text = Datei
-        Return Ctl(Of DataGridView)(grp, "dgvDataSource")
+        TypeFldVal_Set(wh, "Beschreibung", Name)
+        Try
+            WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
+            Dim w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
+            Ctl(Of TabControl)(w, "TabControl1").SelectedTab = Ctl(Of TabPage)(w, "TabPageOptions")
+            Ctl(Of ComboBox)(w, "cmbDataSourceSelect").SelectedItem = "<Neue Datenquelle festlegen>"
+            Dim grp As GroupBox = Ctl(Of GroupBox)(w, "Datenquelle für Sanktionslistenprüfung bestimmen")
+            Ctl(Of ComboBox)(grp, "cmbDataSource").SelectedItem = WINDataSource.DATASOURCE_CSV
+            Ctl(Of TextBox)(grp, "txtDataSourceOpenString").Text = Datei
+            Tippen(Ctl(Of DataGridView)(grp, "dgvDataSource"))
+            Remark(Name, AddressOf w.Close) ' closing saves the source under the description asked for
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Return CStr(Table_Select(conn, TBL.TBL_COM_CONFIG, False, Nothing, wh).Rows(0)("Felder"))
+            End Using
+        Finally
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_RecDelete(conn, TBL.TBL_COM_CONFIG, wh)
+            End Using
+        End Try
     End Function
 
     ''' <summary>Issue 25: the positions typed into a new CSV source's field grid, the last (Land) too, are stored with it.</summary>
     <Fact>
     Public Sub DataSource_NewCsvSource_StoresEveryTypedPosition()
-        Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
-        TypeFldVal_Set(wh, "Beschreibung", "Adressen neu")
-        Try
-            WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
-            Dim w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
-            Dim g As DataGridView = CsvFelder(w, "Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien")
-            For Each fp In {"Firmenname=1", "Straße=2", "Ort=4", "Land=5"} ' each typed, the cell left
-                g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Feldname").Value) = fp.Split("="c)(0)).Cells("Position")
-                g.BeginEdit(True) : g.EditingControl.Text = fp.Split("="c)(1) : g.EndEdit()
-            Next
-            Remark("Adressen neu", AddressOf w.Close) ' closing saves the source under the description asked for
-            Using DB_Open(DB_HDL_DATA, True, conn)
-                Assert.Equal("Firmenname(1);Straße(2);Ort(4);Land(5)", CStr(Table_Select(conn, TBL.TBL_COM_CONFIG, False, Nothing, wh).Rows(0)("Felder")))
-            End Using
-        Finally
-            Using DB_Open(DB_HDL_DATA, True, conn)
-                Table_RecDelete(conn, TBL.TBL_COM_CONFIG, wh)
-            End Using
-        End Try
+        Assert.Equal("Firmenname(1);Straße(2);Ort(4);Land(5)", NeueCsvQuelle("Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien", "Adressen neu",
+            Sub(g)
+                For Each fp In {"Firmenname=1", "Straße=2", "Ort=4", "Land=5"} ' each typed, the cell left
+                    g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Feldname").Value) = fp.Split("="c)(0)).Cells("Position")
+                    g.BeginEdit(True) : g.EditingControl.Text = fp.Split("="c)(1) : g.EndEdit()
+                Next
+            End Sub))
     End Sub
 
     ''' <summary>Issue 29: the last position (ISO-Code) typed into a new CSV source's field grid and ended with Return is stored when the window is closed.</summary>
     <Fact>
     Public Sub DataSource_LastPositionEndedWithReturn_IsStored()
-        Dim conn As New Type_Conn, wh() As Type_FldVal = Nothing
-        TypeFldVal_Set(wh, "Beschreibung", "Adressen ISO")
-        Try
-            WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
-            Dim w As WinCompliance = Application.OpenForms.OfType(Of WinCompliance).Last
-            Dim g As DataGridView = CsvFelder(w, "Exempla Trading Ltd;;;Hafenstrasse 99;;Port Fiktiv;Utopien;UT")
-            For i As Integer = 0 To g.Rows.Count - 1
-                g.CurrentCell = g.Rows(i).Cells("Position")
-                g.BeginEdit(True) : g.EditingControl.Text = (i + 1).ToString
-                If i < g.Rows.Count - 1 Then g.EndEdit()
-            Next
-            g.EditingControl.Focus() : SendKeys.SendWait("{ENTER}") ' Return, as the user ends the last line
-            Remark("Adressen ISO", AddressOf w.Close)
-            Using DB_Open(DB_HDL_DATA, True, conn)
-                Assert.EndsWith(";Land(7);ISO-Code(8)", CStr(Table_Select(conn, TBL.TBL_COM_CONFIG, False, Nothing, wh).Rows(0)("Felder")))
-            End Using
-        Finally
-            Using DB_Open(DB_HDL_DATA, True, conn)
-                Table_RecDelete(conn, TBL.TBL_COM_CONFIG, wh)
-            End Using
-        End Try
+        Assert.EndsWith(";Land(7);ISO-Code(8)", NeueCsvQuelle("Exempla Trading Ltd;;;Hafenstrasse 99;;Port Fiktiv;Utopien;UT", "Adressen ISO",
+            Sub(g)
+                For i As Integer = 0 To g.Rows.Count - 1
+                    g.CurrentCell = g.Rows(i).Cells("Position")
+                    g.BeginEdit(True) : g.EditingControl.Text = (i + 1).ToString
+                    If i < g.Rows.Count - 1 Then g.EndEdit()
+                Next
+                g.EditingControl.Focus() : SendKeys.SendWait("{ENTER}") ' Return, as the user ends the last line
+            End Sub))
     End Sub
 
     ''' <summary>Issue 25: a comment typed into a check's "Kommentar" cell of the overview is stored with the check.</summary>

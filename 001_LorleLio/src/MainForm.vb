@@ -321,6 +321,8 @@ Public Class MainForm
         ' OptionAktuellID is still -1 when no record was read there.
         Options_Write(OptionAktuellID, glb_Par.RecMarkDefault.MandantenNr, glb_Par.RecMarkDefault.FirmenNummer, glb_Par.User, 18, "", "MAINFORM", Opt)
 
+        If e.Cancel Then Exit Sub
+
         'WinDatenbank freigeben
         glb_DBopenList = Nothing
         frmMDI.SaveAsXml(glb_UserIDName)

@@ -50,8 +50,9 @@ Partial Public Class WinCustoms
     Private Function Customs_GetEdiNameDEXPDA() As String
 
         ' Windows file names cannot hold colons, so the time parts are joined with hyphens. Now is
-        ' read twice, so the milliseconds can come from a later instant than the seconds.
-        Return Now.ToString("yy-MM-dd HH-mm-ss") & "-" & String_Fill(CString(Now.Millisecond), "0"c, 3, 0)
+        ' read once, so the milliseconds and the seconds come from the same instant.
+        Dim t As DateTime = Now
+        Return t.ToString("yy-MM-dd HH-mm-ss") & "-" & String_Fill(CString(t.Millisecond), "0"c, 3, 0)
     End Function
 
     Private Function Customs_SendFTAM(ByVal Path As String) As Integer
@@ -79,11 +80,13 @@ Partial Public Class WinCustoms
             DataSet_WriteFile(EdiInputPath, ds, f.List_Fields, "Ausfuhranmeldung", "SYRIRO")
 
             'Edi4All
-            System.Diagnostics.Process.Start(IO.Path.Combine(IO.Path.Combine(Application.StartupPath, PATH_EDIEXE), "Edi4All.exe"), EdiInputPath)
+            Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(IO.Path.Combine(IO.Path.Combine(Application.StartupPath, PATH_EDIEXE), "Edi4All.exe"), EdiInputPath)
+                p.WaitForExit()
+            End Using
 
             'FTAM
             Dim FTAM_Path As String = IO.Path.Combine(PATH_EDINACHRICHTEN, EDIName)
-            ' Process.Start returns without waiting for Edi4All to finish.
+            ' Edi4All has finished before the next call writes EDIInput.txt again.
             Return Customs_SendFTAM(FTAM_Path)
 
         Catch ex As Exception

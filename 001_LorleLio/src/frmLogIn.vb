@@ -123,6 +123,7 @@ Public Class frmLogIn
             xml_serialize(p, aesPath)
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -225,6 +226,7 @@ Public Class frmLogIn
     Private Const W_FLD_FIRMA_NAME As String = "Firma_Name"
 
     Private RZErreicht As Boolean = True
+    Private FelderVerschoben As Boolean = False
     Private GrenzDatum As Date
     Private NeuUser As Boolean = True
     Private LizenzString As String = ""
@@ -720,11 +722,14 @@ Public Class frmLogIn
         lblPasswort.Text = "Passwort"
         lblUserKennung.Left = 220
         lblPasswort.Left = 220
-        lblUserKennung.Top += 40
-        lblPasswort.Top += 45
+        If Not FelderVerschoben Then
+            lblUserKennung.Top += 40
+            lblPasswort.Top += 45
 
-        txtUserName.Top += 40
-        txtPassWd.Top += 45
+            txtUserName.Top += 40
+            txtPassWd.Top += 45
+            FelderVerschoben = True
+        End If
         txtUserName.Visible = True
         txtPassWd.Visible = True
         lblUserKennung.Visible = True
@@ -876,11 +881,14 @@ Public Class frmLogIn
             lblPasswort.Text = "Passwort"
             lblUserKennung.Left = 220
             lblPasswort.Left = 220
-            lblUserKennung.Top += 40
-            lblPasswort.Top += 45
+            If Not FelderVerschoben Then
+                lblUserKennung.Top += 40
+                lblPasswort.Top += 45
 
-            txtUserName.Top += 40
-            txtPassWd.Top += 45
+                txtUserName.Top += 40
+                txtPassWd.Top += 45
+                FelderVerschoben = True
+            End If
             txtUserName.Visible = True
             txtPassWd.Visible = True
             lblUserKennung.Visible = True
@@ -1052,6 +1060,7 @@ Public Class frmLogIn
         ' 17.08.06
         anm.Firmennummer = glb_Par.Firmen_Nummer
         If chkSavePW.Visible Then anm.Speichern = chkSavePW.Checked
+        If Not anm.Speichern Then anm.PassWd = ""
         Options_Write(anmIDaktuell, glb_Par.RecMarkDefault.MandantenNr, glb_Par.RecMarkDefault.FirmenNummer, glb_Par.User, _
                      ENUM_TYPE_MODULE.Anmeldedaten, "", LizenzNummer, DirectCast(anm, System.Object))
 
@@ -1060,7 +1069,7 @@ Public Class frmLogIn
             'there is some change concerning this "Hashing" code. 
             'mEncoding.hash is static and so the Decrypt Work without any special Parameters
 
-            glb_Par.UserKennung = txtPassWd.Text
+            glb_Par.UserKennung = txtUserName.Text
             glb_Par.LizenzNummer = LizenzNummer.ToString
 
             'Hier kann nur die Userkennung hin. Die Userkennung ist eindeutig

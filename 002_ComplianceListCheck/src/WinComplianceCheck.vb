@@ -132,9 +132,6 @@ Public Class WinComplianceCheck
         WriteToLogFile(ProtFullPath, "Beginn der Datenbank-Aktualisierung", True)
 
         DatenGeholt = True
-        ' This overrides the handle read by Compliance_ReadConfig, so every later database call
-        ' uses 4.
-        DBHandle = 4
 
         If ProgVers.Trim <> "" Then
             Dim msg As List(Of String) = Nothing

@@ -146,10 +146,20 @@ Public Class COMRefreshDatabases
             ' The old rows are deleted before the insert so that only the downloaded definition
             ' remains stored. Only rows of the first table that carry this Name are removed.
             sql = "delete * from " & QuoteTableName(ds.Tables(0).TableName) & " where Name=?"
+            Dim backupAdapter As New OleDbDataAdapter("select * from " & QuoteTableName(ds.Tables(0).TableName) & " where Name=?", sqlConnectionObjects)
+            backupAdapter.SelectCommand.Parameters.AddWithValue("@Name", CString(formularname))
+            backupAdapter.AcceptChangesDuringFill = False
+            Dim backup As New DataTable()
+            backupAdapter.Fill(backup)
+            backupAdapter.Dispose()
             sqlCommand = New OleDbCommand(sql, sqlConnectionObjects)
             sqlCommand.Parameters.AddWithValue("@Name", CString(formularname))
             sqlCommand.ExecuteNonQuery()
-            DataSet_InsertIntoDb(sqlConnectionObjects, ds)
+            If Not DataSet_InsertIntoDb(sqlConnectionObjects, ds) Then
+                ' Put the previous definition back so the stored form stays usable.
+                sqlCommand.ExecuteNonQuery()
+                Table_Insert(sqlConnectionObjects, "select * from " & QuoteTableName(ds.Tables(0).TableName), backup)
+            End If
         End Using
     End Sub
 
@@ -159,9 +169,11 @@ Public Class COMRefreshDatabases
 
 
             For tIndex = 0 To ds.Tables.Count - 1
-                Table_Insert(conn, _
+                If Not Table_Insert(conn, _
                   "select * from " & QuoteTableName(ds.Tables(tIndex).TableName), _
-                  ds.Tables(tIndex))
+                  ds.Tables(tIndex)) Then
+                    Return False
+                End If
             Next
             Return True
 
@@ -245,7 +257,7 @@ Public Class COMRefreshDatabases
   & ";" _
   & "Jet OLEDB:Database Password = <db-password>;"
 
-        Dim conn As New OleDbConnection(ConnString)
+        Using conn As New OleDbConnection(ConnString)
 
         Dim sql As String = "select Version from Formular where Name = ?"
         Dim comm As New OleDbCommand(sql, conn)
@@ -254,6 +266,7 @@ Public Class COMRefreshDatabases
         ' Gives 0 when the form has no local row, because CLong turns an empty or non-numeric
         ' result into 0. A form unknown locally is therefore fetched for any version above 0.
         Return CLong(comm.ExecuteScalar)
+        End Using
     End Function
 
 

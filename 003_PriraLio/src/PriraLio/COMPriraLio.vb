@@ -564,6 +564,10 @@ Public Module COMPriraLio
                     Return conn.connSQL
                 Catch e As System.Exception
                     conn.Target = e.Message
+                    conn.LastOpError = True
+                    conn.LastErrorMessage = e.Message
+                    conn.ErrorMessages.Add(e.Message)
+                    Return Nothing
                 End Try
 
             ElseIf tt = "system.data.oledb" Then
@@ -658,11 +662,12 @@ Public Module COMPriraLio
             If r Then l = fd.b
             ErrMsg = fd.errorMsg
             If r Then
-                Dim inStream As New System.IO.FileStream(LocalPath, FileMode.Create, FileAccess.Write)
-                Dim binaryWriter As New BinaryWriter(inStream)
-                binaryWriter.Write(l)
-                binaryWriter.Close()
-                inStream.Close()
+                Using inStream As New System.IO.FileStream(LocalPath, FileMode.Create, FileAccess.Write)
+                    Dim binaryWriter As New BinaryWriter(inStream)
+                    binaryWriter.Write(l)
+                    binaryWriter.Close()
+                    inStream.Close()
+                End Using
             End If
         Catch ex As Exception
             Return False

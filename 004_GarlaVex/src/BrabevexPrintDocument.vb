@@ -86,9 +86,11 @@ Public Class BrabevexPrintDocument
             ' The trace file uses the PDF path with its extension replaced by ".txt". Each drawn
             ' item appends one "|"-separated line to it.
             Dim tmpPrintTxtFile As String = COMModuleGlobals.ExtractItem(0, Path, ".", True) & ".txt"
+            Dim fs As System.IO.FileStream = Nothing
             Try
                 ' FileMode.Create overwrites an existing PDF at Path.
-                Dim writer As PdfWriter = PdfWriter.GetInstance(doc, New System.IO.FileStream(Path, IO.FileMode.Create))
+                fs = New System.IO.FileStream(Path, IO.FileMode.Create)
+                Dim writer As PdfWriter = PdfWriter.GetInstance(doc, fs)
                 doc.Open()
                 Dim cb As PdfContentByte = writer.DirectContent
                 For i = 0 To Items.Count - 1
@@ -116,8 +118,8 @@ Public Class BrabevexPrintDocument
                             COMModuleGlobals.File_WriteAppend(tmpPrintTxtFile, PrintObj.Txt & "|" & PrintObj.x1.ToString & "|" & PrintObj.y1.ToString)
                     End Select
                 Next i
-                ' Close writes out the PDF. Exceptions here, or anywhere in the loop, end the
-                ' constructor without being raised to the caller.
+                ' Close writes out the PDF. Exceptions here are not raised to the caller; those of
+                ' the loop or of opening the file are.
                 Try
                     doc.Close()
                     writer.Flush()
@@ -125,6 +127,9 @@ Public Class BrabevexPrintDocument
                 End Try
 
             Catch de As Exception
+                Throw
+            Finally
+                If fs IsNot Nothing Then fs.Close()
             End Try
         End If
     End Sub
@@ -143,8 +148,10 @@ Public Class BrabevexPrintDocument
             Dim doc As New iTextSharp.text.Document(rect)
             Dim i As Integer
             Dim bFeld, bObjekte As Boolean
+            Dim fs As System.IO.FileStream = Nothing
             Try
-                Dim writer As PdfWriter = PdfWriter.GetInstance(doc, New System.IO.FileStream(Path, IO.FileMode.Create))
+                fs = New System.IO.FileStream(Path, IO.FileMode.Create)
+                Dim writer As PdfWriter = PdfWriter.GetInstance(doc, fs)
                 doc.Open()
                 Dim cb As PdfContentByte = writer.DirectContent
 
@@ -184,6 +191,9 @@ Public Class BrabevexPrintDocument
                 End Try
 
             Catch de As Exception
+                Throw
+            Finally
+                If fs IsNot Nothing Then fs.Close()
             End Try
         End If
     End Sub

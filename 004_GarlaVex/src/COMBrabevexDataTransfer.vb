@@ -126,6 +126,7 @@ Public Class COMBrabevexDataTransfer
         Public Property HasContainers() As Boolean?
             Get
                 Dim b As Boolean = False
+                If Me.items Is Nothing Then Return b
                 For i As Integer = 0 To Me.items.Length - 1
                     If Me.items(i).containers IsNot Nothing Then
                         For j As Integer = 0 To Me.items(i).containers.Length - 1
@@ -916,7 +917,11 @@ Public Class COMBrabevexDataTransfer
                 For idx As Integer = 0 To dtoVals_cont.Length - 1
                     dtoVal_Cont = dtoVals_cont(idx)
                     s.AppendLine(dtoVal_Cont.containerNumber)
+                    If CString(dtoVal_Cont.containerNumber) <> String.Empty Then
+                        AsOneLiner &= dtoVal_Cont.containerNumber & ", "
+                    End If
                 Next
+                CutOff(AsOneLiner, ", ")
 
                 Return "1"
 
@@ -1194,9 +1199,10 @@ Public Class COMBrabevexDataTransfer
                         TypeFldVal_Set(fldval, brabevexName, val, W(7000))
                     ElseIf brabevexName.ToLower = "rechnungsbetrag" Then
                         ' Betrag mit 2 Nachkommastellen
-                        If transaction.invoicePrice.Value <= 0 Then
-                            ' invoicePrice must have a value, because .Value on an empty Nullable
-                            ' throws. Zero or a negative price is written as the text
+                        If Not transaction.invoicePrice.HasValue Then
+                            val = String.Empty
+                        ElseIf transaction.invoicePrice.Value <= 0 Then
+                            ' An empty invoicePrice leaves the text empty. Zero or a negative price is written as the text
                             ' "unentgeltlich"; otherwise the amount gets two decimals in the
                             ' current culture, for example 12.5 becomes "12,50" under a German
                             ' culture.
@@ -1632,6 +1638,7 @@ Public Class COMBrabevexDataTransfer
         tblSpec = Table_Select(conn, TBL.FORMULARIMPORTSPEC, False, Nothing, fldvalSpec, Nothing, Nothing)
 
         If DataTable_IsEmpty(tblSpec) Then
+            DB_Close(conn)
             Return Nothing
         End If
 
@@ -1647,7 +1654,10 @@ Public Class COMBrabevexDataTransfer
         Dim fldval() As Type_FldVal
         fldval = Nothing
 
-        If DB_Open(AusgangsdatasourceDBCode, Zielconn) <> 4000 Then Return Nothing
+        If DB_Open(AusgangsdatasourceDBCode, Zielconn) <> 4000 Then
+            DB_Close(conn)
+            Return Nothing
+        End If
 
         ' The DataSource of the spec is a query template filled with the shipment key.
         TypeFldVal_Set(fldval, "Sendung.ID", RecID, W(7001))
@@ -1833,6 +1843,7 @@ Public Class COMBrabevexDataTransfer
         DocIDListAdd(Spec.ToUpper, DocumentBasename, DocID, FormDef, DocList)
 
         DB_Close(conn)
+        DB_Close(connlsg)
 
         Return DocList
     End Function
@@ -1867,6 +1878,9 @@ Public Class COMBrabevexDataTransfer
         Dim maxcharsperline As Integer
         maxcharsperline = TextBox_GetMaxCharsPerLine(tb)
         TextBox_GetLines(tb, zeilenHoehe, anzGetLines, lines)
+        Dim tbFont As Font = tb.Font
+        tb.Dispose()
+        tbFont.Dispose()
 
         anzZL = lines.Length
 
@@ -2084,6 +2098,7 @@ Public Class COMBrabevexDataTransfer
             DocList = Document_FromList(connconf, DocumentBasename, Bezugsnummer1, Bezugsnummer2, _
                                         FremdID, Spec, 1, Nothing, _
                                         1, 1, tblconfSub, FormDef)
+            DB_Close(connconf)
             Return DocList
         End If
 
@@ -2101,7 +2116,10 @@ Public Class COMBrabevexDataTransfer
 
         conn = New Type_Conn
         Felder = Nothing
-        If DB_Open(dbcode, conn) <> 4000 Then Return Nothing
+        If DB_Open(dbcode, conn) <> 4000 Then
+            DB_Close(connconf)
+            Return Nothing
+        End If
 
         TypeFldVal_Set(Felder, "Sendung.ID", RecID, W(7001))
 
@@ -2352,7 +2370,8 @@ Public Class COMBrabevexDataTransfer
         Dim dele As Integer
         ' The package summary of the first row is placed above the goods list. Each of its lines
         ' gets a "-" in the position list so both lists stay aligned line by line.
-        Dim eamString As String = CString(dt.Rows(0)("PackstückeAE"))
+        Dim eamString As String = String.Empty
+        If dt.Rows.Count > 0 Then eamString = CString(dt.Rows(0)("PackstückeAE"))
         Dim eamArray() As String = SplitText(eamString, ZeichenProMaske)
 
         If Not IsNothing(eamArray) Then
@@ -2524,6 +2543,8 @@ Public Class COMBrabevexDataTransfer
                     If ss(2).Trim <> "" Then
                         s &= ", " & ss(2).Trim
                     End If
+                Else
+                    s = v(p)
                 End If
                 ' Entries are joined with ", ". Example: "m|c|z|3" gives "3 <description of c>, m,
                 ' z".
@@ -2701,25 +2722,29 @@ Public Class COMBrabevexDataTransfer
         Dim s As String
 
         te_Gr = tb.CreateGraphics
-        te_Gr.PageUnit = GraphicsUnit.Pixel
+        Try
+            te_Gr.PageUnit = GraphicsUnit.Pixel
 
-        s = "X"
-        sz = te_Gr.MeasureString(s, f)
-
-        anz = 0
-
-        ' Counts how many further "X" characters fit after the first one, so the result is one
-        ' less than the number of "X" that fit the width. Example: if 20 fit and 21 do not, 19 is
-        ' returned. If not even one "X" fits, the loop never runs and 0 is returned.
-        Do While sz.Width < maxBreite
-            s &= "X"
+            s = "X"
             sz = te_Gr.MeasureString(s, f)
-            If sz.Width <= maxBreite Then
-                anz = anz + 1
-            Else
-                Return anz
-            End If
-        Loop
+
+            anz = 0
+
+            ' Counts how many further "X" characters fit after the first one, so the result is one
+            ' less than the number of "X" that fit the width. Example: if 20 fit and 21 do not, 19 is
+            ' returned. If not even one "X" fits, the loop never runs and 0 is returned.
+            Do While sz.Width < maxBreite
+                s &= "X"
+                sz = te_Gr.MeasureString(s, f)
+                If sz.Width <= maxBreite Then
+                    anz = anz + 1
+                Else
+                    Return anz
+                End If
+            Loop
+        Finally
+            te_Gr.Dispose()
+        End Try
     End Function
 
 End Class

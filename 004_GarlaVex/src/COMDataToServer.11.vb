@@ -12,8 +12,7 @@ Imports GarlaVex.COMDataToServer
 Partial Public Module COMDataToServer
     ''' <summary>
     ''' Normalizes an EXP_DAT declaration in place before it is stored and sent, and reads row 0 of
-    ''' AM throughout. Any exception is only logged to ProtPath, so the caller goes on with a
-    ''' DataSet that may be only partly edited.
+    ''' AM throughout. Any exception is logged to ProtPath and then passed on to the caller.
     ''' </summary>
     Public Sub AESdsEdit_EXP_DAT(ByRef ds As DataSet, ByVal TestMode As Boolean, ByVal ProtPath As String)
         Try
@@ -211,6 +210,7 @@ Partial Public Module COMDataToServer
             ds.AcceptChanges()
         Catch ex As Exception
             File_WriteAppend(ProtPath, "Fehler: AESdsEdit_EXP_DAT....." & ex.Message, True)
+            Throw
         End Try
     End Sub
 

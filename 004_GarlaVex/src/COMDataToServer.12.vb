@@ -153,36 +153,39 @@ Partial Public Module COMDataToServer
         ' exits here has still logged a cycle start and replaced both module-level archive paths.
         If AES_Busy Then Exit Sub
         AES_Busy = True
+        Try
 
-        Dim ConnN As Type_Conn = Nothing
-        Using Cmd_SQL As Data.Common.DbConnection = DB_Open(0, ServerHandle, ConnN)
+            Dim ConnN As Type_Conn = Nothing
+            Using Cmd_SQL As Data.Common.DbConnection = DB_Open(0, ServerHandle, ConnN)
 
-            'Daten an den Partner senden
-            If Send Then
-                Dim Sendfileliste As List(Of String) = AES_SendDataToPartner(ConnN, Partner, TblName, dtConf, "*.XML", opt, ProtPath, TestMode, AutomatischSenden, ALLFILES)
-            End If
+                'Daten an den Partner senden
+                If Send Then
+                    Dim Sendfileliste As List(Of String) = AES_SendDataToPartner(ConnN, Partner, TblName, dtConf, "*.XML", opt, ProtPath, TestMode, AutomatischSenden, ALLFILES)
+                End If
 
-            'Daten vom Partner empfangen
-            If Receive Then AES_ReceiveDataFromPartner(ConnN, Partner, TblName, opt, ProtPath, ALLFILES)
+                'Daten vom Partner empfangen
+                If Receive Then AES_ReceiveDataFromPartner(ConnN, Partner, TblName, opt, ProtPath, ALLFILES)
 
-        End Using
+            End Using
 
-        ' Deletion runs only after both send and receive have finished and the connection is
-        ' disposed. A file that fails to delete is logged and the loop goes on with the next one;
-        ' errMSG is reset for each file.
-        For ifile As Integer = 0 To ALLFILES.Count - 1
-            Dim errMSG As String = ""
-            Call File_Delete(ALLFILES(ifile), errMSG)
-            If errMSG <> "" Then
-                File_WriteAppend(ProtPath, "Fehler beim Löschen: " & ALLFILES(ifile), True)
-            End If
-        Next
+            ' Deletion runs only after both send and receive have finished and the connection is
+            ' disposed. A file that fails to delete is logged and the loop goes on with the next one;
+            ' errMSG is reset for each file.
+            For ifile As Integer = 0 To ALLFILES.Count - 1
+                Dim errMSG As String = ""
+                Call File_Delete(ALLFILES(ifile), errMSG)
+                If errMSG <> "" Then
+                    File_WriteAppend(ProtPath, "Fehler beim Löschen: " & ALLFILES(ifile), True)
+                End If
+            Next
 
-        Console.WriteLine("Zyklus-Ende")
+            Console.WriteLine("Zyklus-Ende")
 
-        ' This reset is reached only on normal completion; if anything above throws, the flag
-        ' stays True and every later call returns at the busy check without sending or receiving.
-        AES_Busy = False
+        Finally
+            ' This reset runs in a Finally block, so the flag is cleared on normal completion and
+            ' also when anything above throws.
+            AES_Busy = False
+        End Try
     End Sub
 
 End Module

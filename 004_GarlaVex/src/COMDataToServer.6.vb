@@ -173,6 +173,7 @@ Partial Public Module COMDataToServer
             If STA_KOPF_RZ27_DTM_ZP_ANF_VERPACK <> "" Then TypeFldVal_Set(Werte, "ZP_ANF_VERPACK", CDate(STA_KOPF_RZ27_DTM_ZP_ANF_VERPACK), W(7006))
             If STA_KOPF_RZ27_DTM_ZP_ENDE_VERPACK <> "" Then TypeFldVal_Set(Werte, "ZP_ENDE_VERPACK", CDate(STA_KOPF_RZ27_DTM_ZP_ENDE_VERPACK), W(7006))
             If STA_KOPF_RZ27_DTM_ZP_STORNO <> "" Then TypeFldVal_Set(Werte, "ZP_STORNO", CDate(STA_KOPF_RZ27_DTM_ZP_STORNO), W(7006))
+            If STA_KOPF_RZ27_DTM_ZP_ERLEDIGUNG <> "" Then TypeFldVal_Set(Werte, "ZP_ERLEDIGUNG", CDate(STA_KOPF_RZ27_DTM_ZP_ERLEDIGUNG), W(7006))
             If STA_KOPF_RZ27_GRUND <> "" Then TypeFldVal_Set(Werte, "GRUND_ABLEHNUNG", STA_KOPF_RZ27_GRUND)
             Table_RecUpdate(conn, TblName, Werte, Where)
             Protokoll_SQL(conn.SQLString(conn.SQLString.Count - 1))

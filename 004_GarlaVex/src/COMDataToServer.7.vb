@@ -129,17 +129,20 @@ Partial Public Module COMDataToServer
 
         Try
             Dim dt As DataTable = Table_Select(conn, "SELECT MAX(Vorgangsnummer) FROM " & TblName)
-            ' An empty table gives NULL for MAX, so CLong throws and the catch falls back to
+            ' An empty table gives NULL for MAX, which falls back to
             ' MinVorgangsNr. For example, a max of 499 with a minimum of 1000 gives 1000, and a
             ' max of 1500 gives 1501.
-            VorgangsNr = CLong(dt.Rows(0)(0)) + 1
-            If (VorgangsNr < MinVorgangsNr) Then
+            If (dt.Rows(0)(0) Is System.DBNull.Value) Then
                 VorgangsNr = MinVorgangsNr
+            Else
+                VorgangsNr = CLong(dt.Rows(0)(0)) + 1
+                If (VorgangsNr < MinVorgangsNr) Then
+                    VorgangsNr = MinVorgangsNr
+                End If
             End If
         Catch ex As Exception
-            ' Any failure of the query also ends here, so the caller always gets a number of at
-            ' least MinVorgangsNr.
-            VorgangsNr = MinVorgangsNr
+            ' Any failure of the query is passed on to the caller.
+            Throw
         End Try
 
         BezugsnummerLang = MakeRefNummer(VorgangsNr, Bezugsnummer)
@@ -349,11 +352,14 @@ Partial Public Module COMDataToServer
 
         sw = File_OpenSW(SendFullName)
 
-        For i = 0 To (ds.Tables(tblName).Rows.Count - 1)
-            Zeile = MakeCSVLine(ID, ds, tblName, i, conf, Ebene, MsgType)
-            sw.WriteLine(Zeile)
-        Next
-        sw.Close()
+        Try
+            For i = 0 To (ds.Tables(tblName).Rows.Count - 1)
+                Zeile = MakeCSVLine(ID, ds, tblName, i, conf, Ebene, MsgType)
+                sw.WriteLine(Zeile)
+            Next
+        Finally
+            sw.Close()
+        End Try
 
         Return SendFullName
 

@@ -355,6 +355,7 @@ Partial Public Module COMDataToServer
                 TypeFldVal_Set(sel, W(2080))
                 TypeFldVal_Set(sel, "Zollstatus")
                 TypeFldVal_Set(sel, "Gesendet")
+                TypeFldVal_Set(sel, "MRN")
                 tblSource = Table_Select(connSource, TblName, False, sel, wh)
 
                 If DataTable_IsEmpty(tblSource) = True Then

@@ -22,6 +22,7 @@ Partial Public Class COMFormProps
 
     Public dsInputList As New List(Of String)
     Public dsInputListPtr As Integer = -1
+    Private AutoSaveFehlerGemeldet As Boolean
 
 #End Region
 
@@ -207,11 +208,17 @@ Partial Public Class COMFormProps
 
             ' The auto-save file is written before the duplicate check, so it is updated even when
             ' no new history entry is added.
-            If Me.FormTyp = 1 Then
-                Me.List_Details.WriteXml(AutoSavePath, XmlWriteMode.WriteSchema)
-            Else
-                Me.Form_WriteXML(AutoSavePath)
-            End If
+            Try
+                If Me.FormTyp = 1 Then
+                    Me.List_Details.WriteXml(AutoSavePath, XmlWriteMode.WriteSchema)
+                Else
+                    Me.Form_WriteXML(AutoSavePath)
+                End If
+            Catch ex As Exception
+                ' A failed auto-save is told once per form and costs no undo entry.
+                If Not AutoSaveFehlerGemeldet Then MsgBox(AutoSavePath & ": " & ex.Message, MsgBoxStyle.Exclamation)
+                AutoSaveFehlerGemeldet = True
+            End Try
 
             If XmlString = "" Then Exit Sub 'Fehler??
 
@@ -229,6 +236,7 @@ Partial Public Class COMFormProps
             End If
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub

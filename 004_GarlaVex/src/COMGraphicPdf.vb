@@ -75,7 +75,7 @@ Public Class COMGraphicPdf
                         ' 0,-1,1,0,200,200 90° nach re (im UZS).
                         ' 1,0,0,1,100,200 Verschieben
                         ' 1.5,0,0,2,200,200 Vergrößern.
-                        contentByte.SetTextMatrix(0, 1, -1, 0, mmToPoints(x1), mmToPoints(fhgt - y1 + 1.5F) - (Linie + 1) * FntHgt)   'X- und Y-Koordinaten
+                        contentByte.SetTextMatrix(0, 1, -1, 0, mmToPoints(x1) + (Linie + 1) * FntHgt, mmToPoints(fhgt - y1 + 1.5F))   'X- und Y-Koordinaten
                     End If
                 Case Else
                     If Not blnVert Then
@@ -104,12 +104,22 @@ Public Class COMGraphicPdf
                         ' Scaling y by 0.998 drops the rule just below the baseline: a baseline at
                         ' 700 pt gives 698.6 pt. The gap therefore grows with the height on the
                         ' page.
-                        contentByte.MoveTo(mmToPoints(x1), 0.998 * (mmToPoints(fhgt - y1 + 1.5F) - (Linie + 1) * FntHgt))
-                        contentByte.LineTo(mmToPoints(x1) + w, 0.998 * (mmToPoints(fhgt - y1 + 1.5F) - (Linie + 1) * FntHgt))
+                        If Not blnVert Then
+                            contentByte.MoveTo(mmToPoints(x1), 0.998 * (mmToPoints(fhgt - y1 + 1.5F) - (Linie + 1) * FntHgt))
+                            contentByte.LineTo(mmToPoints(x1) + w, 0.998 * (mmToPoints(fhgt - y1 + 1.5F) - (Linie + 1) * FntHgt))
+                        Else
+                            contentByte.MoveTo(mmToPoints(x1) + (Linie + 1) * FntHgt, mmToPoints(fhgt - y1 + 1.5F))
+                            contentByte.LineTo(mmToPoints(x1) + (Linie + 1) * FntHgt, mmToPoints(fhgt - y1 + 1.5F) + w)
+                        End If
                         contentByte.Stroke()
                     Case Else
-                        contentByte.MoveTo(mmToPoints(x1), 0.998 * (mmToPoints(fhgt - y1) - (Linie + 1) * FntHgt))
-                        contentByte.LineTo(mmToPoints(x1) + w, 0.998 * (mmToPoints(fhgt - y1) - (Linie + 1) * FntHgt))
+                        If Not blnVert Then
+                            contentByte.MoveTo(mmToPoints(x1), 0.998 * (mmToPoints(fhgt - y1) - (Linie + 1) * FntHgt))
+                            contentByte.LineTo(mmToPoints(x1) + w, 0.998 * (mmToPoints(fhgt - y1) - (Linie + 1) * FntHgt))
+                        Else
+                            contentByte.MoveTo(mmToPoints(x1) + (Linie + 1) * FntHgt, mmToPoints(fhgt - y1))
+                            contentByte.LineTo(mmToPoints(x1) + (Linie + 1) * FntHgt, mmToPoints(fhgt - y1) + w)
+                        End If
                         contentByte.Stroke()
                 End Select
             End If
@@ -151,7 +161,7 @@ Public Class COMGraphicPdf
         ' the top-left origin of the inputs.
         contentByte.Rectangle(mmToPoints(x1), mmToPoints(fhgt - y1), mmToPoints(Wid), -mmToPoints(Hgt))
         If Filled Then
-            contentByte.FillStroke()
+            contentByte.Fill()
         Else
             contentByte.Stroke()
         End If

@@ -256,7 +256,7 @@ Public Class COMImport
                 ' be adjacent in dt_view. Otherwise one key yields several output rows. The
                 ' finished group is written from its last row, Idx - 1, and k holds how many rows
                 ' it merged.
-                If KeyVals <> LastKeyVals And Idx > 0 Then
+                If KeyVals <> LastKeyVals And LastKeyVals <> "" Then
 
                     InsertLine(dt_cumul, FieldNamesSum, FieldNamesSumStellen, FldNamesGroup, FldNamesRepl, Vals, dt_view, Idx - 1, k)
 
@@ -281,9 +281,11 @@ Public Class COMImport
 
         Next
 
-        ' Writes the last group, which no key change closes. With an empty view LineIdx is -1 and
-        ' k is 0.
-        InsertLine(dt_cumul, FieldNamesSum, FieldNamesSumStellen, FldNamesGroup, FldNamesRepl, Vals, dt_view, dt_view.Rows.Count - 1, k)
+        ' Writes the last group, which no key change closes. Without any keyed row k is 0 and
+        ' nothing is written.
+        If k > 0 Then
+            InsertLine(dt_cumul, FieldNamesSum, FieldNamesSumStellen, FldNamesGroup, FldNamesRepl, Vals, dt_view, dt_view.Rows.Count - 1, k)
+        End If
 
         Return dt_cumul
 
@@ -571,7 +573,7 @@ Public Class COMImport
                 ParField = W(7000)
             End If
 
-            If TypeOf (ParIDField) Is String Then
+            If TypeOf (MainID) Is String Then
                 ParIDField = W(7000)
             End If
 
@@ -657,6 +659,7 @@ Public Class COMImport
         Next
 
         Dim satz As String
+        Dim hasKey As Boolean = False
 
 
         For k = 0 To Recs.Length - 1
@@ -700,6 +703,7 @@ Public Class COMImport
                 Else
                     If SubRec Then
                         KeyVal = Val
+                        hasKey = True
                     End If
 
                     Dim Drows() As DataRow = f.List_Fields.Select("Feldname = '" & FieldName & "'")
@@ -765,11 +769,11 @@ Public Class COMImport
             Return 0
         End If
 
-        ' For the main table -10 is returned without writing when KeyVal equals the previous row's
-        ' key. KeyValVorh "***" means there is no previous row, so the first row is always
-        ' written.
+        ' For the main table with a '#' key column -10 is returned without writing when KeyVal equals
+        ' the previous row's key. KeyValVorh "***" means there is no previous row, so the first row is
+        ' always written.
         If TableName.ToUpper = MainTableName.ToUpper Then
-            If KeyVal = KeyValVorh And Not (KeyValVorh = "***") Then
+            If hasKey AndAlso KeyVal = KeyValVorh And Not (KeyValVorh = "***") Then
                 Return -10
             End If
 
@@ -1089,6 +1093,10 @@ Public Class COMImport
 
                     Import_WriteLine(f, conn, Pos, MainTableName, dt, i, dtcfg, -1, KeyVal, KeyValVorh, MID, False, headervals, RecParentID, IDList, IDType)
                 Next
+            Else
+                For Each ee As Type_Error In headervals
+                    Service_SaveMessage(Me.IDService, "Datencheck", ee.TableName & "." & ee.FieldName & ": " & ee.Code & " (" & ee.FeldInhalt & ")", IDGruppe)
+                Next
             End If
         End Using
 
@@ -1118,7 +1126,7 @@ Public Class COMImport
                             Select Case CInteger(dt.Rows(0)("Typ"))
                                 Case FILETYPE_ASC, FILETYPE_CSV
                                 Case FILETYPE_DB
-                                    Import_WriteTbls(f, connobj, dt.Rows(i), ImportDef(i).data, IDType)
+                                    Import_WriteTbls(f, connobj, dt.Rows(0), ImportDef(i).data, IDType)
                             End Select
                         End If
 
@@ -1432,6 +1440,7 @@ Public Class COMImport
             Return (Files.Length > 0)
 
         Catch ex As System.Exception
+            Service_SaveMessage(IDService, "Datei-Import", ex.Message, IDGruppe)
             Return False
         End Try
 
@@ -1672,56 +1681,59 @@ Public Class COMImport
 
                         Dim RecCounter As Integer = 0
 
-                        Do
-                            DataLine = sr.ReadLine
-                            ' An empty line compares equal to Nothing here, so it is skipped like
-                            ' lines of two characters or less.
-                            If DataLine <> Nothing Then
+                        Try
+                            Do
+                                DataLine = sr.ReadLine
+                                ' An empty line compares equal to Nothing here, so it is skipped like
+                                ' lines of two characters or less.
+                                If DataLine <> Nothing Then
 
-                                If DataLine.Length > 2 Then
+                                    If DataLine.Length > 2 Then
 
-                                    Dim feof As Boolean = False
-                                    Dim LineStartNext As Integer = 0
-                                    Do
-                                        ' RecLen must be above zero. With 0, LineLen is 0,
-                                        ' LineStartNext never advances and this loop does not end.
-                                        ' One line may hold several records: with RecLen 100 and a
-                                        ' 250-character line, records start at 0, 100 and 200, and
-                                        ' the last one is 50 characters long.
-                                        LineLen = Math.Min(ImportDef(Idx).RecLen, DataLine.Length - LineStartNext)
-                                        Datensatz = DataLine.Substring(LineStartNext, LineLen)
-                                        ReDim vals(felder.GetUpperBound(0) + 1)
+                                        Dim feof As Boolean = False
+                                        Dim LineStartNext As Integer = 0
+                                        Do
+                                            ' RecLen must be above zero. With 0, LineLen is 0,
+                                            ' LineStartNext never advances and this loop does not end.
+                                            ' One line may hold several records: with RecLen 100 and a
+                                            ' 250-character line, records start at 0, 100 and 200, and
+                                            ' the last one is 50 characters long.
+                                            LineLen = Math.Min(ImportDef(Idx).RecLen, DataLine.Length - LineStartNext)
+                                            Datensatz = DataLine.Substring(LineStartNext, LineLen)
+                                            ReDim vals(felder.GetUpperBound(0) + 1)
 
-                                        For n1 = 0 To felder.GetUpperBound(0)
-                                            vals(n1) = ""
+                                            For n1 = 0 To felder.GetUpperBound(0)
+                                                vals(n1) = ""
 
-                                            ' Start positions in FieldDefs are 1-based. A field
-                                            ' reaching past the record end gets a marker instead
-                                            ' of data: start 95 and length 10 in a 100-character
-                                            ' record give "94.10.???".
-                                            LineStart = CInt(ExtractItem(1, felder(n1), "(,)")) - 1
-                                            LenFld = CInt(ExtractItem(2, felder(n1), "(,)"))
-                                            If LenFld > 0 Then
-                                                If LineStart <= Datensatz.Length And LineStart + LenFld <= Datensatz.Length Then
-                                                    vals(n1) = Datensatz.Substring(LineStart, LenFld).Trim()
-                                                Else
-                                                    vals(n1) = LineStart.ToString & "." & LenFld.ToString & ".???"
+                                                ' Start positions in FieldDefs are 1-based. A field
+                                                ' reaching past the record end gets a marker instead
+                                                ' of data: start 95 and length 10 in a 100-character
+                                                ' record give "94.10.???".
+                                                LineStart = CInt(ExtractItem(1, felder(n1), "(,)")) - 1
+                                                LenFld = CInt(ExtractItem(2, felder(n1), "(,)"))
+                                                If LenFld > 0 Then
+                                                    If LineStart <= Datensatz.Length And LineStart + LenFld <= Datensatz.Length Then
+                                                        vals(n1) = Datensatz.Substring(LineStart, LenFld).Trim()
+                                                    Else
+                                                        vals(n1) = LineStart.ToString & "." & LenFld.ToString & ".???"
+                                                    End If
                                                 End If
-                                            End If
-                                        Next
-                                        vals(felder.GetUpperBound(0) + 1) = RecCounter
-                                        RecCounter += 1
-                                        ImportDef(Idx).data.Rows.Add(vals)
+                                            Next
+                                            vals(felder.GetUpperBound(0) + 1) = RecCounter
+                                            RecCounter += 1
+                                            ImportDef(Idx).data.Rows.Add(vals)
 
-                                        LineStartNext += ImportDef(Idx).RecLen
-                                        feof = (LineStartNext >= DataLine.Length)
+                                            LineStartNext += ImportDef(Idx).RecLen
+                                            feof = (LineStartNext >= DataLine.Length)
 
-                                    Loop Until feof
+                                        Loop Until feof
+                                    End If
                                 End If
-                            End If
 
-                        Loop Until DataLine Is Nothing
-                        sr.Close()
+                            Loop Until DataLine Is Nothing
+                        Finally
+                            sr.Close()
+                        End Try
 
                     End If
 
@@ -1730,64 +1742,64 @@ Public Class COMImport
                     felder = ImportDef(Idx).FieldDefs.Split(";"c)
                     ' The CSV branch takes Encoding directly as a code page; 0 gives the system's
                     ' default ANSI code page, not UTF-8.
-                    Dim sr As New StreamReader(Path, System.Text.Encoding.GetEncoding(Encoding))
+                    Using sr As New StreamReader(Path, System.Text.Encoding.GetEncoding(Encoding))
 
-                    Do
-                        DataLine = sr.ReadLine
-                        If DataLine <> Nothing Then
-                            If DataLine.Length > 2 Then
-                                C1 += 1
-                                ' Count adds up lines across all files of this instance, while C1
-                                ' counts per file.
-                                Count += 1
-                                splitt = String_Split(DataLine, ImportDef(Idx).SepChar, ImportDef(Idx).TermChar)
-                                a1 = splitt.GetUpperBound(0) + 1
-                                StandardFld = False
-                                If AddColumns Then
-                                    If C1 = 1 Then
-                                        If First Then
-                                            For n1 = 0 To splitt.GetUpperBound(0)
-                                                If Datatable_ColumnAdd(ImportDef(Idx).data, splitt(n1)) Then
-                                                    AnzFlds += 1
-                                                End If
-                                            Next
-                                            StandardFld = True
-                                        Else
-                                            AnzFlds = felder.GetUpperBound(0) + 1
-                                            For n1 = 0 To AnzFlds - 1
-                                                ImportDef(Idx).data.Columns.Add(ExtractItem(0, felder(n1), "(,)"), GetType(System.String))
-                                            Next
+                        Do
+                            DataLine = sr.ReadLine
+                            If DataLine <> Nothing Then
+                                If DataLine.Length > 2 Then
+                                    C1 += 1
+                                    ' Count adds up lines across all files of this instance, while C1
+                                    ' counts per file.
+                                    Count += 1
+                                    splitt = String_Split(DataLine, ImportDef(Idx).SepChar, ImportDef(Idx).TermChar)
+                                    a1 = splitt.GetUpperBound(0) + 1
+                                    StandardFld = False
+                                    If AddColumns Then
+                                        If C1 = 1 Then
+                                            If First Then
+                                                For n1 = 0 To splitt.GetUpperBound(0)
+                                                    If Datatable_ColumnAdd(ImportDef(Idx).data, splitt(n1)) Then
+                                                        AnzFlds += 1
+                                                    End If
+                                                Next
+                                                StandardFld = True
+                                            Else
+                                                AnzFlds = felder.GetUpperBound(0) + 1
+                                                For n1 = 0 To AnzFlds - 1
+                                                    ImportDef(Idx).data.Columns.Add(ExtractItem(0, felder(n1), "(,)"), GetType(System.String))
+                                                Next
+                                            End If
+                                            ImportDef(Idx).data.Columns.Add("ZeilenID", GetType(System.Int32))
                                         End If
-                                        ImportDef(Idx).data.Columns.Add("ZeilenID", GetType(System.Int32))
                                     End If
-                                End If
 
-                                ' vals has no slot for ZeilenID, so it stays empty for CSV rows.
-                                ReDim vals(AnzFlds - 1)
-                                For n1 = 0 To AnzFlds - 1
-                                    vals(n1) = ""
-                                    If First Then
-                                        ColIdx = n1
-                                    Else
-                                        ' CSV FieldDefs items are "Name(column)" with 1-based
-                                        ' column numbers. A column beyond the line gives an empty
-                                        ' value.
-                                        ColIdx = CInt(ExtractItem(1, felder(n1), "(,)")) - 1
-                                    End If
-                                    If ColIdx <= splitt.Length - 1 And ColIdx >= 0 Then
-                                        vals(n1) = splitt(ColIdx)
-                                    End If
-                                Next
+                                    ' vals has no slot for ZeilenID, so it stays empty for CSV rows.
+                                    ReDim vals(AnzFlds - 1)
+                                    For n1 = 0 To AnzFlds - 1
+                                        vals(n1) = ""
+                                        If First Then
+                                            ColIdx = n1
+                                        Else
+                                            ' CSV FieldDefs items are "Name(column)" with 1-based
+                                            ' column numbers. A column beyond the line gives an empty
+                                            ' value.
+                                            ColIdx = CInt(ExtractItem(1, felder(n1), "(,)")) - 1
+                                        End If
+                                        If ColIdx <= splitt.Length - 1 And ColIdx >= 0 Then
+                                            vals(n1) = splitt(ColIdx)
+                                        End If
+                                    Next
 
-                                If Not (C1 = 1) Or Not First Then
-                                    ImportDef(Idx).data.Rows.Add(vals)
+                                    If Not (C1 = 1) Or Not First Then
+                                        ImportDef(Idx).data.Rows.Add(vals)
+                                    End If
+                                    iVal = a1
                                 End If
-                                iVal = a1
                             End If
-                        End If
 
-                    Loop Until DataLine Is Nothing
-                    sr.Close()
+                        Loop Until DataLine Is Nothing
+                    End Using
 
                 Case FILETYPE_DB
             End Select

@@ -654,10 +654,10 @@ Partial Public Module COMModuleGlobals
         AESASSIST_SENDEN_EXT = 62006
         AESASSIST_SPEICHERN_EXT = 62007
         ''' <summary>
-        ''' Keeps 60005, the same value as AESASSIST_FORMULAR, so any handler keyed on the value
-        ''' treats the two alike.
+        ''' Takes 62005, following the 62xxx scheme of the other external codes, so a handler keyed
+        ''' on the value can tell it apart from AESASSIST_FORMULAR.
         ''' </summary>
-        AESASSIST_FORMULAR_EXT = 60005
+        AESASSIST_FORMULAR_EXT = 62005
 
         AESASSIST_TECHNISCHEFEHLER_EXT = 62400
         AESASSIST_FACHLICHEFEHLER_EXT = 62401

@@ -124,7 +124,7 @@ Partial Public Module COMModuleGlobals
         tabelle = Table_Select(conn, sql)
 
         For i As Integer = 0 To tabelle.Rows.Count - 1
-            Dim nr As String = CString(tabelle.Rows(i).Item("FANr"))
+            Dim nr As String = CString(tabelle.Rows(i).Item("Firmennummer"))
 
 
             Dim fldval() As Type_FldVal = Nothing
@@ -147,7 +147,7 @@ Partial Public Module COMModuleGlobals
         tabelle = Table_Select(conn, sql)
 
         For i As Integer = 0 To tabelle.Rows.Count - 1
-            Dim nr As String = CString(tabelle.Rows(i).Item("FANr"))
+            Dim nr As String = CString(tabelle.Rows(i).Item("Firmennummer"))
 
 
             Dim fldval() As Type_FldVal = Nothing
@@ -221,7 +221,10 @@ Partial Public Module COMModuleGlobals
             ' Daten ergänzen
             '############################
             If FirmenNr.Length = 5 Then
-                Call Verwaltung_FirmenDaten(conn, FirmenNr, PartnerNr, FirmenName)
+                Dim gefundenerName As String = ""
+                If Verwaltung_FirmenDaten(conn, FirmenNr, PartnerNr, gefundenerName) Then
+                    FirmenName = gefundenerName
+                End If
             End If
 
             ' Called without UpdateMode, so mail senders only add new addresses and never change
@@ -646,8 +649,8 @@ Partial Public Module COMModuleGlobals
 
         If IsDate(v1) And IsDate(v2) Then
 
-            v_1 = CDate(v1).ToString("yy-MM-dd HH-mm-ss")
-            v_2 = CDate(v2).ToString("yy-MM-dd HH-mm-ss")
+            v_1 = CDate(v1).ToString("yyyy-MM-dd HH-mm-ss")
+            v_2 = CDate(v2).ToString("yyyy-MM-dd HH-mm-ss")
         Else
             v_1 = CString(v1)
             v_2 = CString(v2)
@@ -674,7 +677,7 @@ Partial Public Module COMModuleGlobals
 
         If Len(sRomZahl) >= 1 Then
             For stelle As Long = 1 To Len(sRomZahl)
-                tritt = Mid$(sRomZahl, stelle, 1)
+                tritt = UCase(Mid$(sRomZahl, stelle, 1))
 
                 Select Case rom
                     Case "I"

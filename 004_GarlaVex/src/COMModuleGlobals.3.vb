@@ -112,7 +112,7 @@ Partial Public Module COMModuleGlobals
                 For i As Integer = 0 To HeaderItems.Length - 1
                     Select Case HeaderItems(i).Txt
                         Case PDFITEM_LINE
-                            pdfImportItemLine(PDFItems, HeaderItems(i).x1, y, HeaderItems(i).x2, y, 0.2)
+                            pdfImportItemLine(PDFItems, HeaderItems(i).x1, y, HeaderItems(i).x2 - HeaderItems(i).x1, y, 0.2)
                         Case Else
                             pdfImportItemText(PDFItems, HeaderItems(i).x1, y, HeaderItems(i).Txt, HeaderItems(i).FntName, HeaderItems(i).FntHgt, HeaderItems(i).FntSchnitt, True)
                     End Select
@@ -232,7 +232,7 @@ Partial Public Module COMModuleGlobals
 
         Dim rows() As DataRow
         Dim NewVal As Integer = 0
-        rows = glb_Par.dtform.Select("Name = '" & FormName & "'")
+        rows = glb_Par.dtform.Select("Name = '" & CString(FormName).Replace("'", "''") & "'")
         If rows.Length > 0 Then
             NewVal = CInteger(rows(0)("FormIndex"))
         End If

@@ -427,7 +427,7 @@ Partial Public Module COMModuleGlobals
             Attr.FontHandle = Format_GetFontHandle(Fmt)
         End If
 
-        If Fmt.Length > 5 Then
+        If Fmt.Length > 4 Then
             Attr.TextAlignment = CInteger(Fmt.Substring(4, 1))
         End If
 
@@ -435,27 +435,27 @@ Partial Public Module COMModuleGlobals
             Attr.Formatierung = Format_Get(CInteger(Fmt.Substring(5, 2)))
         End If
 
-        If Fmt.Length > 8 Then
+        If Fmt.Length > 7 Then
             Attr.AnzSperrZeichen = CInteger(Fmt.Substring(7, 1))
         End If
 
-        If Fmt.Length > 9 Then
+        If Fmt.Length > 8 Then
             Attr.NullAnzeigen = ConvStr(Fmt.Substring(8, 1))
         End If
 
-        If Fmt.Length > 10 Then
+        If Fmt.Length > 9 Then
             Attr.DruckerSperre = ConvStr(Fmt.Substring(9, 1))
         End If
 
-        If Fmt.Length > 11 Then
+        If Fmt.Length > 10 Then
             Attr.FeldSperre = ConvStr(Fmt.Substring(10, 1))
         End If
 
-        If Fmt.Length > 12 Then
+        If Fmt.Length > 11 Then
             Attr.Erhalten = ConvStr(Fmt.Substring(11, 1))
         End If
 
-        If Fmt.Length > 13 Then
+        If Fmt.Length > 12 Then
             Attr.Markieren = ConvStr(Fmt.Substring(12, 1))
         End If
 
@@ -885,36 +885,39 @@ Partial Public Module COMModuleGlobals
         ' Only when DB_Open returns 4000 is the lookup made and the connection closed. Any other
         ' result gives an empty string.
         If COMDB.DB_Open(DbHdl, DBConn) = 4000 Then
-            Dim FldVals() As Type_FldVal = Nothing
+            Try
+                Dim FldVals() As Type_FldVal = Nothing
 
-            Dim KeyVals() As String = s_Vals(3).Split(","c)
-            For Lp As Integer = 0 To KeyVals.Length - 1
-                Dim FName As String = ExtractItem(0, KeyVals(Lp), "()", True)
-                Dim Name As String = ExtractItem(1, KeyVals(Lp), "()", True)
-                Dim Text As String = ""
-                ' When the value part holds two ";" items, the first character of the second item
-                ' wraps the value on both sides.
-                If ItemCount(Name, ";") = 2 Then
-                    Text = ExtractItem(1, Name, ";", True)(0)
-                    Name = ExtractItem(0, Name, ";", True)
-                End If
-                Dim ValSql As String = ""
-                ' A "[...]" name is read from row Index of dt, and stays empty when dt is Nothing.
-                ' A "%" name only shows a message and contributes an empty value. Anything else is
-                ' used literally.
-                If Name.StartsWith("[") Then
-                    Name = FieldName_Normal(Name, False) 'Feldwert aus der Tabelle;
-                    If dt IsNot Nothing Then ValSql = CString(dt.Rows(Index).Item(Name)) 'aus Datenrecord
-                ElseIf Name.StartsWith("%") Then
-                    MsgBox(Name)
-                Else
-                    ValSql = Name 'direkter Wert soll übernommen werden
-                End If
-                COMDB.TypeFldVal_Set(FldVals, FName, Text & ValSql & Text)
-            Next
+                Dim KeyVals() As String = s_Vals(3).Split(","c)
+                For Lp As Integer = 0 To KeyVals.Length - 1
+                    Dim FName As String = ExtractItem(0, KeyVals(Lp), "()", True)
+                    Dim Name As String = ExtractItem(1, KeyVals(Lp), "()", True)
+                    Dim Text As String = ""
+                    ' When the value part holds two ";" items, the first character of the second item
+                    ' wraps the value on both sides.
+                    If ItemCount(Name, ";") = 2 Then
+                        Text = ExtractItem(1, Name, ";", True)(0)
+                        Name = ExtractItem(0, Name, ";", True)
+                    End If
+                    Dim ValSql As String = ""
+                    ' A "[...]" name is read from row Index of dt, and stays empty when dt is Nothing.
+                    ' A "%" name only shows a message and contributes an empty value. Anything else is
+                    ' used literally.
+                    If Name.StartsWith("[") Then
+                        Name = FieldName_Normal(Name, False) 'Feldwert aus der Tabelle;
+                        If dt IsNot Nothing Then ValSql = CString(dt.Rows(Index).Item(Name)) 'aus Datenrecord
+                    ElseIf Name.StartsWith("%") Then
+                        MsgBox(Name)
+                    Else
+                        ValSql = Name 'direkter Wert soll übernommen werden
+                    End If
+                    COMDB.TypeFldVal_Set(FldVals, FName, Text & ValSql & Text)
+                Next
 
-            ValOut = CString(COMDB.Table_GetFieldValue(DBConn, s_Vals(1), FldVals, s_Vals(2)))
-            COMDB.DB_Close(DBConn)
+                ValOut = CString(COMDB.Table_GetFieldValue(DBConn, s_Vals(1), FldVals, s_Vals(2)))
+            Finally
+                COMDB.DB_Close(DBConn)
+            End Try
         End If
 
         Return ValOut
@@ -983,13 +986,16 @@ Partial Public Module COMModuleGlobals
         ' This StreamWriter overwrites the file in UTF-8, unlike File_OpenSW, which writes in the
         ' ANSI code page.
         Dim sw As New StreamWriter(Path)
-        For Rec As Integer = 0 To dt.Rows.Count - 1  'Alle Datensätze der DT durchlaufen
-            s = COMDB.DataRec_MakeExportLine(TblName, dt, FieldList, Rec, TermString, SepString, Fmts, Var, Abschneiden)
-            For Lp As Integer = 0 To s.Length - 1
-                sw.WriteLine(s(Lp))
+        Try
+            For Rec As Integer = 0 To dt.Rows.Count - 1  'Alle Datensätze der DT durchlaufen
+                s = COMDB.DataRec_MakeExportLine(TblName, dt, FieldList, Rec, TermString, SepString, Fmts, Var, Abschneiden)
+                For Lp As Integer = 0 To s.Length - 1
+                    sw.WriteLine(s(Lp))
+                Next
             Next
-        Next
-        sw.Close()
+        Finally
+            sw.Close()
+        End Try
 
     End Sub
 
@@ -1049,9 +1055,8 @@ Partial Public Module COMModuleGlobals
                     Case "#PAGE_NO"
                         Return PageCount.ToString
                     Case Else
-                        ' i has not been assigned on this path, so the export line is built for
-                        ' row 0, not for Index.
-                        Return COMDB.DataRec_MakeExportLine("", Daten, Nothing, i, _
+                        ' The export line is built for row Index.
+                        Return COMDB.DataRec_MakeExportLine("", Daten, Nothing, Index, _
                              "", "", s.Substring(1, s.Length - 1), Nothing, False)(0)
                 End Select
             Case "%" 'komplizierte Sache

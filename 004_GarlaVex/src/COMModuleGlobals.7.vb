@@ -86,7 +86,7 @@ Partial Public Module COMModuleGlobals
                 Next
             Else
                 For iSpal = 0 To flselect.Length - 1
-                    newRow(flselect(iSpal).Name) = dtRows(Idx).Item(flselect(iSpal).Name)
+                    If resdt.Columns.Contains(flselect(iSpal).Name) Then newRow(flselect(iSpal).Name) = dtRows(Idx).Item(flselect(iSpal).Name)
                 Next
             End If
             ResultMatch = True
@@ -119,12 +119,18 @@ Partial Public Module COMModuleGlobals
         dbConn.DBType = -1
 
         If dt Is Nothing Then Return dt
-        ' Distinct only compares each new row with the last row kept, so every column becomes a
-        ' sort key here to place identical rows next to each other.
+        ' Distinct only compares each new row with the last row kept, so every selected column
+        ' becomes a sort key here to place identical rows next to each other.
         If Distinct AndAlso florder Is Nothing Then
-            For Idx1 As Int32 = 0 To dt.Columns.Count - 1
-                Call TypeFldVal_Set(florder, dt.Columns(Idx1).ColumnName)
-            Next
+            If flselect IsNot Nothing Then
+                For Idx1 As Int32 = 0 To flselect.Length - 1
+                    If dt.Columns.Contains(flselect(Idx1).Name) Then Call TypeFldVal_Set(florder, flselect(Idx1).Name)
+                Next
+            Else
+                For Idx1 As Int32 = 0 To dt.Columns.Count - 1
+                    Call TypeFldVal_Set(florder, dt.Columns(Idx1).ColumnName)
+                Next
+            End If
         End If
         WHERECLAUSE = SQL_MakeWhereClause(dbConn, Nothing, flwhere, CStr(False))
         oderstr = SQL_MakeFieldList(dbConn, Nothing, florder)
@@ -609,6 +615,7 @@ Partial Public Module COMModuleGlobals
         Dim l As Int64
 
         s = CString(val)
+        If String.IsNullOrEmpty(s) Then Return False
         For i As Int32 = 0 To s.Length - 1
             If s(i) > "9" Or s(i) < "0" Then Return False
         Next
@@ -616,7 +623,7 @@ Partial Public Module COMModuleGlobals
         ' Zero is accepted only as the exact text "0"; "00" converts to 0 and gives False. Signs,
         ' spaces and decimal points always give False.
         If s = "0" Then Return True
-        l = CLong(s)
+        If Not Int64.TryParse(s, l) Then Return False
         Return l <> 0
     End Function
 
@@ -680,7 +687,7 @@ Partial Public Module COMModuleGlobals
         '-----> entferne führende und nachfolgende sep
         s = TrimEx(s, sep)
         '-----> "Blöde Regex"
-        Dim Reg As New Regex(sep)
+        Dim Reg As New Regex(Regex.Escape(sep))
 
         m = Reg.Matches(s)
         ' One slot more than matches: the text after the last match goes into the final slot.

@@ -530,7 +530,7 @@ Partial Public Module COMModuleGlobals
 
         '-- Referenz-Array durchsuchen..
         For i = 0 To a.GetUpperBound(0)
-            If t.ToUpper = a(i).ToUpper Then
+            If a(i) IsNot Nothing AndAlso t.ToUpper = a(i).ToUpper Then
                 Return Typ * 1000 + i
             End If
         Next

@@ -34,6 +34,12 @@ Public Module COMWebServices
         Return
     End Sub
 
+    ' Text fuer einen JSON-String aufbereiten
+    Private Function JsonEscape(ByVal s As String) As String
+        If s Is Nothing Then Return ""
+        Return s.Replace("\", "\\").Replace("""", "\""").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace(vbTab, "\t")
+    End Function
+
     Private Function MakeDBName(ByVal DBHandle As Integer) As String
         Select Case DBHandle
             Case 1 ' OBJECTS
@@ -88,7 +94,7 @@ Public Module COMWebServices
 
     Public Function Exportlist_GetFoot(ByVal SprachCode As String, ByVal Datum As Date, ByVal CheckDate As Boolean, ByVal WNr As String, ByVal TipID As String) As String
         Dim com3 As New GarlaVex.com.tia.z3.ECSoNomenklaturWebServiceEndpoint()
-        Return com3.findFootNotesByTipId(SprachCode, Datum, CheckDate, WNr, "994")
+        Return com3.findFootNotesByTipId(SprachCode, Datum, CheckDate, WNr, TipID)
     End Function
 
     Public Function Exportlist_GetMeasure(ByVal SprachCode As String, ByVal Datum As Date, ByVal CheckDate As Boolean, ByVal WNr As String, ByVal LaenderCode As String) As DataSet
@@ -172,13 +178,14 @@ Public Module COMWebServices
                 httpContent = "{" &
                               """DBName"":""" & MakeDBName(conn.DBHandle) & ""","
                 httpContent &=
-                              """SQL"":""" & SQL & ""","
+                              """SQL"":""" & JsonEscape(SQL) & ""","
                 httpContent &=
                               """MsgStr"":""" & MsgStr & """" &
                               "}"
 
                 Dim ds As DataSet = CallWebservice(serverPath, URLfunctionName, httpContent, ErrMsg)
                 If ds IsNot Nothing And ds.Tables.Contains("ExceptionTable") Then
+                    ErrMsg = CString(ds.Tables("ExceptionTable").Rows(0)(0))
                     i = 0
                 Else
                     If ds IsNot Nothing And ds.Tables.Contains("INTEGER_RESULT") Then
@@ -222,7 +229,7 @@ Public Module COMWebServices
                 httpContent = "{" &
                               """DBName"":""" & MakeDBName(conn.DBHandle) & ""","
                 httpContent &=
-                              """SQL"":""" & SQL & ""","
+                              """SQL"":""" & JsonEscape(SQL) & ""","
                 httpContent &=
                               """MsgStr"":""" & MsgStr & """" &
                               "}"
@@ -280,7 +287,7 @@ Public Module COMWebServices
                 httpContent = "{" &
                               """DBName"":""" & MakeDBName(conn.DBHandle) & ""","
                 httpContent &=
-                              """SQL"":""" & SQL & ""","
+                              """SQL"":""" & JsonEscape(SQL) & ""","
                 httpContent &=
                               """MsgStr"":""" & MsgStr & """" &
                               "}"
@@ -519,7 +526,7 @@ Public Module COMWebServices
                 httpContent &=
                               """MaxCount"":""" & MaxCount.ToString.Replace(",", ".") & ""","
                 httpContent &=
-                              """SuchWort"":""" & Nothing & ""","
+                              """SuchWort"":""" & If(SuchWort Is Nothing, "", String.Join("|", SuchWort)) & ""","
                 httpContent &=
                               """Recursive"":""" & Recursive.ToString & """}"
 
@@ -542,10 +549,10 @@ Public Module COMWebServices
             Select Case ServerHandle
                 Case 2 'Default
                     Dim ws As de.priralio.wsGetData = ws_GetFromCloudPriraLio()
-                    Return ws.File_Upload(destPath, b, Now)
+                    Return ws.File_Upload(destPath, b, datetimeSource)
                 Case 1
                     Dim ws As CloudSybelix.wsGetData = ws_GetFromCloudSybelix()
-                    Return ws.File_Upload(destPath, b, Now)
+                    Return ws.File_Upload(destPath, b, datetimeSource)
 
                 Case Else
                     Dim ErrMsg As String = ""
@@ -557,7 +564,7 @@ Public Module COMWebServices
                     httpContent = "{""LastWriteTime"":""" & datetimeSource.ToString & """,""B"":""" & Convert.ToBase64String(b) & """,""Dest"":""" & destPath.Replace("\", "\\") & """}"
                     ds = CallWebservice(serverPath, URLfunctionName, httpContent, ErrMsg)
                     If ds IsNot Nothing And ds.Tables.Contains("ExceptionTable") Then
-                        strError = ""
+                        strError = CString(ds.Tables("ExceptionTable").Rows(0)(0))
                         Return strError
                     End If
                     If ds IsNot Nothing And ds.Tables.Contains("STRING_RESULT") Then
@@ -634,10 +641,10 @@ Public Module COMWebServices
             End If
 
         Catch ex As Exception
-            ErrMsg = ""
+            ErrMsg = ex.Message
             Return False
         End Try
-        Return True
+        Return ret
 
     End Function
 
@@ -1015,7 +1022,12 @@ Public Module COMWebServices
 
             Dim reader As New IO.StreamReader(appServerResponse.GetResponseStream)
 
-            ds.ReadXml(reader, XmlReadMode.Auto)
+            Try
+                ds.ReadXml(reader, XmlReadMode.Auto)
+            Finally
+                reader.Close()
+                response.Close()
+            End Try
             If ds IsNot Nothing And ds.Tables.Contains("ErrMsg_Ref") Then
                 ErrMsg = ds.Tables("ErrMsg_Ref").Rows(0).ItemArray(0).ToString
             End If

@@ -238,11 +238,16 @@ Public Module ComCompliance
             Select Case listCode
                 Case "EU_CFSP"
                     Table_ExecuteNonQuery(conn, "delete from ComplianceENTITY where list_code='EU_CFSP'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from ComplianceNAME where list_code='EU_CFSP'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from ComplianceADDRESS where list_code='EU_CFSP'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from ComplianceBIRTH where list_code='EU_CFSP'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from CompliancePASSPORT where list_code='EU_CFSP'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from ComplianceCITIZEN where list_code='EU_CFSP'", sqle)
                     Compliance_Import_EU_CFSP("c:\InetPub\www_root\compliance\EU_CFSP\global.xml", conn)
                 Case "US_DPL"
                     Table_ExecuteNonQuery(conn, "delete from Compliance_DPL", sqle)
                     Compliance_Import_TextFile("c:\InetPub\www_root\compliance\US_DPL\dpl.txt", conn, "Compliance_DPL", vbTab, """")
-                    Table_ExecuteNonQuery(conn, "delete from ComplianceENTITY where listcode='US_DPL'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from ComplianceENTITY where list_code='US_DPL'", sqle)
                 Case "US_SDN"
                     Table_ExecuteNonQuery(conn, "delete from Compliance_SDN_sdn", sqle)
                     Table_ExecuteNonQuery(conn, "delete from Compliance_SDN_add", sqle)
@@ -250,11 +255,11 @@ Public Module ComCompliance
                     Compliance_Import_TextFile("c:\InetPub\www_root\compliance\US_SDN\sdn.pip", conn, "Compliance_SDN_sdn", "|", """")
                     Compliance_Import_TextFile("c:\InetPub\www_root\compliance\US_SDN\add.pip", conn, "Compliance_SDN_add", "|", """")
                     Compliance_Import_TextFile("c:\InetPub\www_root\compliance\US_SDN\alt.pip", conn, "Compliance_SDN_alt", "|", """")
-                    Table_ExecuteNonQuery(conn, "delete from ComplianceENTITY where listcode='US_SDN'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from ComplianceENTITY where list_code='US_SDN'", sqle)
                 Case "GB_CLT"
                     Table_ExecuteNonQuery(conn, "delete from Compliance_Sanctionsconlist", sqle)
                     Compliance_Import_TextFile("c:\InetPub\www_root\compliance\GB_CLT\sanctionsconlist.txt", conn, "Compliance_Sanctionsconlist", ";", String.Empty)
-                    Table_ExecuteNonQuery(conn, "delete from ComplianceENTITY where listcode='GB_CLT'", sqle)
+                    Table_ExecuteNonQuery(conn, "delete from ComplianceENTITY where list_code='GB_CLT'", sqle)
             End Select
 
             ' Daten auch in Indexliste hinzufügen
@@ -366,8 +371,8 @@ Public Module ComCompliance
             fl2(4).Value = CString(dt.Rows(i)("City")).Trim
             fl2(5).Value = CString(dt.Rows(i)("Country")).Trim
             'Sonderzeichen
-            Compliance_SonderzeichenTabelleAdd(Conn, fl1(2).Value)
-            Compliance_SonderzeichenTabelleAdd(Conn, fl1(4).Value)
+            Compliance_SonderzeichenTabelleAdd(Conn, fl2(2).Value)
+            Compliance_SonderzeichenTabelleAdd(Conn, fl2(4).Value)
 
             fl2(7).Value = ReplaceNonAscii(Conn, fl2(2).Value, False)
             fl2(8).Value = ReplaceNonAscii(Conn, fl2(2).Value, True)
@@ -413,7 +418,7 @@ Public Module ComCompliance
             Dim paramFldKey() As Type_FldVal = Nothing
             TypeFldVal_Set(paramFldKey, "Entity_Id", fl1(1).Value)
             TypeFldVal_Set(paramFldKey, "WholeName", fl1(2).Value)
-            If Table_GetRecCount(Conn, "ComplianceNAME", paramFldKey) <= 0 Then
+            If Table_GetRecCount(Conn, tblName, paramFldKey) <= 0 Then
 
                 Dim paramFldKey2() As Type_FldVal = Nothing
                 TypeFldVal_Set(paramFldKey2, "ID", fl1(1).Value)
@@ -446,8 +451,8 @@ Public Module ComCompliance
             fl2(4).Value = CString(dt.Rows(i)("CITY")).Trim
             fl2(5).Value = CString(dt.Rows(i)("COUNTRY")).Trim
 
-            Compliance_SonderzeichenTabelleAdd(Conn, fl1(2).Value)
-            Compliance_SonderzeichenTabelleAdd(Conn, fl1(4).Value)
+            Compliance_SonderzeichenTabelleAdd(Conn, fl2(2).Value)
+            Compliance_SonderzeichenTabelleAdd(Conn, fl2(4).Value)
 
             fl2(7).Value = ReplaceNonAscii(Conn, fl2(2).Value, False)
             fl2(8).Value = ReplaceNonAscii(Conn, fl2(2).Value, True)
@@ -503,6 +508,7 @@ Public Module ComCompliance
                                            ByVal textbegrenzer As String)
 
         Dim sr As New System.IO.StreamReader(datei)
+        Try
         Dim ZZeile As String = String.Empty
         Dim arrZZeile As String()
         Dim i As Integer
@@ -542,6 +548,10 @@ Public Module ComCompliance
             ZZeile = sr.ReadLine
 
         Loop Until ZZeile Is Nothing
+
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
 
@@ -807,13 +817,17 @@ Public Module ComCompliance
                     Worte &= wrd
                 End If
             Next
-            If Where <> "" Then Where &= " AND "
-            Where &= "(" & Worte & ")"
+            If Worte <> "" Then
+                If Where <> "" Then Where &= " AND "
+                Where &= "(" & Worte & ")"
+            End If
 
         End If
 
         Dim sql As String
-        sql = "SELECT " & SqlSelect & " FROM " & SqlFrom & " WHERE " & Where
+        If Not IndexMode Then Where = Where.Replace("Compliance_IndexWord.Typ", "Typ").Replace("Compliance_IndexName.List_Code", "List_Code")
+        sql = "SELECT " & SqlSelect & " FROM " & SqlFrom
+        If Where <> "" Then sql &= " WHERE " & Where
 
         If IndexMode Then
             ' GROUP BY over every selected column folds several matching index words of one name
@@ -1358,6 +1372,7 @@ Public Module ComCompliance
                 End If
             Next
         End If
+        Return SubCount > 0
     End Function
 
     Public Sub Compliance_GetBereichChecked(ByVal Bereich As Integer, ByRef Personen As Boolean, ByRef Gruppen As Boolean)

@@ -204,6 +204,7 @@ Public Class ComImportBFC
 
         ' Each summation entry reads "Field(places)"; for example "Amount(2)" yields field Amount
         ' with 2 decimal places.
+        If _SummationFields Is Nothing Then _SummationFields = New String() {}
         ReDim _SummationFieldsDecPlaces(_SummationFields.Length - 1)
         For i As Integer = 0 To _SummationFields.Length - 1
           _SummationFieldsDecPlaces(i) = CInteger(ExtractItem(1, _SummationFields(i), "(", True).Replace(")", ""))
@@ -326,7 +327,7 @@ Public Class ComImportBFC
       Dim Len As Integer = CInteger(ExtractItem(1, FieldRef, "/", True))
       Return Me._lImportData(Idx).Substring(Pos - 1, Len).Trim
     ElseIf IsNumeric(FieldRef) Then
-      Dim sval() As String = String_Split(Me._lImportData(Idx), _SepChar, _TermChar)
+      Dim sval() As String = String_Split(Me._lImportData(Idx), If(SepChar = ChrW(0), _SepChar, CStr(SepChar)), _TermChar)
       Return sval(CInteger(FieldRef))
     Else
       Return CString(_dtImportData.Rows(Idx)(FieldRef))
@@ -414,7 +415,8 @@ Public Class ComImportBFC
     For i As Integer = 0 To _dtImportData.Rows.Count - 1
       Select Case Operation
         Case "REPLACE"
-          _dtImportData.Rows(i)(lnTarget) = ReplaceTable(CString(_dtImportData.Rows(i)(lnTarget)))
+          Dim rv As String = CString(_dtImportData.Rows(i)(lnTarget))
+          If ReplaceTable.Contains(rv) Then _dtImportData.Rows(i)(lnTarget) = ReplaceTable(rv)
         Case "CONCAT", "SUMINT", "SUMDBL"
           Dim refTag As String = Operation
           ' Without ACCUM, every row goes into one bucket keyed by the operation name. With ACCUM,
@@ -439,7 +441,7 @@ Public Class ComImportBFC
         ' the column in place.
         Return CString(ImportDataAccumRow(Operation)).Replace("<", "").Replace(">", "")
       Case "SUMINT", "SUMDBL"
-        Return ""
+        Return CString(ImportDataAccumRow(Operation))
       Case Else
         Return ""
     End Select
@@ -581,7 +583,7 @@ Public Class ComImportBFC
     ' A replace definition reads "Field^alt1^alt2". It applies only when more than one row was
     ' merged or the field is empty. The alternatives are evaluated in turn until one yields a
     ' non-blank value, and the last one is kept even if blank.
-    For i As Integer = 0 To ReplaceFields.Length - 1
+    For i As Integer = 0 To If(ReplaceFields Is Nothing, -1, ReplaceFields.Length - 1)
       Dim ReplaceDef As String = ReplaceFields(i)
       Dim v() As String = ReplaceDef.Split("^")
       Dim FieldName As String = v(0)
@@ -638,6 +640,7 @@ Public Class ComImportBFC
     Dim lckey As String = ""
     Dim ckey As String = ""
     Dim row As Integer = 0
+    Dim lastIdx As Integer = -1
     Dim newrow() As Object = New Object(_dtImportData.Columns.Count - 1) {}
     ' Clone copies only the schema; the merged rows are added by InsertLine.
     _dtImportDataAccumulated = _dtImportData.Clone
@@ -652,12 +655,12 @@ Public Class ComImportBFC
       ' A row whose key fields are all blank is skipped without ending the current group, so it
       ' neither adds to the sums nor starts a new line.
       If ckey = "" Then Continue For
-      ' When the key changes, the finished group is written from its last row (i - 1) and the sums
+      ' When the key changes, the finished group is written from its last row (lastIdx) and the sums
       ' restart with the current row. row counts the group size, which InsertLine uses to decide
       ' on replacements.
-      If ckey <> lckey And i > 0 Then
+      If ckey <> lckey And lastIdx >= 0 Then
         ' Insert line
-        Me.InsertLine(_dtImportDataAccumulated, _SummationFields, _SummationFieldsDecPlaces, _AccumulationFields, _ReplaceFields, newrow, dt, i - 1, row)
+        Me.InsertLine(_dtImportDataAccumulated, _SummationFields, _SummationFieldsDecPlaces, _AccumulationFields, _ReplaceFields, newrow, dt, lastIdx, row)
         row = 1
         ReDim newrow(0 To _dtImportData.Columns.Count - 1)
         For k As Integer = 0 To Me._SummationFields.Length - 1
@@ -672,9 +675,10 @@ Public Class ComImportBFC
         Next
       End If
       lckey = ckey
+      lastIdx = i
     Next
     ' The last group has no following key change, so it is flushed here.
-    Me.InsertLine(_dtImportDataAccumulated, _SummationFields, _SummationFieldsDecPlaces, _AccumulationFields, _ReplaceFields, newrow, dt, dt.Rows.Count - 1, row)
+    If lastIdx >= 0 Then Me.InsertLine(_dtImportDataAccumulated, _SummationFields, _SummationFieldsDecPlaces, _AccumulationFields, _ReplaceFields, newrow, dt, lastIdx, row)
   End Sub
 
   Public Sub ExecuteConfigIndividual()
@@ -742,12 +746,12 @@ Public Class ComImportBFC
       File_ReadStringList(fi.FullName, Enc, False, sl, emptystr)
 
       ' With an empty BackUpPath the files stay in place. With a BackUpPath that does not exist,
-      ' each file is deleted without a copy.
+      ' the files also stay in place.
       If Not BackUpPath = "" Then
         If Dir_Exists(BackUpPath) Then
           File_Copy(fi.FullName, System.IO.Path.Combine(BackUpPath, fi.Name), True)
+          File_Delete(fi.FullName)
         End If
-        File_Delete(fi.FullName)
       End If
     Next
     Return sl

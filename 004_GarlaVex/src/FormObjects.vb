@@ -413,6 +413,7 @@ Public Class FormObjects
                 If Me.Beschreibung.EndsWith("""") Then Me.Beschreibung = Me.Beschreibung.Substring(0, (Me.Beschreibung.Length - 1))
             End If
         Loop
+        SR.Close()
     End Sub
 
     Private Sub Form_ReadTexts(ByVal path As String, ByRef cnt As Integer)

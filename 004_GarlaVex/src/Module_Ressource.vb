@@ -431,6 +431,7 @@ Public Class COMRessource
                         TblName = Tables(0) & " INNER JOIN " & Tables(1) & _
                                   " ON " & Tables(0) & ".ID = " & Tables(1) & ".ParentID"
                     Case Else
+                        DB_Close(Conn52)
                         Return Nothing
 
                 End Select
@@ -448,9 +449,11 @@ Public Class COMRessource
                 sel = "SELECT [" & FieldName.Replace("]", "]]") & "] as Feldinhalt " &
                            "FROM " & TblName &
                                  Filter & " GROUP BY [" & FieldName.Replace("]", "]]") & "]"
+                FieldName = "Feldinhalt"
 
         End Select
         dt = Table_Select(Conn52, sel)
+        DB_Close(Conn52)
 
         If dt Is Nothing Then Return Nothing
 
@@ -504,7 +507,7 @@ Public Class COMRessource
                 ' caller passed or stay empty. For example, Sortierung "2" and "0" make three
                 ' entries: the field at 2, the field at 0, and index 1 untouched. A later
                 ' field with the same number overwrites an earlier one.
-                For i = 0 To ResSuchfelder.Length - 1
+                For i = 0 To If(ResSuchfelder Is Nothing, -1, ResSuchfelder.Length - 1)
                     z = ResSuchfelder(i).Sortierung
                     If z <> String.Empty AndAlso IsNumeric(z) Then
                         ord_no = CInt(z)

@@ -177,7 +177,7 @@ Public Class MySmtp
                 Dim toAdresse As New MailAddress(toAddress, FirmenName)
 
                 client.Credentials = nc
-                Dim msg As New MailMessage(fromAddress, toAdresse)
+                Using msg As New MailMessage(fromAddress, toAdresse)
 
                 ' Each path must name a readable file. If one is missing, the code throws inside
                 ' the Try and returns False without sending.
@@ -192,12 +192,17 @@ Public Class MySmtp
                 ' Only the plain-text body is sent. msgBodyHTML is only passed on to Mail_Save.
                 msg.Body = msgBody
                 client.Send(msg)
+                End Using
             Catch ex As SmtpException
                 Return False
             Catch ex As Exception
                 Return False
+            Finally
+                client.Dispose()
             End Try
 
+        Else
+            Return False
         End If
 
         If SaveMode Then Mail_Save(LocalHost, UserName, FirmenNummer, str_FromAddress, toAddress, FirmenName, toName, msgSubject, msgBody, msgBodyHTML, Typ, Bezugsnummer, PathAttachments, TableNameSource)
@@ -239,11 +244,12 @@ Public Class MySmtp
 
         If e.Cancelled Then
             Console.WriteLine("Send canceled for mail with subject [{0}].", SubjectOfMail)
-        End If
-        If e.Error IsNot Nothing Then
+        ElseIf e.Error IsNot Nothing Then
             Console.WriteLine("Error {1} occurred when sending mail [{0}] ", SubjectOfMail, e.Error.ToString())
         Else
             Console.WriteLine("Message [{0}] sent.", SubjectOfMail)
         End If
+        msgMail.Dispose()
+        DirectCast(sender, SmtpClient).Dispose()
     End Sub
 End Class

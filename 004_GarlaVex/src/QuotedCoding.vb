@@ -19,7 +19,7 @@ Public MustInherit Class QuotedCoding
             If (s.Chars(i) = "=" AndAlso i + 2 < s.Length) Then
                 If (s.Chars(i + 1) = ControlChars.Cr And s.Chars(i + 2) = ControlChars.Lf) Then
                     ' softline
-                    j = Math.Max(j - 2, 0)
+                    ' The break is dropped and nothing is written.
                 Else
                     data(j) = Convert.ToByte(s.Substring(i + 1, 2), 16)
                     j += 1
@@ -82,9 +82,11 @@ Public MustInherit Class QuotedCoding
                 sb.Append(s, prev, s.Length - prev)
                 Return sb.ToString
             End If
-            ' Searching from start + 2 keeps the "?" of the opening "=?" from being taken as a
-            ' closing "?=".
-            [end] = s.IndexOf("?=", start + 2)
+            ' Searching from past the charset and encoding separators keeps a "?" of the opening
+            ' "=?" or of "?Q?" from being taken as a closing "?=".
+            Dim q As Integer = s.IndexOf("?", start + 2)
+            If (q <> -1) Then q = s.IndexOf("?", q + 1)
+            [end] = s.IndexOf("?=", If(q = -1, start + 2, q + 1))
             If ([end] = -1) Then
                 Return s
             End If

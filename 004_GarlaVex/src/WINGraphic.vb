@@ -63,6 +63,7 @@ Public Module WINGraphic
                         g.DrawImageUnscaled(imTexture, widthCtr * imTexture.Width, heightCtr * imTexture.Height)
                     Next
                 Next
+                imTexture.Dispose()
             End If
         Else
             ' The fast mode never loads textures.

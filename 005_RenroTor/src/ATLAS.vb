@@ -217,7 +217,7 @@ Partial Public Module ATLAS
             Len = Len - OldLen + Str.Length
             If Len > 128 Then
                 diff = Len - 128
-                Dim MinLen2 As Integer = Math.Max(1, Str.Length - diff - 3)
+                Dim MinLen2 As Integer = Math.Max(1, Name.Length - diff - 3)
                 If Name.Length >= MinLen2 Then
                     Name = Name.Substring(0, MinLen2)
                     Name &= "..."
@@ -306,10 +306,12 @@ Partial Public Module ATLAS
             If Test.Width <= MaxWidth Then
                 MaxChars += 1
             Else
+                g.Dispose()
                 Return MaxChars
             End If
         End While
 
+        g.Dispose()
         Return 0
     End Function
 
@@ -422,6 +424,9 @@ Partial Public Module ATLAS
         For sjumps = 0 To lines_to_add
             derText &= tailings & vbCrLf
         Next sjumps
+        Dim tbFont As System.Drawing.Font = tb.Font
+        tb.Dispose()
+        tbFont.Dispose()
 
     End Sub
 

@@ -217,7 +217,7 @@ Partial Public Class COMImport
 
             '  Wenn neuer Datensatz, neu aufsetzen
 
-            If sKey <> MainKey And iRow > 0 Then
+            If sKey <> MainKey And MainKey <> "" Then
                 '  * Wenn Datensatz neu, dann bisherige Zeile zurückschreiben, Ausgabeliste kumulieren und Zähler und Liste löschen
                 InsertLine(dtres1, CumulFields, CumulFieldsStellen, Keys, ReplaceFields, Val, dtcumul, iRow - 1, Verd)
                 ' The group just closed was written with row iRow - 1 as its template; the
@@ -232,8 +232,8 @@ Partial Public Class COMImport
                 Next
 
             Else
-                ' Also reached by the first row, since iRow > 0 fails there; adding to an
-                ' unset Val entry starts the sum from that row. Example with 3 places: Menge
+                ' Also reached by the first row with a key, since MainKey is still empty
+                ' there; adding to an unset Val entry starts the sum from that row. Example with 3 places: Menge
                 ' 2.0004 and 1.5 give 2.0 + 1.5 = 3.5.
                 Verd += 1
                 For iz = 0 To CumulFields.Length - 1
@@ -249,7 +249,7 @@ Partial Public Class COMImport
         Next
 
         '  * Wenn kein Datensatz mehr aufgrund Listenende, dann Ausgebeliste in Datatable schieben und END setzen
-        InsertLine(dtres1, CumulFields, CumulFieldsStellen, Keys, ReplaceFields, Val, dtcumul, dtcumul.Rows.Count - 1, Verd)
+        If Verd > 0 Then InsertLine(dtres1, CumulFields, CumulFieldsStellen, Keys, ReplaceFields, Val, dtcumul, dtcumul.Rows.Count - 1, Verd)
         Return dtres1
 
     End Function
@@ -350,7 +350,7 @@ Partial Public Class COMImport
     End Function
 
     ''' <summary>
-    ''' Rebuilds the row filter of the grid on the sender's tab page from every TextBox (LIKE on
+    ''' Rebuilds the row filter of the grid on the sender's tab page from every non-empty TextBox (LIKE on
     ''' the column in its Tag) and every non-empty ComboBox (exact match). sender must be a
     ''' TextBox or ComboBox placed directly on a TabPage. The grid's Tag is the ImportDef index,
     ''' and the filter applies to that entry's dataview.
@@ -380,7 +380,11 @@ Partial Public Class COMImport
                 tb = CType(ctl, TextBox)
                 ' Single quotes are doubled because the text lands inside a quoted literal of
                 ' the filter expression.
-                sFilt = CString(tb.Tag) & " LIKE '*" & tb.Text.Replace("'", "''") & "*'"
+                If tb.Text = String.Empty Then
+                    sFilt = String.Empty
+                Else
+                    sFilt = CString(tb.Tag) & " LIKE '*" & LikeEscape(tb.Text) & "*'"
+                End If
             ElseIf TypeOf (ctl) Is ComboBox Then
                 cb = CType(ctl, ComboBox)
                 If cb.Text = String.Empty Then
@@ -409,6 +413,20 @@ Partial Public Class COMImport
             dg.SelectAll()
         End If
     End Sub
+
+    Private Shared Function LikeEscape(ByVal s As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In s
+            If c = "["c OrElse c = "]"c OrElse c = "*"c OrElse c = "%"c Then
+                sb.Append("[").Append(c).Append("]")
+            ElseIf c = "'"c Then
+                sb.Append("''")
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString
+    End Function
 
     Private Sub txTextChanged(sender As Object, e As EventArgs)
         Filter(sender)
@@ -556,7 +574,7 @@ Partial Public Class COMImport
 
             End If
 
-            If TypeOf (strParentID) Is String Then
+            If TypeOf (MainID) Is String Then
                 strParentID = W(7000)     'GUID
 
             End If
@@ -608,6 +626,7 @@ Partial Public Class COMImport
         Dim TablesName As String
         Dim v As Object
         Dim fn_exists As Boolean
+        Dim hasKey As Boolean = False
         Dim recmark As Type_DBStandardValues
 
 
@@ -694,6 +713,7 @@ Partial Public Class COMImport
             Else
                 If fn_exists Then
                     KeyVal = CStr(v)
+                    hasKey = True
                 End If
                 selFlds = f.List_Fields.Select("Feldname = '" & sFelder & "'")
                 ' The field named in parentheses must exist in List_Fields; an unknown name
@@ -741,11 +761,11 @@ Partial Public Class COMImport
         ' The check pass ends here, so defaults, rules and IDs are never evaluated for it.
         If CheckSyntax Then Return 0
 
-        ' For the main table only: when this row's key equals the key of the main record
+        ' For the main table with a '#' key column only: when this row's key equals the key of the main record
         ' handled just before, nothing is inserted and -10 is returned. "***" is the value set
         ' before each pass, so the first row can never match. Only the directly preceding key
         ' counts, so equal keys are taken together only when their rows are adjacent.
-        If TableName_HTA.ToUpper = MainTableName.ToUpper AndAlso (KeyVal = KeyValVorh And Not KeyValVorh = "***") Then Return -10
+        If TableName_HTA.ToUpper = MainTableName.ToUpper AndAlso hasKey AndAlso (KeyVal = KeyValVorh And Not KeyValVorh = "***") Then Return -10
 
         ' ID type of W(2006): the grid's IDTyp when the table has a FormGrids row, otherwise
         ' W(7000).
@@ -1192,6 +1212,7 @@ Partial Public Class COMImport
                     ' A field "Menge#2" fills row 2 of the document; no suffix or one below 1
                     ' means row 1. Fld2 keeps the highest row used.
                     x = Math.Max(1, CInteger(ExtractItem(1, CString(Formprops.List_Fields.Rows(Fld).Item(W(2032))), "#", True)))
+                    If x > Val.GetUpperBound(0) + 1 Then Continue For
                     If x > Fld2 Then Fld2 = x
 
                     ' Only form fields matched by exactly one config row and with non-empty
@@ -1421,7 +1442,7 @@ Partial Public Class COMImport
     ''' caller.
     ''' </summary>
     Private Sub Import_ReadFile(ByVal Path As String, ByVal DtTyp As Integer, ByVal Idx As Integer, ByVal AddColumns As Boolean, ByRef AnzFlds As Integer, ByVal Encoding As Integer)
-        Dim d As StreamReader
+        Dim d As StreamReader = Nothing
         Dim txt As String
         Dim AnzFlgsNeu As Integer
         Dim txtarr() As String = Nothing
@@ -1579,6 +1600,8 @@ Partial Public Class COMImport
             End Select
         Catch ex As FileNotFoundException
             ShowMessage(W(4006))
+        Finally
+            If Not d Is Nothing Then d.Close()
         End Try
 
     End Sub

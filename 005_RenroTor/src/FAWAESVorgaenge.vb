@@ -291,6 +291,8 @@ Public Class FAWAESVorgaenge
         ControlMenuItems()
     End Sub
     Private Sub tvVorgaenge_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvVorgaenge.BeforeExpand
+        If e.Node.Level <> 1 Then Exit Sub
+        If e.Node.Nodes.Count = 1 AndAlso e.Node.Nodes(0).Text = "" Then e.Node.Nodes.Clear()
         RefreshList(e.Node)
     End Sub
 

@@ -21,7 +21,7 @@ Public Class ImportSOVA
                 For i As Integer = 0 To changed.Count - 1
                     Dim line As String = changed(i)
                     Dim Flds As Type_FldVal() = Nothing
-                    COMDB.TypeFldVal_Set(Flds, "code", line)
+                    COMDB.TypeFldVal_Set(Flds, "code", If(line.Length > 15, COMModuleGlobals.ExtractItem(0, line, "|", True), line))
                     ' A line of exactly 8 characters is a bare code and deletes that description.
                     ' A line longer than 15 characters is read as "code|description". Lines of
                     ' other lengths are ignored.

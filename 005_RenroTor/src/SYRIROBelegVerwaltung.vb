@@ -418,7 +418,7 @@ Public Class SYRIROBelegVerwaltung
                 ' After the loop this holds the version text of the last selected row, which is
                 ' used in the module name.
                 VersNrStr = CString(InfoFensterKunden.dgvLizenzen.SelectedRows(AnzZaehler).Cells("Version").Value)
-                VsNr = GetVersionNr(VsNr)
+                VsNr = GetVersionNr(VersNrStr)
                 If VsNr < VersNr Then
                     VersNr = VsNr
                 End If

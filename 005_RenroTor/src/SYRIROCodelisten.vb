@@ -563,6 +563,7 @@ Public Class SYRIROCodelisten
         Dim dtSchema As DataTable 'Tabellen-Struktur
         Dim dtDeleteCol As New DataTable 'Alle zu löschenden Felder
 
+        If Me.TabControl1.SelectedIndex < 0 Then Exit Sub
         Dim codeListe As Type_CodeListe = CodeListen(Me.TabControl1.SelectedIndex)
         dt = codeListe.dt
         dtSchema = codeListe.dtSchema
@@ -775,12 +776,19 @@ Public Class SYRIROCodelisten
         Dim dgv As DataGridView = GetDataGridView("dgv_")
         If dgv Is Nothing Then Exit Sub
         If ColName = "" Then Exit Sub
+        If Not dgv.Columns.Contains(ColName) Then 'schon umbenannt: Spalte über ihr Datenfeld finden
+            For Each col As DataGridViewColumn In dgv.Columns
+                If col.DataPropertyName = ColName Then ColName = col.Name : Exit For
+            Next
+            If Not dgv.Columns.Contains(ColName) Then Exit Sub
+        End If
         dgv.Columns(ColName).Visible = True
         dgv.Columns(ColName).HeaderText = NewName
         dgv.Columns(ColName).Name = NewName
     End Sub
 
     Private Sub CodeList_Export()
+        If Me.TabControl1.SelectedTab Is Nothing Then Exit Sub
         Dim dgvSchema As DataGridView = GetDataGridView("dgvSchema_")
         Dim dgv As DataGridView = GetDataGridView("dgv_")
 
@@ -942,7 +950,14 @@ Public Class SYRIROCodelisten
         If ColName = "" Then Exit Sub
         If Not dgv.Columns.Contains(ColName) Then
             If Status = "U" Then 'Alte Spalte neu einfügen:
-                dgv.Columns(ColName).Visible = True
+                For Each col As DataGridViewColumn In dgv.Columns
+                    If col.DataPropertyName = ColName Then
+                        col.Name = ColName
+                        col.HeaderText = ColName
+                        col.Visible = True
+                        Exit For
+                    End If
+                Next
             Else
                 dgv.Columns.Add(ColName, ColName)
             End If
@@ -977,7 +992,7 @@ Public Class SYRIROCodelisten
                 End If
             Next
         Catch ex As Exception
-
+            ShowMessage(ex.Message)
         End Try
 
     End Sub
@@ -1061,7 +1076,7 @@ Public Class SYRIROCodelisten
             For Each ctrl As Control In page.Controls
                 If TypeOf ctrl Is DataGridView Then
                     DirectCast(ctrl, DataGridView).Width = page.Width
-                    DirectCast(ctrl, DataGridView).Height = page.Height - 20
+                    If ctrl.Name.StartsWith("dgv_") Then ctrl.Height = page.Height - 250
                 End If
 
             Next
@@ -1078,7 +1093,7 @@ Public Class SYRIROCodelisten
         Return
     End Sub
     Private Sub TreeView1_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TreeView1.AfterSelect
-        AktTable.ParentName = e.Node.Parent.Name
+        AktTable.ParentName = If(e.Node.Parent Is Nothing, "", e.Node.Parent.Name)
         AktTable.TableName = e.Node.Name
         AktTable.SQL = ""
         If AktTable.ParentName = "MENUES" Then

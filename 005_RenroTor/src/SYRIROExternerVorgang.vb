@@ -150,7 +150,7 @@ Public Class SYRIROExternerVorgang
         ' Only a full 18-character MRN is looked up. Shorter or longer text returns Nothing, so
         ' the form stays on the current tab while the user is still typing.
         If MRN.Length <> 18 Then Return Nothing
-        strSQL = "SELECT Vorgangsnummer, MRN, Zollstatus, Empfaengername, Zeit_Angelegt, AnzahlPositionen, Username, Bezugsnummer, ID FROM " _
+        strSQL = "SELECT Vorgangsnummer, MRN, Zollstatus, Empfaengername, Zeit_Angelegt, AnzahlPositionen, Username, Bezugsnummer, ID, Firmennummer FROM " _
           & "ASP_AES_TIA WHERE MRN = '" & Replace(MRN, "'", "''") & "'"
         Using DB_Open(0, ServerHandle, conn)
             Return COMDB.Table_Select(conn, strSQL)
@@ -194,7 +194,11 @@ Public Class SYRIROExternerVorgang
         ' position into it.
         dtTmp = New DataTable
         For x = 0 To ds(0).Tables(0).Columns.Count - 1
-            dtTmp.Columns.Add(ds(0).Tables(0).Columns(x).ColumnName)
+            If x = ds(0).Tables(0).Columns.Count - 1 Then
+                dtTmp.Columns.Add(ds(0).Tables(0).Columns(x).ColumnName, GetType(Date))
+            Else
+                dtTmp.Columns.Add(ds(0).Tables(0).Columns(x).ColumnName)
+            End If
         Next
 
         Dim r As Integer
@@ -225,7 +229,7 @@ Public Class SYRIROExternerVorgang
         Dim x As Integer
 
         ' The company fields serve as scratch space for building each entry. After the loop they
-        ' hold the values of the last row.
+        ' hold the values of the last row, except FirmenNr, which is cleared.
         For x = 0 To dtKunden.Rows.Count - 1
             FirmenName = CString(dtKunden.Rows(x).Item("Firma"))
             FirmenOrt = CString(dtKunden.Rows(x).Item("Ort"))
@@ -239,6 +243,7 @@ Public Class SYRIROExternerVorgang
 
             cmbKunden.Items.Add(MakeFirmaString)
         Next
+        FirmenNr = ""
 
         cmbAnzTage.Items.Clear()
         cmbAnzTage.Items.Add("10")
@@ -274,6 +279,9 @@ Public Class SYRIROExternerVorgang
             s = "'%" & Replace(cmbKunden.Text.Trim, "'", "''") & "%'"
             strSQL = "(PartnerNr LIKE " + s + ") OR (FirmenNummer LIKE " + s + ") OR (Firma LIKE " + s
             strSQL += ") OR (Strasse LIKE " + s + ") OR (Ort LIKE " + s + ")"
+            If cmbKunden.Items.IndexOf(cmbKunden.Text) >= 0 Then
+                strSQL = "FirmenNummer = '" & Replace(CString(dtKunden.Rows(cmbKunden.Items.IndexOf(cmbKunden.Text)).Item("Firmennummer")), "'", "''") & "'"
+            End If
         End If
 
         dtKundenFilter = DataTable_Select(dtKunden, Nothing, strSQL, "Firma ASC", True)
@@ -330,8 +338,9 @@ Public Class SYRIROExternerVorgang
     Private Sub txtMRN_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMRN.TextChanged
         Dim dt As DataTable
         dt = SucheVorgangViaMRN(txtMRN.Text)
-        dgvVorgaenge.DataSource = dt
         If dt IsNot Nothing Then
+            dgvVorgaenge.DataSource = dt
+            If dt.Rows.Count > 0 Then FirmenNr = CString(dt.Rows(0).Item("Firmennummer"))
             TabControl1.SelectedIndex = 1
         End If
 

@@ -33,7 +33,7 @@ Partial Public Class SYRIROKundensuche
     Private Function GetRGNummer(ByVal conn As Type_Conn) As String
         Dim dt As DataTable
 
-        dt = Table_Select(conn, "SELECT MAX(Nummer) as Nr FROM ASP_Rechnung WHERE Nummer LIKE '[0-9][0-9][0-9][0-9][0-9]' OR Nummer LIKE '[0-9][0-9][0-9][0-9][0-9][0-9]'")
+        dt = Table_Select(conn, "SELECT TOP 1 Nummer as Nr FROM ASP_Rechnung WHERE Nummer LIKE '[0-9][0-9][0-9][0-9][0-9]' OR Nummer LIKE '[0-9][0-9][0-9][0-9][0-9][0-9]' ORDER BY LEN(Nummer) DESC, Nummer DESC")
         If DataTable_IsEmpty(dt) Then
             ' With no rows, the start value is the last two digits of the current year followed by
             ' "0000", six digits in all.

@@ -317,10 +317,10 @@ Partial Public Class SYRIROKundensuche
                     If AuferneuteAktivierung Then
                         dtFirma = Table_Select(conn, "SELECT * FROM ASP_Firmen WHERE Firmennummer = '" & strFirmennummer.Replace("'", "''") & "'")
                         If Not DataTable_IsEmpty(dtFirma) Then
-                            FirmenName = CStr(dtFirma.Rows(0)("Firma"))
-                            Strasse = CStr(dtFirma.Rows(0)("Strasse"))
-                            Ort = CStr(dtFirma.Rows(0)("Ort"))
-                            PLZ = CStr(dtFirma.Rows(0)("PLZ"))
+                            FirmenName = CString(dtFirma.Rows(0)("Firma"))
+                            Strasse = CString(dtFirma.Rows(0)("Strasse"))
+                            Ort = CString(dtFirma.Rows(0)("Ort"))
+                            PLZ = CString(dtFirma.Rows(0)("PLZ"))
 
                             ' Firma:
                             pdfImportItemText(PdfObjects, Kopfposition + 1, yPos, strFirmennummer, strSchriftart, Schriftgroesse, 1, True)

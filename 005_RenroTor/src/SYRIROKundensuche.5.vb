@@ -45,9 +45,13 @@ Partial Public Class SYRIROKundensuche
         Dim j As Integer = 0
         Dim s_user As String
         Dim dt_user As DataTable, s_Ausgabe As String, datum As String, post As Integer, int_lizenz As Integer = 0
+        Dir_Make(PATH_DB & "\Listen")
         ausgabe = New StreamWriter(LizenzenPath, False, System.Text.Encoding.Default)
 
-        If FirmenListe Is Nothing Then Exit Sub
+        If FirmenListe Is Nothing Then
+            ausgabe.Close()
+            Exit Sub
+        End If
         my_Conn = New Type_Conn
 
         Dim conn = DB_Open(DBA_AnwenderDaten, False, my_Conn)

@@ -382,10 +382,12 @@ Partial Public Class SYRIROKundensuche
                 txtLizenzNr.Text = CString(dt.Rows(0)("Lizenznummer"))
 
                 'Firma markieren
-                For i = 0 To InfoFensterKunden.dgvLizenzen.Rows.Count - 1
-                    InfoFensterKunden.dgvLizenzen.Rows(i).Selected = _
-                    CString(InfoFensterKunden.dgvLizenzen.Rows(i).Cells("Lizenznummer").Value) = txtLizenzNr.Text
-                Next
+                If TableName = "ASP_Firmen" Then
+                    For i = 0 To InfoFensterKunden.dgvLizenzen.Rows.Count - 1
+                        InfoFensterKunden.dgvLizenzen.Rows(i).Selected = _
+                        CString(InfoFensterKunden.dgvLizenzen.Rows(i).Cells("Lizenznummer").Value) = txtLizenzNr.Text
+                    Next
+                End If
 
             End If
         End If
@@ -473,14 +475,14 @@ Partial Public Class SYRIROKundensuche
             Me.dgvFirmen.DataSource = dt
 
             If dt IsNot Nothing Then
-                ' This reads CountRecs from the previous read, because CountRecs is only updated
-                ' on the next line.
+                CountRecs = dt.Rows.Count
+                ' This reads CountRecs from the current read, because CountRecs is updated
+                ' on the line above.
                 If ShowAll Then
                     FilteredRecs = CountRecs
                 Else
                     FilteredRecs = dt.Rows.Count
                 End If
-                CountRecs = dt.Rows.Count
 
                 With dgvFirmen
                     For j = 0 To .Columns.Count - 1

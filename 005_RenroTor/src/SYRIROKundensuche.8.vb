@@ -204,6 +204,7 @@ Partial Public Class SYRIROKundensuche
         Dim varDGV As DataGridView
 
         varDGV = CType(sender, DataGridView)
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
 
         varPasswort = GarlaVex.COMCrypto.Decrypt(CString(varDGV.Rows(e.RowIndex).Cells("pw").Value), "<CRYPTO_KEY>")
 

@@ -12,8 +12,8 @@ Public Class SYRIROOffenePosten
 
     ''' <summary>
     ''' Runs on every activation. In OPOS mode, the invoice age in days picks the stage column that
-    ''' is due, and that cell turns yellow while it holds no date. In WARTUNG mode, every row's
-    ''' check box is ticked again, which overrides any box the user cleared.
+    ''' is due, and that cell turns yellow while it holds no date. In WARTUNG mode, a row's check
+    ''' box is ticked only while it holds no value yet, so a box the user cleared stays cleared.
     ''' </summary>
     Private Sub MarkCells()
         For i = 0 To dgv.Rows.Count - 1
@@ -57,7 +57,7 @@ Public Class SYRIROOffenePosten
                     End If
                 End If
             Else
-                dgv.Rows(i).Cells(0).Value = True
+                If dgv.Rows(i).Cells(0).Value Is Nothing Then dgv.Rows(i).Cells(0).Value = True
             End If
 
         Next
@@ -132,7 +132,7 @@ Public Class SYRIROOffenePosten
                 Dim Lizenzwert As Double = CDouble(dgv.Rows(i).Cells("Lizenzwert").Value)
 
                 ' Three monthly fees are billed, so a fee of 120.00 gives 360.00.
-                Dim dtPos As DataTable = MakePosList(GetSystemTime.Month, GetSystemTime.Year, Monatsgebühr * 3)
+                Dim dtPos As DataTable = MakePosList((GetSystemTime.Month - 1) \ 3 + 1, GetSystemTime.Year, Monatsgebühr * 3)
                 ' The TextBox only carries the free text that pdfMakeBeleg takes.
                 Dim tbCustomTxt As New TextBox
                 tbCustomTxt.Text = "umfasst die Wartung der Lizenz"
@@ -156,6 +156,9 @@ Public Class SYRIROOffenePosten
                 ' Called with the same arguments twice: alPos feeds this invoice's own PDF, and
                 ' alPdf collects all invoices into one file.
                 Verwaltungstools.pdfMakeBeleg("ASP_Firmen", "Rechnung", BelegNr, BuchDatum, "Rechnung", Bestellnr, Datum, BuchDatum, Firmennummer, Firma, Zusatz, Strasse, PLZ, Ort, "", "", dtPos, dblMwSt, dblNetto, "", tbCustomTxt, alPos)
+                ' A page break separates consecutive invoices in the combined file. None is added
+                ' before the first invoice.
+                If alPdf.Count > 0 Then pdfImportItemNewPage(alPdf)
                 Verwaltungstools.pdfMakeBeleg("ASP_Firmen", "Rechnung", BelegNr, BuchDatum, "Rechnung", Bestellnr, Datum, BuchDatum, Firmennummer, Firma, Zusatz, Strasse, PLZ, Ort, "", "", dtPos, dblMwSt, dblNetto, "", tbCustomTxt, alPdf)
 
                 Dim BelegDir As String
@@ -168,10 +171,6 @@ Public Class SYRIROOffenePosten
                 Dim PD As New BrabevexPrintDocument(alPos, 217, 308.7, True, BelegPath)
                 'Beleginformationen in DB speichern
                 Verwaltungstools.BelegDatenSpeichern(BelegPath, "SYRIRO", "", "Rechnung", BelegNr, BuchDatum, 2, Bestellnr, Datum, BuchDatum, "", Firmennummer, Firma, Zusatz, Strasse, PLZ, Ort, dtPos, dblMwSt, dblNetto, "", "", "")
-
-                ' A page break separates consecutive invoices in the combined file. None is added
-                ' after the last grid row.
-                If i <> dgv.Rows.Count - 1 Then pdfImportItemNewPage(alPdf)
 
             End If
         Next
@@ -244,8 +243,8 @@ Public Class SYRIROOffenePosten
                 Verwaltungstools.BelegDatenHolen("Rechnung", RGNr, BuchDatum, RGDatum, Bestellnr, BestellDatum, LieferDatum, kdErsatz, kdnr, kdFirma, kdZusatz, kdStrasse, kdPLZ, kdOrt, dtRg, dblMwST, dblNetto, Ansprechpartner, Bemerkung, PrintBelegDate)
 
                 ' The letter reuses the invoice number RGNr, so no new number is drawn.
+                If alPos.Count > 0 Then pdfImportItemNewPage(alPos)
                 Verwaltungstools.pdfMakeBeleg("ASP_Firmen", "Rechnung", RGNr, BuchDatum, MahnungTyp, Bestellnr, BestellDatum, LieferDatum, kdnr, kdFirma, kdZusatz, kdStrasse, kdPLZ, kdOrt, Ansprechpartner, Bemerkung, dtRg, dblMwST, dblNetto, "", Nothing, alPos)
-                If i <> dgv.Rows.Count - 1 Then pdfImportItemNewPage(alPos)
 
             End If
         Next

@@ -15,16 +15,22 @@ Public Class SYRIROOptionenAbrechnung
 
         ' ShowDialog blocks until the form closes, so the caller's ByRef variables change only
         ' after that.
-        Me.ShowDialog()
+        If Me.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            Return False
+        End If
 
         Zeitraum = Me.txtZeitraum.Text
         ErsteRGNr = Me.txtRGNr.Text
         RGErzeugen = Me.chkErzeugeRG.Checked
         DruckDateiErzeugen = Me.chkErzeugeDruckDatei.Checked
+        Return True
 
     End Function
 
     Private Sub SYRIROOptionenAbrechnung_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Ok und Abbruch schließen den Dialog mit ihrem Ergebnis.
+        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Button2.DialogResult = System.Windows.Forms.DialogResult.Cancel
 
     End Sub
 End Class

@@ -241,7 +241,7 @@ Public Class SYRIROPartnerTool
             Case 200002
                 SetzeErledigt()
             Case 170018
-                If KundeGeladen Then
+                If KundeGeladen Or TabControl1.SelectedIndex = 4 Or TabControl1.SelectedIndex = 5 Then
                     Dim f As String = Path_GetFullName("CSV-Dateien|*.CSV")
                     ' The CSV export uses ";" as separator; tabs 1 and 6 have no export.
                     If Not f Is Nothing Then
@@ -431,6 +431,7 @@ Public Class SYRIROPartnerTool
                 CType(dgvToDo.SelectedRows(0).Cells("St"), System.Windows.Forms.DataGridViewImageCell).Value = IL.Images.Item(41)
                 dgvToDo.SelectedRows(0).Cells("Erledigt am").Value = Now()
                 dgvToDo.SelectedRows(0).Cells("Kommentar").Value = txtKommentar.Text
+                dtToDo.Rows(dgvToDo.SelectedRows(0).Index)("Wichtigkeit") = 0
             End If
         End Using
 
@@ -592,7 +593,7 @@ Public Class SYRIROPartnerTool
         Else
             ' Firm numbers are compared as text. With zero-padded five digits this matches numeric
             ' order: "04999" < "05000" < "12000".
-            TypeFldVal_Set(SearchFields, W(2058), "05000", W(7000), "<=") 'Alle unter 5000 (von der UWA gesperrte KD-Nr.) 
+            TypeFldVal_Set(SearchFields, W(2058), "05000", W(7000), "<") 'Alle unter 5000 (von der UWA gesperrte KD-Nr.) 
         End If
 
         TypeFldVal_Set(SearchFields, W(2095), PartnerFilter)
@@ -780,7 +781,7 @@ Public Class SYRIROPartnerTool
 
         For i As Integer = 0 To Mods.Length - 1
             Dim Datrow() As DataRow = dt.Select("Modulname = '" & Mods(i) & "'")
-            If Datrow.Length = 0 Then
+            If Datrow.Length = 0 And Not Mods(i) = "" Then
                 Erase InsFields
                 TypeFldVal_Set(InsFields, W(2058), FirmenNr)
                 TypeFldVal_Set(InsFields, W(2102), LizenzNr)
@@ -1804,6 +1805,7 @@ Public Class SYRIROPartnerTool
     Private Sub dgvUserList_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvUserList.CellValidated
         'User wurden geändert
         Dim dgv As DataGridView = CType(sender, DataGridView)
+        If dgv.CurrentCell Is Nothing Then Exit Sub
         Dim dgvz As DataGridViewCell = dgv.CurrentCell
         Dim Newval As String = CString(dgvz.Value)
         Dim Row As Integer = dgvz.RowIndex

@@ -22,7 +22,7 @@ Public Class WINAESListAgentur
     ''' </summary>
     Dim sql() As String = New String(1) {"SELECT AES.Vorgangsnummer as Nr, AES.Firmennummer as Mandant, ASP_Firmen.Firma, AES.Username as Anwender, AES.Bezugsnummer, AES.MRN, AES.[Anzahl Positionen] as Pos, AES.EmpfaengerName as Empänger, ASP_SyncTest.StatusVorh as Stv, ASP_SyncTest.StatusNach as St, ASP_SyncTest.Zeit, ASP_SyncTest.Bemerkung, AES.ID " &
                                              "FROM AES INNER JOIN ASP_Firmen ON AES.Firmennummer = ASP_Firmen.FirmenNummer INNER JOIN ASP_SyncTest ON AES.Vorgangsnummer = ASP_SyncTest.Vorgangsnummer " &
-                                              "WHERE ASP_SyncTest.StatusVorh <> ASP_SyncTest.StatusNach", "SELECT AES.Vorgangsnummer as Nr, AES.Firmennummer as Mandant, ASP_Firmen.Firma, AES.Username as Anwender, AES.Bezugsnummer, AES.MRN, AES.[Anzahl Positionen] as Pos, AES.EmpfaengerName as Empfänger, AES.Zollstatus as St, AES.Zeit_Geaendert, AES.ID, SUM(Anzahl Positionen) as SummePos " &
+                                              "WHERE ASP_SyncTest.StatusVorh <> ASP_SyncTest.StatusNach", "SELECT AES.Vorgangsnummer as Nr, AES.Firmennummer as Mandant, ASP_Firmen.Firma, AES.Username as Anwender, AES.Bezugsnummer, AES.MRN, AES.[Anzahl Positionen] as Pos, AES.EmpfaengerName as Empfänger, AES.Zollstatus as St, AES.Zeit_Geaendert, AES.ID, (SELECT SUM(AES2.[Anzahl Positionen]) FROM AES AS AES2) as SummePos " &
                                               "FROM AES INNER JOIN ASP_Firmen ON AES.Firmennummer = ASP_Firmen.FirmenNummer"}
     Dim sqlerr As String = "SELECT AES.Vorgangsnummer as Nr, AES.Firmennummer as Mandant, ASP_Firmen.Firma, AES.Username as Anwender, AES.Bezugsnummer, AES.MRN, AES.[Anzahl Positionen] as Pos, AES.EmpfaengerName as Empfänger, AES.Zollstatus as St, AES_Meldungen.Zeit, AES_Meldungen.[Text], AES.ID " &
                            "FROM AES INNER JOIN AES_Meldungen ON AES.ID = AES_Meldungen.ID INNER JOIN ASP_Firmen ON AES.Firmennummer = ASP_Firmen.FirmenNummer"
@@ -200,7 +200,7 @@ Public Class WINAESListAgentur
             Case 0
                 OrderStr = " ORDER BY asp_synctest.zeit DESC"
             Case 1
-                OrderStr = " ORDER BY AES.Vorgangsnummer DESC"
+                OrderStr = " ORDER BY AES.Zollstatus, AES.Vorgangsnummer DESC"
         End Select
         SetAESList(dgvAESList1, sql(cmbAESListTyp.SelectedIndex), OrderStr)
 

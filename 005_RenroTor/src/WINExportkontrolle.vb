@@ -376,10 +376,14 @@ Public Class WINExportkontrolle
 
         lab.ForeColor = Drawing.Color.LightGray
         ' The font is reset on every call so bold text from a previous query does not remain.
+        Dim altFont As Font = lab.Font
         lab.Font = New Font("Arial", 10, FontStyle_FromAttr(False, False, False), GraphicsUnit.Point)
+        If lab.Parent IsNot Nothing AndAlso altFont IsNot lab.Parent.Font Then altFont.Dispose()
 
         If bActive Then
+            Dim normalFont As Font = lab.Font
             lab.Font = New Font("Arial", 10, FontStyle_FromAttr(True, False, False), GraphicsUnit.Point)
+            normalFont.Dispose()
         End If
 
         If Sensibility = "0000" Then
@@ -417,15 +421,14 @@ Public Class WINExportkontrolle
         If TextBox3.Text.Trim <> "" Then
             TypeFldVal_Set(aFldVal, "Wort", "%" & TextBox3.Text & "%", W(7000), " LIKE ")
         End If
+        ' Set before rebinding so the SelectionChanged raised by the new DataSource is not taken
+        ' for a user choice.
+        SuchMode = True
         dgvAL.DataSource = DataTable_Select(dtAL, Nothing, aFldVal, Nothing, False)
         dgvAL.Columns(0).Width = 370
         ' Column 1 takes the rest of the width. For example, a grid 1253 wide gives 1253 - 370 -
         ' 40 = 843. The index table needs at least two columns.
         dgvAL.Columns(1).Width = dgvAL.Width - dgvAL.Columns(0).Width - 40
-
-        ' Set after rebinding so the next SelectionChanged from a user action is not taken for a
-        ' filter refresh.
-        SuchMode = True
     End Sub
 
     Private Sub WINExportkontrolle_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

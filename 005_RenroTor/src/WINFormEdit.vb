@@ -125,6 +125,7 @@ Public Class WINFormEdit
     Public Sub SetColor(ByVal ID As Integer, ByRef col_R As Integer, ByRef col_G As Integer, ByRef col_B As Integer)
         ' The outputs stay unchanged unless exactly one row matches. Callers then keep their
         ' preset values, which is black in the drawing methods.
+        If dtColors Is Nothing Then Exit Sub
         Dim dr() As DataRow = dtColors.Select("ID = " & ID)
         If dr.Length = 1 Then
             col_R = dr(0).Item("R")
@@ -192,9 +193,10 @@ Public Class WINFormEdit
 
 
             ' If the ID matches no row, or more than one, the font last picked in dgvFontIDs is
-            ' used. dtFonts is filled only on the first tab change; before that this lookup throws
-            ' and the text is not drawn.
-            Dim dr() As DataRow = dtFonts.Select("ID = " & FontUsedID.ToString)
+            ' used. dtFonts is filled only on the first tab change; until then
+            ' that font is used as well.
+            Dim dr() As DataRow = {}
+            If dtFonts IsNot Nothing Then dr = dtFonts.Select("ID = " & FontUsedID.ToString)
             Dim Fontname As String = Me.Fontname
             Dim FontHgt As Double = Me.FontHgt
             Dim Fontschnitt As Integer = Me.Fontschnitt
@@ -247,9 +249,13 @@ Public Class WINFormEdit
             ' the column order of the Linien table read in Laden. For X1 = 20, xDiff = 10 and
             ' count = 3, the copies land at 30, 40 and 50, and the source row stays where it is.
             Dim row() As Object = {x1 + i * xDiff, y1 + i * yDiff, len, Orient, d, Stil, col, Page} ' schreibe source
-            ' Copies go into ds, not into the grid, so ds must already exist from Laden. The grid
-            ' shows the new rows through its binding.
-            ds.Tables("Linien").Rows.Add(row)
+            ' Copies go into ds once Laden has run, and the grid shows the new rows through its
+            ' binding. Without a loaded ds the copies go straight into the grid.
+            If ds Is Nothing Then
+                dgvLinien.Rows.Add(row)
+            Else
+                ds.Tables("Linien").Rows.Add(row)
+            End If
         Next
 
     End Sub
@@ -273,7 +279,11 @@ Public Class WINFormEdit
             ' The array fills by position, so this order must match the column order of the Boxen
             ' table in ds.
             Dim row() As Object = {x1 + i * xDiff, y1 + i * yDiff, len, hgt, d, Stil, col, Page} ' schreibe source
-            ds.Tables("Boxen").Rows.Add(row)
+            If ds Is Nothing Then
+                dgvBoxen.Rows.Add(row)
+            Else
+                ds.Tables("Boxen").Rows.Add(row)
+            End If
         Next
     End Sub
     Public Sub CopyText(ByVal Idx As Integer, ByVal xDiff As Double, ByVal yDiff As Double, ByVal count As Integer)
@@ -288,7 +298,11 @@ Public Class WINFormEdit
             ' The array fills by position, so this order must match the column order of the Texte
             ' table in ds.
             Dim row() As Object = {x1 + i * xDiff, y1 + i * yDiff, FontUsedID, Orient, col2, Page, Textzeile} ' schreibe source
-            ds.Tables("Texte").Rows.Add(row)
+            If ds Is Nothing Then
+                dgvTexte.Rows.Add(row)
+            Else
+                ds.Tables("Texte").Rows.Add(row)
+            End If
         Next
     End Sub
     Public Sub CopyField(ByVal Idx As Integer, ByVal xDiff As Double, ByVal yDiff As Double, ByVal count As Integer)
@@ -301,7 +315,11 @@ Public Class WINFormEdit
             ' The array fills by position, so this order must match the column order of the Felder
             ' table in ds.
             Dim row() As Object = {x1 + i * xDiff, y1 + i * yDiff, len, Page, Feldname} ' schreibe source
-            ds.Tables("Felder").Rows.Add(row)
+            If ds Is Nothing Then
+                dgvFelder.Rows.Add(row)
+            Else
+                ds.Tables("Felder").Rows.Add(row)
+            End If
         Next
     End Sub
     Public Sub DrawLine(ByVal Idx As Integer, ByVal Markieren As Boolean)

@@ -81,9 +81,9 @@ Partial Public Class WinAESAssist
         res = res And ErrMeldEmpty("Art Befoerderungsmittel", ArtBefoerderungsmittel, 0, 0)
         res = res And ErrMeldEmpty("Ausgangszollstelle", Ausgangszollstelle, 0, 0)
 
-        ' Both fields are made visible again first, so a field hidden by an earlier pass with a
-        ' different means of transport comes back. The branches below then hide or disable them as
-        ' the type needs.
+        ' Both fields are made visible again first, and the nationality is enabled again, so a
+        ' field hidden or disabled by an earlier pass with a different means of transport comes
+        ' back. The branches below then hide or disable them as the type needs.
         c = FindField("Kennzeichen Befoerderungsmittel")
         If Not c Is Nothing Then
             c.Visible = True
@@ -91,6 +91,7 @@ Partial Public Class WinAESAssist
         c = FindField("Nationalitaet Befoerderungsmittel")
         If Not c Is Nothing Then
             c.Visible = True
+            c.Enabled = True
         End If
 
         ' The registration is required only for means of transport "10". For any other type the
@@ -139,27 +140,29 @@ Partial Public Class WinAESAssist
 
         If AMSearchMode = MODE.AM_ERGAUSSERHALB Then
             msg = GetValue("AM", 0, "MRN").Trim
-            ' Outside mode only requires the MRN. The old 8032 entry is cleared and logged only
-            ' when the MRN is empty.
+            ' Outside mode only requires the MRN. The old 8032 entry is cleared first and logged
+            ' again only when the MRN is empty.
+            lErr = 8032
+            Field_RemoveError(lErr)
             If msg = "" Then
-                lErr = 8032
-                Field_RemoveError(lErr)
                 Field_UpdateErrorProtokoll("AM", "MRN", msg, 0, 0, lErr.ToString, "")
+                res = False
             End If
+            Return res
         Else
             ' The total masses are only checked once MaxThema reaches 12. A total of zero or less
             ' is logged against position 1.
             If MaxThema >= 12 Then
+                lErr = 8029
+                Field_RemoveError(lErr)
                 If GesamtRohmasse < 1 Then
-                    lErr = 8029
-                    Field_RemoveError(lErr)
                     Field_UpdateErrorProtokoll("AM", "Rohmasse", CStr(0), 1, 0, lErr.ToString, "")
                     res = False
                 End If
 
+                lErr = 8030
+                Field_RemoveError(lErr)
                 If GesamtEigenmasse < 1 Then
-                    lErr = 8030
-                    Field_RemoveError(lErr)
                     Field_UpdateErrorProtokoll("AM", "Eigenmasse", CStr(0), 1, 0, lErr.ToString, "")
                     res = False
                 End If
@@ -393,7 +396,7 @@ Partial Public Class WinAESAssist
 
         For i = 0 To Anzahl - 1
             ' Clears the entries logged earlier for this document line before it is checked again.
-            Field_RemoveError(PosNr.ToString("000/" & (i + 1).ToString("00")))
+            Field_RemoveError(PosNr.ToString("000") & "/" & (i + 1).ToString("00"))
             'Typ
             Typ = CString(dr(i).Item("Typ"))
             Qualifizierung = CString(dr(i).Item("Qualifizierung"))
@@ -429,6 +432,8 @@ Partial Public Class WinAESAssist
                 ' for this line are skipped.
                 If res = "" Then
                     Field_UpdateErrorProtokoll("AMPositionenUnterlagen", "Qualifizierung", "", PosNr, i + 1, "8024", "")
+                    CheckAllPos = False
+                    If CheckModeShort And Not CheckAllPos Then Exit For
                     Continue For
                 End If
 

@@ -60,7 +60,6 @@ Partial Public Class WinAESAssist
         ok = True
 
         Ursprungsland = GetValue("AMPositionen", PosNr - 1, "Ursprungsland").Trim
-        ok = ok And ErrMeld("Ursprungsland", Ursprungsland, PosNr, 0)
         If Ursprungsland <> "" Then
 
             ok = ok And ErrMeld("Ursprungsland", Ursprungsland, PosNr, 0)
@@ -109,7 +108,6 @@ Partial Public Class WinAESAssist
             If CheckModeShort And Not ok Then GoTo Ende
         Else
             For i = 0 To dr.Length - 1
-                Field_RemoveError(PosNr.ToString("000") & "/")
                 Dim AnzahlPack As String = CString(dr(i).Item("Anzahl")).Trim
                 Dim Zeichen As String = CString(dr(i).Item("Zeichen")).Trim
                 Dim Packstueckart As String = CString(dr(i).Item("Packstückart")).Trim

@@ -118,6 +118,8 @@ Partial Public Class WinAESAssist
             ' returned.
             If glb_TestModus Then
                 OEM_AESEditor("Test der Ausfuhranmeldung", _Container, MnuItemProgress, xmlString)
+                Me.Cursor = Cursors.Default
+                glb_Par.Firmen_Nummer = OldFirma
                 Return True
             End If
 
@@ -214,7 +216,7 @@ Partial Public Class WinAESAssist
             Me.Cursor = Cursors.WaitCursor
 
             For i = 0 To f.List_Details.Tables("AMPositionen").Rows.Count - 1
-                SetValue("AMPositionen", AktField.Name, i + 1, CutDBVal(LastFieldName, LastValueField), AktFldType)
+                SetValue("AMPositionen", LastFieldName, i + 1, CutDBVal(LastFieldName, LastValueField), AktFldType)
                 ' Each position is rechecked after the change so its tree node shows the new
                 ' state.
                 RenameNodePosition2(i + 1, CheckPos2(i + 1, "AMPositionen", True))
@@ -541,6 +543,7 @@ Partial Public Class WinAESAssist
     Private Sub Pan_SetBackgroundImage(ByVal Col As Color, ByVal chkCompliance As CheckBox, ByVal ModeCompliance As Boolean)
         Dim Positive As Boolean = True
         Dim ErrorMessage As String = "keine Ähnlichkeit gefunden"
+        Dim OldImage As Global.System.Drawing.Image = Pan.BackgroundImage
 
         ' Green with screening on shows "keine Ähnlichkeit gefunden" in dark green. Yellow shows a
         ' match in red. Green with screening off, and any other colour, clears the message and
@@ -568,6 +571,8 @@ Partial Public Class WinAESAssist
                 ErrorMessage = ""
 
         End Select
+
+        If OldImage IsNot Nothing AndAlso OldImage IsNot Pan.BackgroundImage Then OldImage.Dispose()
 
         If chkCompliance IsNot Nothing Then
             If ErrorMessage = "" Then

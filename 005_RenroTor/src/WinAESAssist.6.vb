@@ -410,7 +410,7 @@ Partial Public Class WinAESAssist
         End If
 
         Dim FldAttr As Type_FieldAttr
-        Dim NewValue As String = ""
+        Dim NewValue As String = txt
 
         FldAttr = New Type_FieldAttr
         Field_GetAttributes(f, FieldName, FldAttr)
@@ -434,9 +434,13 @@ Partial Public Class WinAESAssist
                     End If
                 Case "INTEGER", "LONG"
 
-                    ' Needs numeric text: CLong throws InvalidCastException on empty or
-                    ' non-numeric input.
-                    f.List_Details.Tables(TblName).Rows(Pos - 1)(FieldName) = CLong(NewValue)
+                    ' Blank text clears the cell to DBNull. Other text must be numeric: CLong
+                    ' throws InvalidCastException on non-numeric input.
+                    If NewValue.Trim = "" Then
+                        f.List_Details.Tables(TblName).Rows(Pos - 1)(FieldName) = DBNull.Value
+                    Else
+                        f.List_Details.Tables(TblName).Rows(Pos - 1)(FieldName) = CLong(NewValue)
+                    End If
                 Case Else
                     f.List_Details.Tables(TblName).Rows(Pos - 1)(FieldName) = NewValue
             End Select

@@ -285,7 +285,7 @@ Partial Public Class WinAESAssist
     If dtrCheck.Length > 0 Then
       idx = CInteger(dtrCheck(0)("FieldIndex"))
       ' The index is recorded once so that Text_Changed treats this field as typed by the user.
-      If Not KeyPressedList.Contains(idx) Then KeyPressedList.Add(idx)
+      If KeyPressedList IsNot Nothing AndAlso Not KeyPressedList.Contains(idx) Then KeyPressedList.Add(idx)
     End If
     ComboKeyDown = True
     EditMode = True

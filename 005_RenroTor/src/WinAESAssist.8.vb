@@ -176,7 +176,7 @@ Partial Public Class WinAESAssist
                         End If
                         For i As Integer = 0 To dtDet.Rows.Count - 1
                             Dim ItemText As String = CString(dtDet.Rows(i)(0))
-                            If bClear OrElse dtItem.Select("[" & FeldName & "] = '" & ItemText & "'").Length = 0 Then
+                            If bClear OrElse dtItem.Select("[" & FeldName & "] = '" & String_DoubleChars(ItemText, "'") & "'").Length = 0 Then
                                 If dtDet.Columns.Count > 1 Then
 
 
@@ -207,7 +207,7 @@ Partial Public Class WinAESAssist
         End If
         AddHandler c.TextChanged, AddressOf cmb_TextChanged
         AddHandler c.SelectedIndexChanged, AddressOf cmb_SelectedIndexChanged
-        AddHandler c.Click, AddressOf cmb_Click
+        If FieldMode Then AddHandler c.Click, AddressOf cmb_Click
         Container.Controls.Add(c)
 
         lbl = New Label
@@ -260,8 +260,8 @@ Partial Public Class WinAESAssist
             If R.Length = 1 Then
                 Dim Hilfetext As String = CString(R(0)("Hilfetext"))
                 Dim ByteArr As Byte()
-                ' The text is encoded as UTF-16 for the document stream.
-                ByteArr = System.Text.Encoding.Unicode.GetBytes(Hilfetext)
+                ' The text is encoded as UTF-16, after its byte order mark, for the document stream.
+                ByteArr = System.Text.Encoding.Unicode.GetPreamble().Concat(System.Text.Encoding.Unicode.GetBytes(Hilfetext)).ToArray()
                 Dim mStream As New MemoryStream(ByteArr)
                 Webbr.DocumentStream = mStream
             End If
@@ -459,9 +459,9 @@ Partial Public Class WinAESAssist
         Dim col As Integer = dgvAkt.CurrentCell.ColumnIndex + 1
         Dim row As Integer = dgvAkt.CurrentCell.RowIndex
 
-        ' Wraps to 0 once col reaches the second-to-last column. Example: with 5 columns, moving
-        ' on from column 3 lands on column 0.
-        If col >= dgvAkt.Columns.Count - 1 Then
+        ' Wraps to 0 once col passes the last column. Example: with 5 columns, moving
+        ' on from column 4 lands on column 0.
+        If col >= dgvAkt.Columns.Count Then
             col = 0
         End If
 

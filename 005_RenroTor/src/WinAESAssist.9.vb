@@ -121,8 +121,8 @@ Partial Public Class WinAESAssist
 
         CheckBeteiligter(ds, "Anmelder")
 
-        ' ZollNr is 0 for an empty TIN and 1 otherwise. This runs before placeholder TINs are
-        ' cleared, so a TIN starting with "#" still yields 1.
+        ' ZollNr is 0 for an empty TIN and 1 otherwise. Placeholder TINs starting with "#" are
+        ' cleared further below, which also sets their ZollNr back to 0.
         If GetValue(ds, "AM", 0, "AnmelderTIN") = "" Then
             SetValue(ds, "AM", 0, "AnmelderZollNr", 0)
         Else
@@ -169,10 +169,10 @@ Partial Public Class WinAESAssist
 
         ' ### Platzhalter-Eingaben im Bereich Beteiligte entfernen
         '
-        If GetValue(ds, "AM", 0, "AnmelderTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "AnmelderTIN", DBNull.Value)
-        If GetValue(ds, "AM", 0, "AusfuehrerTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "AusfuehrerTIN", DBNull.Value)
-        If GetValue(ds, "AM", 0, "SubunternehmerTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "SubunternehmerTIN", DBNull.Value)
-        If GetValue(ds, "AM", 0, "AnmeldervertreterTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "AnmeldervertreterTIN", DBNull.Value)
+        If GetValue(ds, "AM", 0, "AnmelderTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "AnmelderTIN", DBNull.Value) : SetValue(ds, "AM", 0, "AnmelderZollNr", 0)
+        If GetValue(ds, "AM", 0, "AusfuehrerTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "AusfuehrerTIN", DBNull.Value) : SetValue(ds, "AM", 0, "AusfuehrerZollNr", 0)
+        If GetValue(ds, "AM", 0, "SubunternehmerTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "SubunternehmerTIN", DBNull.Value) : SetValue(ds, "AM", 0, "SubunternehmerZollNr", 0)
+        If GetValue(ds, "AM", 0, "AnmeldervertreterTIN").StartsWith("#") Then SetValue(ds, "AM", 0, "AnmeldervertreterTIN", DBNull.Value) : SetValue(ds, "AM", 0, "AnmeldervertreterZollNr", 0)
 
         Abfertigungsart = GetValue(ds, "AM", 0, "Anmeldeart Ueberfuehrung")
         ' Only b, d and f keep Ausfuhrzollstelle eAM.
@@ -549,7 +549,7 @@ Partial Public Class WinAESAssist
             ' Only neighbouring rows with equal keys merge, so the result follows the row order of
             ' dt_output. Equal keys separated by another key give separate lines. A non-empty row
             ' 0 always opens the first group through the Else branch.
-            If Key <> CumulKeys And Row > 0 Then
+            If Key <> CumulKeys And LineIdx > 0 Then
 
                 ' 2007-02-22
                 ' Neue Zeile anlegen und die gesammelte Daten eintragen

@@ -236,7 +236,7 @@ Partial Public Class WinAESAssist
         End If
 
         ThemaKorrekt3(ThemaIndexTransportweg) = ok
-        ThemaFullname(ThemaIndexTransportweg) = nodeArr(0).Text
+        ThemaFullname(ThemaIndexTransportweg) = nodeText
 
         ControlMenuItems()
 
@@ -340,6 +340,7 @@ Partial Public Class WinAESAssist
             ' Cancel keeps the window open; No continues closing without saving.
             If rc = MsgBoxResult.Cancel Then
                 e.Cancel = True
+                Exit Sub
             End If
         End If
         File_Delete(AutoSavePath)
@@ -512,9 +513,9 @@ Partial Public Class WinAESAssist
             Select Case rc
                 Case MsgBoxResult.Yes
                     If Send_AM(-1) Then
-                        f.ZuSpeichern = True
-                    Else
                         f.ZuSpeichern = False
+                    Else
+                        f.ZuSpeichern = True
                     End If
                 Case MsgBoxResult.Cancel
                     e.Cancel = True

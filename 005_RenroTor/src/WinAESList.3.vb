@@ -321,9 +321,9 @@ Partial Public Class WinAESList
                         Dim delta As Long = DateDiff(DateInterval.Minute, Zeit_geaendert, glb_Par.Systemzeit)
                         ' The blue component fades with the minutes since the last change, e.g. 0
                         ' minutes gives pure yellow, 120 gives (255,255,120) and 255 or more gives
-                        ' white. A change time later than glb_Par.Systemzeit gives a negative
-                        ' value, which FromArgb rejects.
-                        Dim c As Color = System.Drawing.Color.FromArgb(255, 255, CInt(System.Math.Min(255, delta)))
+                        ' white. A change time later than glb_Par.Systemzeit counts as 0
+                        ' minutes.
+                        Dim c As Color = System.Drawing.Color.FromArgb(255, 255, CInt(System.Math.Max(0, System.Math.Min(255, delta))))
 
                         dgv.Rows(i).Cells("Bezugsnummer").Style.BackColor = c
                         dgv.Rows(i).Cells("Empfaenger").Style.BackColor = c

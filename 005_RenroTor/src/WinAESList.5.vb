@@ -485,6 +485,8 @@ Partial Public Class WinAESList
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         ' A value of -3 puts the reload one tick later than the other handlers do. The ticks run
         ' -3, -2, -1 and 0, and the reload happens on the fourth tick.
+        AMArt = TabControl1.SelectedIndex
+        LoadZollStatusCmbBox(AMArt)
         TimerCount = -3
     End Sub
 

@@ -71,7 +71,7 @@ Public Class WinAESMailNachricht
       _Addy = CString(dgvMailAdd.Rows(Z).Cells(1).Value).ToLower.Trim
       ' Addresses are lower-cased before this check, so an entry that fails Check_MailAddress or
       ' is already contained in Liste is dropped from the saved list.
-      If (Check_MailAddress(_Addy) = True) And (Liste.Contains(_Addy) = False) Then
+      If (Check_MailAddress(_Addy) = True) And ((";" & Liste & ";").Contains(";" & _Addy & ";") = False) Then
         Dim mail As New type_MailAddy
         mail.Name = _Name
         mail.Adresse = _Addy

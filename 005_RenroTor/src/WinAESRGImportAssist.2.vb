@@ -128,7 +128,7 @@ Partial Public Class WinAESRGImportAssist
 
         If Dir_Exists("C:\PriraLioInvoice") Then
             Dim ds1 As New DataSet
-            ds1.Tables.Add(dtInvoice)
+            ds1.Tables.Add(dtInvoice.Copy)
             ' WriteSchema stores column types, so a later ReadXml restores them instead of
             ' treating everything as text.
             ds1.WriteXml("C:\PriraLioInvoice\Invoices.XML", XmlWriteMode.WriteSchema)

@@ -33,7 +33,7 @@ Partial Public Class WinAESRGImportAssist
                 CheckInvoicePos = False
                 dgvInvoicePos.Rows(RowIdx).Cells("Warenbezeichnung").Style.BackColor = Color.Yellow
             Else
-                CheckInvoicePos = True
+                CheckInvoicePos = (ArtNr <> "")
                 dgvInvoicePos.Rows(RowIdx).Cells("Warenbezeichnung").Style.BackColor = Color.White
             End If
             'Falsche Codes melden
@@ -53,7 +53,7 @@ Partial Public Class WinAESRGImportAssist
             If WBez = "" Then CheckInvoicePos = False
             Return CheckInvoicePos
         Catch ex As Exception
-            Return True
+            Return False
         End Try
 
     End Function

@@ -109,7 +109,7 @@ Partial Public Class WinAESRGImportAssist
         ' The column is dropped and added again so a second run on the same table does not fail on
         ' a duplicate column name.
         If dtPos.Columns.Contains("Reihenfolge") Then dtPos.Columns.Remove("Reihenfolge")
-        dtPos.Columns.Add("Reihenfolge") ' Spalte für die Reihenfolge (sortieren der DataTable)
+        dtPos.Columns.Add("Reihenfolge", GetType(Integer)) ' Spalte für die Reihenfolge (sortieren der DataTable)
         For i = 0 To dtPos.Rows.Count - 1
             'Label Positions with Sort Order
             Dim HP As Boolean = CBoolean(dtPos.Rows(i)("HP"))

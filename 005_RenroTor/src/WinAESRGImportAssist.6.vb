@@ -70,7 +70,11 @@ Partial Public Class WinAESRGImportAssist
             dgvInvoicePos.Rows(i).Cells(Art).Value = DBNull.Value
         Next
         cmbModell.Text = ""
-        dgv.Rows.Clear()
+        If dgv.DataSource Is Nothing Then
+            dgv.Rows.Clear()
+        Else
+            dgv.DataSource = Modelle(0)
+        End If
     End Sub
 
     Public Sub AddModell(Art As String, ByRef cmbModell As ComboBox, FieldNames() As String, ByRef Modelle() As DataTable, ByRef dgv As DataGridView)
@@ -100,18 +104,22 @@ Partial Public Class WinAESRGImportAssist
     End Sub
 
     Public Sub DeleteModell(Art As String, ByRef cmbModell As ComboBox, FieldNames() As String, ByRef Modelle() As DataTable)
-        If Modelle.Length = 0 Then Exit Sub
+        If Modelle.Length <= 1 Then Exit Sub
         Dim name As String = cmbModell.Text
+        Dim found As Boolean = False
         For i As Integer = 0 To Modelle.Length - 1
             If Modelle(i).TableName = name Then
+                found = True
                 cmbModell.Items.Remove(name)
                 ' Each later table moves down one slot over the removed one, and the array is
                 ' shortened once after the loop.
                 For j As Integer = i To Modelle.Length - 2
                     Modelle(j) = Modelle(j + 1)
                 Next
+                Exit For
             End If
         Next
+        If Not found Then Exit Sub
         ReDim Preserve Modelle(Modelle.Length - 2)
         cmbModell.SelectedIndex = 0
         For i As Integer = 0 To dgvInvoicePos.Rows.Count - 1

@@ -256,8 +256,9 @@ Partial Public Class WinAESRGImportAssist
 
     Private Sub txtWBez_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtWBez.TextChanged
         ' Setting txtWBez.Text in dgvInvoicePos_SelectionChanged also lands here and writes the
-        ' same description back into the row it came from. A row must be selected whenever this
-        ' text changes.
+        ' same description back into the row it came from. With no selected row the edit is
+        ' ignored.
+        If dgvInvoicePos.SelectedRows.Count = 0 Then Exit Sub
         dgvInvoicePos.SelectedRows(0).Cells("Warenbezeichnung").Value = txtWBez.Text
     End Sub
 
@@ -388,11 +389,11 @@ Partial Public Class WinAESRGImportAssist
     End Sub
 
     Private Sub ToolStripButtonMakeUZVerd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripButtonMakeUZVerd.Click
-        MakeUZ_WVB("UZ", dtInvoicePos, True)
+        MakeUZ_WVB("UZ", dtInvoicePosVerd, True)
     End Sub
 
     Private Sub ToolStripButtonMakeEUR1Verd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripButtonMakeEUR1Verd.Click
-        MakeUZ_WVB("EUR1", dtInvoicePos, True)
+        MakeUZ_WVB("EUR1", dtInvoicePosVerd, True)
     End Sub
 
     Private Sub ToolStrip1_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked

@@ -68,12 +68,14 @@ Public Class WinComplianceCheck
 
     Private Sub dgvListe_SelectionChanged(sender As Object, e As EventArgs) Handles dgvListe.SelectionChanged
         If Me.dgvListe.SelectedRows.Count = 0 Then Exit Sub
-        ' Idx is kept for Button1_Click, which reads the same row of dtFinds by this grid index.
-        Idx = Me.dgvListe.SelectedRows(0).Index
+        ' Idx is kept for Button1_Click, which reads the same row of dtFinds by this table index.
+        Dim drv As DataRowView = TryCast(Me.dgvListe.SelectedRows(0).DataBoundItem, DataRowView)
+        If drv Is Nothing Then Exit Sub
+        Idx = dtFinds.Rows.IndexOf(drv.Row)
         If Idx < 0 Then Exit Sub
 
         GroupBox1.Enabled = True
-        Dim Index = Me.dgvListe.SelectedRows(0).Index
+        Dim Index = Idx
         Dim dt As DataTable
         ' This loads every check that matches the selected row's name, address and reference.
         dt = WinCompliance.Compliance_GetIDList(DBHandle, ServerHandle, _

@@ -410,9 +410,9 @@ Public Class WinDocumentSearch
                 Progress.Visible = False
             End If
 
-            ' After a delete, the total count becomes the row count of the refreshed, filtered
-            ' result.
-            CountRecs = dt.Rows.Count
+            ' After a delete, the total count drops by the number of deleted rows, which i holds
+            ' after the loop.
+            CountRecs -= i
             ShowAnzRecs()
         End If
     End Sub
@@ -959,10 +959,13 @@ Public Class WinDocumentSearch
         DataGridView1.DataSource = dt
         ConfigDataGridView()
         If Not dt Is Nothing Then
-            ' Each time a result is bound, the currently selected rows are opened as documents. A
-            ' single-row result is selected automatically in GetSelectedItemIDs, so it opens
-            ' directly.
-            Formular_Oeffnen(DATATYPE.DOKUMENT)
+            ' After a form is picked from the combo list, the selected rows of the next bound
+            ' result are opened once as documents. A single-row result is selected automatically
+            ' in GetSelectedItemIDs, so it opens directly.
+            If OeffnenDirekt Then
+                Formular_Oeffnen(DATATYPE.DOKUMENT)
+                OeffnenDirekt = False
+            End If
 
             If ShowAll Then
                 CountRecs = dt.Rows.Count
@@ -1068,6 +1071,7 @@ Public Class WinDocumentSearch
             End If
             akt = akt Or ZeitLetzteAenderungBis <> alt
 
+            alt = FormularName
             FormularName = cmbFormular.Text
             If FormularNameSelectedPos > 0 Then
                 FormularName = FormularName.Substring(0, FormularNameSelectedPos)
@@ -1165,8 +1169,8 @@ Public Class WinDocumentSearch
             End If
 
             ' AND mode: one query per keyword, and each result is intersected with the rows kept
-            ' so far on the document ID column. Three words mean three queries. strSQL then holds
-            ' only the last query.
+            ' so far on the document ID column. Three words mean three queries. strSQL is then
+            ' cleared, since no single query gives the intersection.
             If chkOpt.Checked = True And cnt > 1 And Not ShowAll Then
                 Dim dtSearch(cnt - 1) As DataTable
                 For i As Integer = 0 To cnt - 1
@@ -1179,6 +1183,7 @@ Public Class WinDocumentSearch
                         dt = DataTable_DT1_AND_DT2(dtSearch(i), dt, W(2006))
                     End If
                 Next
+                strSQL = ""
             Else
                 dt = Data_GetSearchTextIDs(ShowAll, glb_Par.RecMarkDefault, FormularName, DokumentName, Bezugsnummer1, Bezugsnummer2, tmpArray, MandantenNummer, DokumentTyp, FirmenNummer, UserAngelegt, ZeitAngelegtVon, ZeitAngelegtBis, UserLetzteAenderung, ZeitLetzteAenderungVon, ZeitLetzteAenderungBis, strSQL)
             End If
@@ -1488,7 +1493,7 @@ Public Class WinDocumentSearch
 
 
     Private Sub cmbFormular_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFormular.SelectedIndexChanged
-        ' Set even while loading. The flag is consumed by the next form search.
+        ' Set even while loading. The flag is consumed by the next search.
         OeffnenDirekt = True
         If Not FormLoaded Then Exit Sub
         TimerCount = -1

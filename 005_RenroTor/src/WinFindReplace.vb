@@ -8,8 +8,8 @@ Public Class WinFindReplace
         CANCEL
     End Enum
     ''' <summary>
-    ''' Closing by the title bar sets nothing, so the caller gets the last value here; on a new
-    ''' instance that is CONTINUNESEARCH, not CANCEL.
+    ''' Closing by the title bar sets nothing, so the caller gets CANCEL, which is set each time
+    ''' before the dialog is shown.
     ''' </summary>
     Private SearchMode As SEARCH = SEARCH.CONTINUNESEARCH
     Public Enum REPLACEOPT
@@ -48,6 +48,7 @@ Public Class WinFindReplace
 
         txtReplace.Focus()
         ' Blocks until the form closes; only then are the outputs read back.
+        SearchMode = SEARCH.CANCEL
         Me.ShowDialog()
 
         'Ausgabebereich

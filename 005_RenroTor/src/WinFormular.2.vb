@@ -191,9 +191,9 @@ Partial Public Class WinFormular
             If Me.F.PageNumber = CInteger(RowObj("Seitennummer")) Then
                 If ContainerNr_Akt = CInteger(RowObj(W(FLDContainerNr))) Then
                     FLeftPix = wToPixX(CSng(RowObj("X1")), g, F.Zoom, F.Einheit)
-                    FTopPix = wToPixX(CSng(RowObj("Y1")), g, F.Zoom, F.Einheit)
+                    FTopPix = wToPixY(CSng(RowObj("Y1")), g, F.Zoom, F.Einheit)
                     Width = wToPixX(CSng(RowObj("Länge")), g, F.Zoom, F.Einheit)
-                    Height = wToPixX(CSng(RowObj("Höhe")), g, F.Zoom, F.Einheit)
+                    Height = wToPixY(CSng(RowObj("Höhe")), g, F.Zoom, F.Einheit)
                     FieldName = CString(RowObj.Item(W(FLDName)))
                     MarkField = ObjectInsideFrame(MouseX1, MouseY1, MouseX2, MouseY2, FLeftPix, FTopPix, FLeftPix + Width, FTopPix + Height)
                     If CString(RowObj(W(FLDFormatCondition))).ToUpper = "SEARCH" Then
@@ -603,7 +603,7 @@ Partial Public Class WinFormular
         If dgv Is Nothing Then Exit Sub
         If dgv.Rows.Count = 0 Then Exit Sub
         If dgv_HasName(dgv, NAME_SEARCH_ERROR) Then Exit Sub
-        ' Any exception ends the deletion without a message. Rows removed up to that point stay
+        ' Any exception ends the deletion and shows its message. Rows removed up to that point stay
         ' removed.
         Try
             ' With OnlySelected False, every row is selected first, so all rows except the
@@ -631,6 +631,7 @@ Partial Public Class WinFormular
             Next
             Field_ProtokollHeaderText()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

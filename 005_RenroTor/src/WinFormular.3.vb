@@ -585,6 +585,7 @@ Partial Public Class WinFormular
         If e.ColumnIndex < 0 Then Exit Sub
 
         Dim dr As DataRow = CType(dgv.Columns(e.ColumnIndex).Tag, DataRow)
+        If dr Is Nothing Then Exit Sub
         Dim tableName As String = CString(dr(W(2077))) ' TableName
         Dim FORMATNAME As String = CString(dr(W(2046)))
         Dim Schriftart As Int64 = CLong(dr("Schriftart"))

@@ -53,6 +53,8 @@ Partial Public Class WinFormular
         e.CellStyle.BackColor = Color.LightGray
 
         With e.Control
+            RemoveHandler .KeyUp, AddressOf EditControl_KeyUp
+            RemoveHandler .KeyPress, AddressOf EditControl_KeyPress
             AddHandler .KeyUp, New KeyEventHandler(AddressOf EditControl_KeyUp)
             AddHandler .KeyPress, New KeyPressEventHandler(AddressOf EditControl_KeyPress)
         End With
@@ -272,6 +274,7 @@ Partial Public Class WinFormular
 
         Dim lineidxstart As Integer
         Dim lineidx As Integer
+        Dim lastidx As Integer = -1
         Dim fieldName As String, val As String
 
 
@@ -320,10 +323,10 @@ Partial Public Class WinFormular
             Next
 
             If val <> "" Then
-                If val <> fieldName And lineidx > 0 Then
-                    ' Non-summed fields of the merged line come from row lineidx - 1, the last row
-                    ' of the group just closed.
-                    InsertLine(dgv, SumFields, summenStellen, summenFelder, ReplaceFields, fieldVal, dt_cumul, lineidx - 1, lineidxstart)
+                If val <> fieldName And lastidx >= 0 Then
+                    ' Non-summed fields of the merged line come from row lastidx, the last row
+                    ' with a key in the group just closed.
+                    InsertLine(dgv, SumFields, summenStellen, summenFelder, ReplaceFields, fieldVal, dt_cumul, lastidx, lineidxstart)
                     lineidxstart = 1
                     ReDim fieldVal(dgv.Columns.Count - 1)
                     For i = 0 To SumFields.Length - 1
@@ -343,9 +346,12 @@ Partial Public Class WinFormular
                 End If
 
                 fieldName = val
+                lastidx = lineidx
             End If
         Next
-        InsertLine(dgv, SumFields, summenStellen, summenFelder, ReplaceFields, fieldVal, dt_cumul, dt_cumul.Rows.Count - 1, lineidxstart)
+        If lastidx >= 0 Then
+            InsertLine(dgv, SumFields, summenStellen, summenFelder, ReplaceFields, fieldVal, dt_cumul, lastidx, lineidxstart)
+        End If
 
     End Sub
 

@@ -107,6 +107,12 @@ Partial Public Class WinFormular
                     Dim ctric As Control() = Panel1.Controls.Find("BGPIC", True)
                     If ctric.Length = 1 Then
                         Panel1.Controls.Remove(ctric(0))
+                        If ctric(0).Parent Is Nothing Then
+                            If TypeOf ctric(0) Is PictureBox AndAlso CType(ctric(0), PictureBox).Image IsNot Nothing Then
+                                CType(ctric(0), PictureBox).Image.Dispose()
+                            End If
+                            ctric(0).Dispose()
+                        End If
                     End If
 
                     Panel1.Width = Me.Width - 2
@@ -533,10 +539,10 @@ Partial Public Class WinFormular
 
         r = Field_GetAttr(FieldAkt)
 
-        cStart = CType(FieldAkt, TextBox).SelectionStart
         ll = FieldAkt.Text.Length
 
         If TypeOf FieldAkt Is TextBox Then
+            cStart = CType(FieldAkt, TextBox).SelectionStart
             Multiline = CType(FieldAkt, TextBox).Multiline
         End If
 

@@ -164,7 +164,7 @@ Partial Public Class WinFormular
         ' without the error colour.
         r("Checked") = False 'Attr aktiv when Field checked dient (Grid_change Checked-Feld - openForm)
         r("Ok") = True       'Feldinhalt stimmt überein initialisieren
-        R1 = New Rectangle(wToPixX(L1, g, F.Zoom, F.Einheit), wToPixX(T1, g, F.Zoom, F.Einheit), wToPixX(B1, g, F.Zoom, F.Einheit), wToPixX(H1, g, F.Zoom, F.Einheit))
+        R1 = New Rectangle(wToPixX(L1, g, F.Zoom, F.Einheit), wToPixY(T1, g, F.Zoom, F.Einheit), wToPixX(B1, g, F.Zoom, F.Einheit), wToPixY(H1, g, F.Zoom, F.Einheit))
         'SetFieldAttribute
         FieldAttr = New Type_FieldAttr
         Format_GetAttr(F, Format, Schriftart, Feldtype, FieldAttr)
@@ -284,7 +284,7 @@ Partial Public Class WinFormular
     Private Sub Container_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     End Sub
     Private Sub Container_MouseDown2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Me.startPoint = Me.PointToScreen(New Point(e.X - Left, e.Y - Top))
+        Me.startPoint = Me.PointToScreen(New Point(e.X, e.Y))
         IsDrag = True
     End Sub
     Private Function Field_Open(ByVal TableName As String, ByVal FeldName As String, ByVal Index As Integer) As Control
@@ -413,7 +413,7 @@ Partial Public Class WinFormular
         ' The loop runs backwards so removing a row does not shift rows not yet visited.
         For i = ErrorList.Rows.Count - 1 To 0 Step -1
             Code = CString(ErrorList.Rows(i).Item("Code"))
-            If Code = "8005" Or Code = "8006" Or Code = "8009" Or Code = "8010" Or Code = "8011" Then
+            If Code = "INT_DAT_8005" Or Code = "INT_DAT_8006" Or Code = "INT_DAT_8009" Or Code = "INT_DAT_8010" Or Code = "INT_DAT_8011" Then
                 ErrorList.Rows.Remove(ErrorList.Rows(i))
             End If
         Next

@@ -320,6 +320,7 @@ Partial Public Class WinFormular
         If InfoFenster IsNot Nothing Then InfoFenster.Close() : InfoFenster = Nothing
         ' error list : detect syntax error, color
         If t.SelectedTab Is TabPageError AndAlso Not DataTable_IsEmpty(ErrorList) Then
+            CountSyntaxError = 0
             For i = 0 To ErrorList.Rows.Count - 1
                 Select Case CString(ErrorList.Rows(i).Item("Code"))
                     Case "INT_DAT_8005", "INT_DAT_8006", "INT_DAT_8009", "INT_DAT_8010", "INT_DAT_8011"
@@ -511,7 +512,7 @@ Partial Public Class WinFormular
                 Field_FillGroup(r)
                 ' The dataset and undo list take the text only when the syntax check returns 0.
                 ' List_Fields and the group are updated even for invalid text.
-                If CDbl(Item_CheckSyntax(F.FrmName, F.FormTyp, Feldname, fld.Text.TrimEnd, Code)) = 0 Then ' dataset row update
+                If Item_CheckSyntax(F.FrmName, F.FormTyp, Feldname, fld.Text.TrimEnd, Code) = "0" Then ' dataset row update
                     Dim Feldinhalt As Object
                     Feldinhalt = DBNull.Value
                     If fld.Text.TrimEnd <> "" Then Feldinhalt = fld.Text.TrimEnd
@@ -573,7 +574,7 @@ Partial Public Class WinFormular
         fld = DirectCast(sender, TextBox)
         ' A full field refuses more characters unless text is selected, because typing then
         ' replaces the selection.
-        If Field_IsFull(fld) And fld.SelectionLength = 0 Then e.Handled = True : Beep()
+        If Field_IsFull(fld) And fld.SelectionLength = 0 And e.KeyChar <> ControlChars.Back Then e.Handled = True : Beep()
     End Sub
     Public Sub Form_LoadField(ByVal g As Graphics, ByRef row As DataRow, ByVal ShowMode As Boolean)
 

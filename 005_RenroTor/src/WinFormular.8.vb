@@ -211,7 +211,7 @@ Partial Public Class WinFormular
                 cbo = New ComboBox
                 cbo.Tag = CString(Dat.Rows(DSZ)("Tabellenname"))
                 h = 10
-                r = New Rectangle(wToPixX(x, g, F.Zoom, F.Einheit), wToPixX(y, g, F.Zoom, F.Einheit), wToPixX(w, g, F.Zoom, F.Einheit), wToPixX(h, g, F.Zoom, F.Einheit))
+                r = New Rectangle(wToPixX(x, g, F.Zoom, F.Einheit), wToPixY(y, g, F.Zoom, F.Einheit), wToPixX(w, g, F.Zoom, F.Einheit), wToPixY(h, g, F.Zoom, F.Einheit))
                 cbo.SetBounds(r.Left, r.Top, r.Width, r.Height)
                 Dfk.Name = GLB_FONTNAME
                 Dfk.Schnitt = FontStyle.Regular
@@ -514,7 +514,7 @@ Partial Public Class WinFormular
     Private Sub Formular_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     End Sub
     Private Sub Formular_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        startPoint = PointToScreen(New Point(e.X - Me.Left, e.Y - Me.Top))
+        startPoint = PointToScreen(New Point(e.X, e.Y))
         IsDrag = True
     End Sub
     Private Sub Formular_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -568,7 +568,7 @@ Partial Public Class WinFormular
                     ctl.Left = wToPixX(.Item("X1"), G, F.Zoom, F.Einheit)
                     ctl.Top = wToPixY(.Item("Y1"), G, F.Zoom, F.Einheit)
                     ctl.Width = wToPixX(.Item("Länge"), G, F.Zoom, F.Einheit)
-                    ctl.Height = wToPixX(.Item("Höhe"), G, F.Zoom, F.Einheit)
+                    ctl.Height = wToPixY(.Item("Höhe"), G, F.Zoom, F.Einheit)
                 End With
                 For index As Integer = 0 To F.List_TabPages.Rows.Count - 1
                     If (TabCtlID = CInt(F.List_TabPages.Rows(index)("TabID"))) Then

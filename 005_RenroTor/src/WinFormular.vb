@@ -38,8 +38,8 @@ Partial Public Class WinFormular : Inherits WeifenLuo.WinFormsUI.DockContent
     Private RessourceGeladen As Boolean
 
     ''' <summary>
-    ''' FeldVorher keeps the pattern from the previous search, so a field only adds to WhereBed when
-    ''' its pattern changed. For example, "Mei" with LikeCharHinten "%" gives "Mei%".
+    ''' FeldVorher keeps the pattern from the previous search, and every filled field adds its
+    ''' pattern to WhereBed. For example, "Mei" with LikeCharHinten "%" gives "Mei%".
     ''' </summary>
     Private Sub SucheAusfuehren(ByRef Ausfuehren As Boolean, ByRef WhereBed As String, ByVal FeldName As String, ByVal FeldAktuell As String, ByRef FeldVorher As String, ByVal LikeCharVorn As String, ByVal LikeCharHinten As String)
         Dim FeldVorher_Temp As String
@@ -52,7 +52,7 @@ Partial Public Class WinFormular : Inherits WeifenLuo.WinFormsUI.DockContent
         ' search.
         Ausfuehren = Ausfuehren Or (FeldVorher_Temp <> FeldVorher)
 
-        If FeldVorher_Temp <> FeldVorher Then _
+        If FeldVorher <> "" Then _
             SQL_MakeWherePartStringText(WhereBed, FeldName, FeldVorher)
 
     End Sub
@@ -241,8 +241,8 @@ Partial Public Class WinFormular : Inherits WeifenLuo.WinFormsUI.DockContent
                 If rows.Length = 1 Then
 
                     Dim RTF As String = CString(rows(0).Item("Hilfetext"))
-                    ' The stream holds the help text as UTF-16 bytes.
-                    Dim byteArray As Byte() = System.Text.Encoding.Unicode.GetBytes(RTF)
+                    ' The stream holds the help text as UTF-16 bytes after their byte order mark.
+                    Dim byteArray As Byte() = System.Text.Encoding.Unicode.GetPreamble().Concat(System.Text.Encoding.Unicode.GetBytes(RTF)).ToArray()
 
                     Dim HelpStream As New MemoryStream(byteArray)
                     Dim i As Boolean = InfoFenster.IsAccessible
@@ -567,7 +567,7 @@ DoNotListenForThisField:
 
         FormatA = ""
         ' Fields of type "D" are handled with the compact format.
-        If Feldart = "D" Then FormatA = "yyyyMMddhhmm"
+        If Feldart = "D" Then FormatA = "yyyyMMddHHmm"
 
         Dim C As New WINFormCalendar
 

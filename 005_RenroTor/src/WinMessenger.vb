@@ -54,12 +54,14 @@ Public Class WinMessenger
 
         dgvUserTypes.Columns(0).Width = dgvUserTypes.Width - 45
 
-        Dim ImageColumn = New DataGridViewImageColumn()
-        ImageColumn.ImageLayout = DataGridViewImageCellLayout.Normal
-        ImageColumn.Name = "Bild"
-        ImageColumn.HeaderText = ""
-        ImageColumn.Width = 22
-        dgvUserTypes.Columns.Add(ImageColumn)
+        If Not dgvUserTypes.Columns.Contains("Bild") Then
+            Dim ImageColumn = New DataGridViewImageColumn()
+            ImageColumn.ImageLayout = DataGridViewImageCellLayout.Normal
+            ImageColumn.Name = "Bild"
+            ImageColumn.HeaderText = ""
+            ImageColumn.Width = 22
+            dgvUserTypes.Columns.Add(ImageColumn)
+        End If
 
         Dim ImageIndex As Integer
         For i As Integer = 0 To dtUserTypes.Rows.Count - 1
@@ -76,7 +78,10 @@ Public Class WinMessenger
     Private Sub Load_GroupMembers(ByVal GroupNr As Integer)
         Dim dtGroupMembers As DataTable = GarlaVex.COMModulMessenger.Messenger_GetGroupMembers(GroupNr)
 
-        If DataTable_IsEmpty(dtGroupMembers) Then Exit Sub
+        If DataTable_IsEmpty(dtGroupMembers) Then
+            dgvGroupMembers.DataSource = Nothing
+            Exit Sub
+        End If
 
         For i As Integer = 0 To dtUserTypes.Rows.Count - 1
             If Not dgvGroupMembers.Columns.Contains((i + 1).ToString) Then
@@ -234,7 +239,11 @@ Public Class WinMessenger
         Dim MessageNr As Long = CLong(dgvMyMessages.Rows(RowIndex).Cells(W(2006)).Value)
         Dim MediatorData As String = CString(dgvMyMessages.Rows(RowIndex).Cells(W(2053)).Value)
         Dim MyArray As Byte() = System.Text.Encoding.Unicode.GetBytes(MediatorData)
-        Dim MemStream As New MemoryStream(MyArray)
+        Dim MemStream As New MemoryStream()
+        Dim Preamble As Byte() = System.Text.Encoding.Unicode.GetPreamble()
+        MemStream.Write(Preamble, 0, Preamble.Length)
+        MemStream.Write(MyArray, 0, MyArray.Length)
+        MemStream.Position = 0
         WebBrowser1.DocumentStream = MemStream
         MyMessenger.Messages.Message(MessageNr).SetStatus(MESSAGESTATUS.gelesen)
     End Sub

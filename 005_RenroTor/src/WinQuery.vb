@@ -348,7 +348,7 @@ Partial Public Class WinQuery
           Next
         End If
 
-        If Not Bedingung Then MarkiereZelle(dgvBedingung.Rows(i).Cells(2 * j), ValueTyp)
+        If Not Bedingung AndAlso ValueTyp > 0 Then MarkiereZelle(dgvBedingung.Rows(i).Cells(2 * j), ValueTyp)
       Next
 
       If AllEmpty Then
@@ -433,8 +433,10 @@ Partial Public Class WinQuery
       For j = 1 To (dgvBedingung.Columns.Count - 1) \ 2
         [Operator] = CString(dgvBedingung.Rows(i).Cells(2 * j - 1).Value)
         Operand = CString(dgvBedingung.Rows(i).Cells(2 * j).Value)
-        Fieldtyp = GetFieldType(dgvBedingung.Columns(j).Name)
+        Fieldtyp = GetFieldType(CString(dgvBedingung.Rows(i).Cells(0).Value))
         IsStr = SQL_GetSepChar(False, Fieldtyp, 0)
+        ' LIKE compares text, whatever the field's type.
+        If ([Operator].ToUpper() = "LIKE") Then IsStr = "'"
 
         If (IsStr = "'") Then
           If ([Operator].ToUpper() = "IN") Then
@@ -449,6 +451,16 @@ Partial Public Class WinQuery
           Else
             Operand = Operand.Replace("'", "''")
           End If
+        ElseIf (Operand.Trim() <> "") Then
+          ' Numbers and dates go in unquoted, dates in the database's own notation; IN takes its list in brackets.
+          Values = Operand.Split(CChar(","))
+          If (Fieldtyp = TYP_DATETIME) Then
+            For k As Integer = 0 To Values.Length - 1
+              Values(k) = CString(DateTime_GetDBStringWhere(CDate(Values(k)), CType(conn.DBType, DB_TYP)))
+            Next
+          End If
+          Operand = String.Join(",", Values)
+          If ([Operator].ToUpper() = "IN") Then Operand = "(" & Operand & ")"
         End If
 
         Bed1 = "([" & CString(dgvBedingung.Rows(i).Cells(0).Value).Replace("]", "]]") & "] " & [Operator] & " " & IsStr & Operand & IsStr & ")"
@@ -461,7 +473,6 @@ Partial Public Class WinQuery
       If (erg <> "") Then erg &= " AND "
       erg &= Bed
     Next
-    If (erg <> "") AndAlso (SQLOrder <> "") Then erg &= " ORDER BY " & SQLOrder
     Return erg
   End Function
 
@@ -520,6 +531,7 @@ Partial Public Class WinQuery
     If SQLFilter <> "" Then SQLFilter = " WHERE " & SQLFilter
 
     SQLFilter = "SELECT * FROM " & TblName & SQLFilter
+    If SQLOrder <> "" Then SQLFilter &= " ORDER BY " & SQLOrder
 
     dt_query = COMDB.Table_Select(conn, SQLFilter)
     dgvQuery.DataSource = dt_query
@@ -615,6 +627,7 @@ Partial Public Class WinQuery
 
   Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
 
+    If ComboBox1.SelectedIndex < 0 Then Exit Sub
     Opt = Convert_TextToStructure(dt_optionen.Rows(ComboBox1.SelectedIndex)(W(2070)).ToString(), Opt)
     OptID = CLong(dt_optionen.Rows(ComboBox1.SelectedIndex)(W(2006)))
     OptName = CString(dt_optionen.Rows(ComboBox1.SelectedIndex)(W(2016)))

@@ -47,7 +47,7 @@ Public Class WinSendMailToServer
     End Function
 
     ''' <summary>
-    ''' Returns False only when the password is rejected. Gesendet then stays False and the dialog
+    ''' Returns False when the password is rejected or the mail record is not written. Gesendet then stays False and the dialog
     ''' stays open for another try.
     ''' </summary>
     Private Function DatenSenden() As Boolean
@@ -60,10 +60,12 @@ Public Class WinSendMailToServer
             ok = Not PassWordErf
             If ok = False Then
                 ok = IsValidASP_Anwender(Conn, glb_Par.UserKennung, txtPassword.Text, glb_Par.LizenzNummer)
-                If ok = False Then ShowMessage("Das Passwort ist nicht korrekt.")
-                txtPassword.Focus()
-                txtPassword.Text = ""
-                txtPassword.BackColor = Color.Yellow
+                If ok = False Then
+                    ShowMessage("Das Passwort ist nicht korrekt.")
+                    txtPassword.Focus()
+                    txtPassword.Text = ""
+                    txtPassword.BackColor = Color.Yellow
+                End If
             End If
             If ok = True Then
                 ''--- als ersten Datensatz in die Mail-Liste schreiben; wird gebraucht für Anlage (Foreign-Key)
@@ -108,6 +110,8 @@ Public Class WinSendMailToServer
                         End If
 
                     Next
+                Else
+                    Return False
                 End If
                 ShowMessage("Vorgang beendet.")
                 Return True

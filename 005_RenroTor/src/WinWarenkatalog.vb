@@ -63,21 +63,35 @@ Public Class WinWarenKatalog
 
     ''' <summary>
     ''' Colours the Code cell of each own-description row in alternating shades, and yellow where
-    ''' the code is missing from dtsova. Returns the number of yellow rows, or 0 when dtwbez is
+    ''' the code is missing from Warenbezeichnung. Returns the number of yellow rows, or 0 when dtwbez is
     ''' empty. Grid row i is coloured from table row i, so both must keep the same order.
     ''' </summary>
     Private Function CheckWBez() As Integer
         Dim Code As String
         Dim dr() As DataRow
         Dim cl As Color
+        Dim c As Type_Conn
+        Dim dtAlle As DataTable
 
         CheckWBez = 0
         If DataTable_IsEmpty(dtwbez) Then Exit Function
+        ' Rows removed from the grid stay in dtwbez as deleted rows until accepted.
+        dtwbez.AcceptChanges()
+
+        Using conn As DbConnection = DB_Open(1, True, c)
+            dtAlle = Table_Select(c, "SELECT Code FROM Warenbezeichnung")
+        End Using
+        ' In demo mode the codes are masked as dgvFill shows them, so a code taken over from there is found.
+        If DemoMode Then
+            For Each r As DataRow In dtAlle.Rows
+                If CString(r("Code")) > "02109990" Then r("Code") = CString(r("Code")).Substring(0, 4) & "XXXX"
+            Next
+        End If
 
         For i As Integer = 0 To dtwbez.Rows.Count - 1
             Code = CString(dtwbez.Rows(i).Item("Code"))
             ' Prüfen, ob die Warenbezeichnung noch zum Download vorhanden ist
-            dr = dtsova.Select("Code = '" & Code & "'")
+            dr = dtAlle.Select("Code = '" & Code & "'")
 
             ' Even rows get RGB 250,250,250 and odd rows white. Yellow overrides both.
             Select Case i Mod 2
@@ -515,11 +529,18 @@ Public Class WinWarenKatalog
         Dim KapitelNr As String = GetKapNrFromNode(node)
         Dim c As Type_Conn
         Dim SQL As String
+        Dim Abschnitt As String = String_Filter(ExtractItem(1, CString(node.Tag), ";", True), " ")
+        Dim KapNr() As String = Nothing
+        If Abschnitt <> "" AndAlso IsNumeric(Abschnitt) = False Then KapNr = GetKapitel(Abschnitt)
+        Dim Bedingung As String = "(Code LIKE '" & Replace(KapitelNr, "'", "''") & "%')"
+        If KapNr IsNot Nothing AndAlso KapNr.Length > 0 Then
+            Bedingung = "(Code >= '" & KapNr(0) & "' AND Code <= '" & KapNr(KapNr.Length - 1) & "999999')"
+        End If
 
         Using conn As DbConnection = DB_Open(1, True, c)
             SQL = "SELECT Code, Masseinheit, Bezeichnung FROM Warenbezeichnung " & _
                   "LEFT JOIN Masseinheiten ON Warenbezeichnung.IDMasseinheit = Masseinheiten.Nummer " & _
-                  "WHERE (Code LIKE '" & Replace(KapitelNr, "'", "''") & "%')"
+                  "WHERE " & Bedingung
             dtsova = Table_Select(c, SQL)
             dgvSOVA.DataSource = dtsova
             dgvSOVA.Columns(0).Width = 80
@@ -863,7 +884,7 @@ Public Class WinWarenKatalog
                     If Not Progress Is Nothing Then
                         Progress.Value = 0
                         Progress.Minimum = 0
-                        Progress.Maximum = dtt.Rows.Count - 1
+                        Progress.Maximum = Math.Max(0, dtt.Rows.Count - 1)
                         Progress.Step = 1
                         Progress.Visible = True
                     End If
@@ -984,7 +1005,7 @@ Public Class WinWarenKatalog
                     If Not Progress Is Nothing Then
                         Progress.Value = 0
                         Progress.Minimum = 0
-                        Progress.Maximum = dtt.Rows.Count - 1
+                        Progress.Maximum = Math.Max(0, dtt.Rows.Count - 1)
                         Progress.Step = 1
                         Progress.Visible = True
                     End If
@@ -1462,6 +1483,7 @@ Public Class WinWarenKatalog
             Case "Französisch" : opt.Sprache = "FR"
             Case "Spanisch" : opt.Sprache = "ES"
         End Select
+        If TabControl1.SelectedIndex = 0 Then SpracheSave = opt.Sprache
 
         WarenKatalogGeladen = False
         LadeKatalog()
@@ -1620,6 +1642,7 @@ Public Class WinWarenKatalog
 
         e.CellStyle.BackColor = Color.LightGray
         Dim tb As Control = e.Control
+        RemoveHandler tb.TextChanged, AddressOf EditControl_TextChanged
         AddHandler tb.TextChanged, AddressOf EditControl_TextChanged
     End Sub
 

@@ -20,7 +20,7 @@ Public Class WINSuchOptionen
 
     Select Case FktID
       Case FKT.SuchenStart
-        Call Suchen(cmbSuchenNach.Text, True, True, FldName, Index)
+        Call Suchen(cmbSuchenNach.Text, chkGanzesWort.Checked, chkGrossKlein.Checked, FldName, Index)
       Case FKT.SuchenStop
         Me.Close()
     End Select
@@ -37,7 +37,13 @@ Public Class WINSuchOptionen
     Dim s As String
 
     s = FeldAkt.Text
-    Index = s.IndexOf(Text, 0)
+    Dim Vergleich As StringComparison = If(GrossKleinUnterscheiden, StringComparison.CurrentCulture, StringComparison.CurrentCultureIgnoreCase)
+    Index = s.IndexOf(Text, 0, Vergleich)
+    If GanzeWoerter Then
+      Do While Index >= 0 AndAlso Not IstGanzesWort(s, Index, Text.Length)
+        Index = If(Index < s.Length, s.IndexOf(Text, Index + 1, Vergleich), -1)
+      Loop
+    End If
     If Index >= 0 Then
       ' Selects the match only when exactly one control in Frm has that name.
       ss = Frm.Controls.Find(FeldAkt.Name, True)
@@ -46,6 +52,12 @@ Public Class WINSuchOptionen
         DirectCast(ss(0), TextBox).SelectionLength = Text.Length
       End If
     End If
+  End Function
+
+  Private Function IstGanzesWort(ByVal s As String, ByVal Pos As Integer, ByVal Laenge As Integer) As Boolean
+    If Pos > 0 AndAlso Char.IsLetterOrDigit(s(Pos - 1)) Then Return False
+    If Pos + Laenge < s.Length AndAlso Char.IsLetterOrDigit(s(Pos + Laenge)) Then Return False
+    Return True
   End Function
 
   Sub TextSuche(ByVal Frm As WinFormular, ByVal ct As TextBox)

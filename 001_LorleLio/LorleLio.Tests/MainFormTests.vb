@@ -276,4 +276,20 @@ Public Class MainFormTests
         mf.Close()
     End Sub
 
+    <Fact>
+    Public Sub Closing_AnsweredNo_KeepsTheFilesThatTheEndDeletes()
+        Einloggen("AESNORMAL")
+        Dim mf As LorleLio.MainForm = Hauptfenster()
+        mf.Show()
+        Dim Datei As String = IO.Path.GetTempFileName()
+        WINModuleGlobals.FILE_LIST_DELETE.Add(Datei) ' as a shown PDF adds its temporary file
+        Antworten("No")
+        mf.Close()
+        Assert.False(mf.IsDisposed)
+        Assert.True(IO.File.Exists(Datei))
+        Antworten("Yes")
+        mf.Close()
+        Assert.False(IO.File.Exists(Datei))
+    End Sub
+
 End Class

@@ -97,4 +97,20 @@ Public Class StandInDatabaseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Import_Cumulated_ARowWithoutKeyBeforeTheOthers_AddsNoRow()
+        Dim Ordner As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "Kumulieren" & Now.Ticks)).FullName
+        IO.File.WriteAllLines(IO.Path.Combine(Ordner, "1.txt"), {Space(18) & " 0 0 0 0SuSumme   ", "K1847130001000DE0810 1 2 3A1Notebook", "K1847130001000DE08 5 2 1 1A2Notebook"})
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
+        TypeFldVal_Set(fl, "VorgangsID", "ZKUMUL") : TypeFldVal_Set(fl, "Typ", 0, W(7001)) : TypeFldVal_Set(fl, "Satzl" & ChrW(228) & "nge", 36, W(7001)) : TypeFldVal_Set(fl, "Schema", Ordner & "/*.txt")
+        TypeFldVal_Set(fl, "Felder", "Kundennummer(1,2);Warennummer(3,8);Verfahren(11,4);Ursprungsland(15,2);Ursprungsbundesland(17,2);Einzelpreis(19,2);Menge(21,2);Eigenmasse(23,2);Rohmasse(25,2);Artikelnummer(27,2);Warenbezeichnung(29,8)")
+        TypeFldVal_Set(fl, "Kumulieren", 1, W(7001)) : TypeFldVal_Set(fl, "BackUpPath", "NONE") : TypeFldVal_Set(fl, "Firmennummer", "05000")
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Table_RecInsert(conn, "Datenquellen", fl, False)
+        End Using
+        ' The row with all five keys empty sorts first; the two equal ones are merged into one and nothing else.
+        Dim ci As New COMImport("ZKUMUL", True, "", True, False, 0, "05000", -1, New List(Of String))
+        Assert.Equal({"K1 3"}, ci.ImportDef(0).data.Rows.Cast(Of Data.DataRow).Select(Function(r) CString(r("Kundennummer")) & " " & CString(r("Menge"))))
+    End Sub
+
 End Class

@@ -74,4 +74,16 @@ Public Class GarlaVexTests
         Assert.False(Check_MailAddress("info.beispiel.example"))
     End Sub
 
+    <Fact>
+    Public Sub DrawTextPdf_VerticalCourierLines_StandSideBySide()
+        Dim doc As New iTextSharp.text.Document, w = iTextSharp.text.pdf.PdfWriter.GetInstance(doc, New IO.MemoryStream)
+        doc.Open()
+        COMGraphicPdf.Form_DrawTextPdf(w.DirectContent, "Courier New", 10, 0, "eins" & vbCrLf & "zwei", 20, 20, 0, 0, 0, 0, 1, 297)
+        ' Each line's "0 1 -1 0 x y Tm": the second one a line height (10 pt) to the right, not along the first.
+        Dim Tm = w.DirectContent.ToString.Split({vbLf}, StringSplitOptions.None).Where(Function(z) z.EndsWith(" Tm")).Select(Function(z) z.Split(" "c)).ToArray
+        Assert.Equal(2, Tm.Length)
+        Assert.Equal(10.0, Double.Parse(Tm(1)(4), Globalization.CultureInfo.InvariantCulture) - Double.Parse(Tm(0)(4), Globalization.CultureInfo.InvariantCulture), 3)
+        Assert.Equal(Tm(0)(5), Tm(1)(5))
+    End Sub
+
 End Class

@@ -86,4 +86,13 @@ Public Class GarlaVexTests
         Assert.Equal(Tm(0)(5), Tm(1)(5))
     End Sub
 
+    <Fact>
+    Public Sub PrintDocument_ImageThatIsMissing_IsReportedAndThePdfFileReleased()
+        Dim Pfad As String = IO.Path.Combine(IO.Path.GetTempPath, "Druck" & Now.Ticks & ".pdf")
+        Dim Bild As New Type_PDFObj With {.Txt = "#IMAGE", .Parameter = Pfad & ".png"}
+        Assert.ThrowsAny(Of Exception)(Function() New BrabevexPrintDocument(New List(Of Type_PDFObj) From {Bild}, 217, 308.7, True, Pfad))
+        IO.File.WriteAllText(Pfad, "") ' no stream of the printout holds the file any more
+        IO.File.Delete(Pfad)
+    End Sub
+
 End Class

@@ -95,4 +95,12 @@ Public Class GarlaVexTests
         IO.File.Delete(Pfad)
     End Sub
 
+    <Fact>
+    Public Sub PdfAddYPos_PageBreak_RedrawsTheHeaderLineAtItsOwnLength()
+        Dim Kopf As New Collections.Generic.List(Of Type_PDFObj), Seite As New Collections.Generic.List(Of Type_PDFObj), y As Double = 270
+        pdfImportItemLine(Kopf, 20, 10, 150, 10, 0.2)
+        Assert.True(pdfAddYPos(y, 10, 15, 275, 5, Seite, Kopf.ToArray))
+        Assert.Equal({20.0F, 170.0F}, {Seite(Seite.Count - 1).x1, Seite(Seite.Count - 1).x2})
+    End Sub
+
 End Class

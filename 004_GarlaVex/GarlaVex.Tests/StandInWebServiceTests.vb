@@ -61,4 +61,16 @@ Public Class StandInWebServiceTests
         Assert.Equal(0, Table_GetRecCount(conn, TBL.ASP_LIZENZEN, fl))
     End Sub
 
+    <Fact>
+    Public Sub FileUpload_KeepsTheLocalFilesTime()
+        Dim local As String = IO.Path.GetTempFileName(), server As String = "C:\Inetpub\Upload\" & Guid.NewGuid.ToString("N") & ".txt"
+        Dim Stand As New Date(2024, 3, 1, 8, 30, 0), Angelegt, Geaendert As Date, Bytes As Long
+        IO.File.WriteAllText(local, "Ausfuhranmeldung")
+        IO.File.SetLastWriteTime(local, Stand)
+        Assert.Equal("", File_Upload(2, local, server))
+        WebService_FileInfo(2, server, Angelegt, Geaendert, Bytes)
+        Assert.Equal(Stand, Geaendert)
+        IO.File.Delete(local)
+    End Sub
+
 End Class

@@ -504,4 +504,28 @@ Public Class ComplianceTests
         End Using
     End Sub
 
+    ''' <summary>Issue 32: the EU index, made anew from the list, holds the names the list gives whole (WHOLENAME) too.</summary>
+    <Fact>
+    Public Sub IndexList_EuNamesGivenWhole_AreIndexedToo()
+        Dim conn As New Type_Conn
+        Using DB_Open(DB_HDL_COMPLIANCE, True, conn)
+            Dim Vorher As DataTable = Table_Select(conn, "SELECT * FROM Compliance_IndexName WHERE List_Code = 'EU_CFSP'")
+            Try
+                Compliance_ImportToIndexList(conn, True, "EU_CFSP")
+                Assert.Equal({"9001|BEISPIELOW, BORIS", "9002|EXEMPLA TRADING LTD", "9003|JOSÉ EJEMPLO GARCÍA"},
+                             Table_Select(conn, "SELECT Entity_Id, WholeName FROM Compliance_IndexName WHERE List_Code = 'EU_CFSP' ORDER BY Entity_Id").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1)))
+            Finally
+                ' The word index refers to the names by Id: the names as they were.
+                Table_Select(conn, "DELETE FROM Compliance_IndexName WHERE List_Code = 'EU_CFSP'")
+                For Each r As DataRow In Vorher.Rows
+                    Dim fl() As Type_FldVal = Nothing
+                    For Each c As DataColumn In Vorher.Columns
+                        TypeFldVal_Set(fl, c.ColumnName, r(c), If(c.ColumnName = "Id", W(7001), Nothing))
+                    Next
+                    Table_RecInsert(conn, "Compliance_IndexName", fl, False, False, Nothing)
+                Next
+            End Try
+        End Using
+    End Sub
+
 End Class

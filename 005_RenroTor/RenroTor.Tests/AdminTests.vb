@@ -196,4 +196,57 @@ Public Class AdminTests
         Assert.Equal("", WinFunctions.OEM_GetPartnerNr("FVN1234", partners))
     End Sub
 
+    ''' <summary>Selecting the tree's top node (it has no parent) leaves the code lists usable.</summary>
+    <Fact>
+    Public Sub CodeList_TopNodeSelected_ThenATableOpens()
+        WinFunctions.OEM_CodelistVerwaltung("Codelisten-Verwaltung", Nothing, Nothing)
+        Dim w = Application.OpenForms.OfType(Of SYRIROCodelisten).Last, tv = C(Of TreeView)(w, "TreeView1")
+        tv.SelectedNode = tv.Nodes(0)
+        tv.SelectedNode = tv.Nodes.Find("ASP_Artikel", True)(0)
+        w.Call_Fkt(90010)
+        Assert.Equal(1, C(Of TabControl)(w, "TabControl1").TabPages.Count)
+        w.Close()
+    End Sub
+
+    ''' <summary>The licence update line takes the rate of the selected licence's version: 25 % of 200 (base) + 300 (AES) for version 4.</summary>
+    <Fact>
+    Public Sub LicenceUpdate_RateFollowsTheLicenceVersion()
+        Dim Info As New SYRIROWinInfo, l = C(Of DataGridView)(Info, "dgvLizenzen")
+        For Each s In {"Lizenznummer", "Version", "Module"} : l.Columns.Add(s, s) : Next
+        l.Rows.Add("0100100001", "4.1", "AES")
+        l.Rows(0).Selected = True
+        Dim b As New SYRIROBelegVerwaltung
+        b.EditBeleg("ASP_Firmen", Info, Nothing, "FVN", "Angebot", "K1001", "01001", "Muster Maschinenbau GmbH", "", "Industriestr. 1", "12345", "Musterstadt", "Herr", "Muster", "max.muster@example.com", "", 0, "", "", False)
+        b.Call_Fkt(20007)
+        Dim r = C(Of DataGridView)(b, "dgv").Rows.Cast(Of DataGridViewRow).Single(Function(x) CString(x.Cells("Beschreibung").Value).StartsWith("20 % des Lizenzwertes"))
+        Assert.Equal(125.0, CDbl(r.Cells("Positionsbetrag").Value))
+        b.Close()
+    End Sub
+
+    ''' <summary>Maintenance billing: a contract the user unticks stays unticked when the window is activated again, and the invoice names the current quarter.</summary>
+    <Fact>
+    Public Sub Maintenance_UntickedContractNotBilled_InvoiceNamesTheQuarter()
+        Dim t As New DataTable, Firma = "Wartung " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        For Each s In {"Vertragsnummer", "Firmennummer", "Firma", "Zusatz", "Strasse", "PLZ", "Ort", "Beginn", "Lizenzen", "Monatsgebühr", "Bemerkungen", "Prozent", "Lizenzwert"} : t.Columns.Add(s) : Next
+        For Each n In {"1", "2"}
+            t.Rows.Add("W" & n, "01001", Firma & n, "", "Industriestr. 1", "12345", "Musterstadt", "01.01.2020", "0100100001", "100", "Festpreis", "0", "0")
+        Next
+        Dim f As New Form With {.IsMdiContainer = True}, p As New WeifenLuo.WinFormsUI.DockPanel With {.Parent = f}
+        f.Show()
+        Dim w As New SYRIROOffenePosten
+        w.Wartungsvertraege(p, t)
+        Dim g = C(Of DataGridView)(w, "dgv")
+        Assert.True(CBool(g.Rows(0).Cells(0).Value))
+        g.Rows(1).Cells(0).Value = False
+        Dim o As New Form With {.MdiParent = f} : o.Show() : w.Activate() ' the user comes back to the window
+        Application.DoEvents()
+        w.Call_Fkt(130000)
+        Dim op = Verwaltungstools.BelegDatenGetOposList
+        Assert.Empty(op.Select("Firma = '" & Firma & "2'"))
+        Dim RNr = CString(op.Select("Firma = '" & Firma & "1'").Single()("RGNr"))
+        Dim Pos = Verwaltungstools.BelegDatenGetPositionen(RNr, "Rechnung")
+        Assert.Contains(", " & ((Now.Month - 1) \ 3 + 1).ToString & ". Quartal, ", CString(Pos.Rows(0)("Beschreibung")))
+        f.Close()
+    End Sub
+
 End Class

@@ -509,4 +509,46 @@ Public Class AESTests
         Assert.Equal("DE1234567890123", CString(x.Tables("AM").Rows(0)("AnmelderTIN")))
         Assert.Equal({"84137035", "10", "4711", "4712", "0815"}, {"Warennummer", "Warennummer_TARIC", "Warennummer_Zusatz1", "Warennummer_Zusatz2", "Warennummer_nat"}.Select(Function(c) CString(x.Tables("AMPositionen").Rows(0)(c))))
     End Sub
+
+    ''' <summary>Closing with unsaved changes and "Abbrechen" keeps the window open and its draft in the autosave folder.</summary>
+    <Fact>
+    Public Sub Assistent_AbbrechenBeimSchliessenBehaeltDenEntwurf()
+        Dim w = Neu()
+        Ausfuellen(w)
+        CType(Feld(w, "f"), COMFormProps).ZuSpeichern = True
+        Dim Entwurf As String = IO.Path.Combine(glb_AutoSaveDir, "AM 0.XML")
+        Assert.True(IO.File.Exists(Entwurf))
+        Antwort = "Cancel"
+        w.Close()
+        Assert.Contains(w, Panel.Documents.OfType(Of WinAESAssist))
+        Assert.True(IO.File.Exists(Entwurf))
+        Antwort = "No"
+    End Sub
+
+    ''' <summary>The server's clock (glb_Par.Systemzeit) behind this one: a declaration just saved shows on "Neue Vorgänge" in yellow, the list refreshes all the same.</summary>
+    <Fact>
+    Public Sub Liste_FaerbtNeueVorgaengeAuchBeiNachgehenderServerzeit()
+        Dim l = Liste()
+        Markieren(l, 3, "dgvAESListUnversendet")
+        Dim w = Neu()
+        Ausfuellen(w)
+        w.Call_Fkt(60007, "")
+        glb_Par.Systemzeit = Now.AddMinutes(-10)
+        l.SetAESLists(3) ' as the timer reloads the tab shown
+        Dim g = CType(Feld(l, "dgvAESListUnversendet"), DataGridView)
+        Assert.Equal({Bezug}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Bezugsnummer").Value)))
+        Assert.Equal(Drawing.Color.Yellow.ToArgb, g.Rows(0).Cells("Bezugsnummer").Style.BackColor.ToArgb)
+    End Sub
+
+    ''' <summary>A foreign origin country sets the federal state to 99; "Wert übernehmen" (60010) copies that last edited field to every position, not into the country.</summary>
+    <Fact>
+    Public Sub Positionen_KopierenSchreibtDasZuletztGeaenderteFeld()
+        Dim w = Neu()
+        Ausfuellen(w)
+        Dim Baum = CType(Feld(w, "TreeView1"), TreeView)
+        Baum.SelectedNode = Baum.Nodes.Find("Pos. 1", True)(0)
+        Tippen(w, "Ursprungsland=FR")
+        w.Call_Fkt(60010, "")
+        Assert.Equal({"FR", "DE"}, Daten(w).Tables("AMPositionen").Rows.Cast(Of DataRow).Select(Function(r) CString(r("Ursprungsland"))))
+    End Sub
 End Class

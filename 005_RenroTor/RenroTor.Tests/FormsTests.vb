@@ -404,4 +404,17 @@ Public Class FormsTests
         p.Documents.OfType(Of WinFormular).ToList.ForEach(Sub(f) f.Close()) ' their drafts go with them
     End Sub
 
+    ''' <summary>A second search pattern narrows the first: the field left as it was keeps its pattern in the search.</summary>
+    <Fact>
+    Public Sub Textbausteine_SearchInTwoFields_FindsTheRecordBothPatternsFit()
+        Leeren("Textbausteine", "Kuerzel IN ('ZSA', 'ZSB', 'YSA')")
+        Ausfuehren("INSERT INTO Textbausteine (ID, Kuerzel, Text) VALUES ('ZSA', 'ZSA', 'Anlage'), ('ZSB', 'ZSB', 'Bestellung'), ('YSA', 'YSA', 'Angebot')")
+        Dim w As WinFormular = Textbausteine()
+        w.Call_Fkt(FKT.FORMULAR_FILTERN, "")
+        Eingeben(w, "Kuerzel", "ZS")
+        Eingeben(w, "Text", "A")
+        Assert.Equal("ZSA", w.Controls.Find("Kuerzel", True)(0).Text)
+        Assert.Equal("Anlage", w.Controls.Find("Text", True)(0).Text)
+    End Sub
+
 End Class

@@ -565,4 +565,65 @@ Public Class ComplianceTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Catalogue_SectionNode_ListsTheGoodsOfItsChapters()
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
+        Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+        Try
+            Dim tv As TreeView = Ctl(Of TreeView)(k, "TreeView1")
+            tv.SelectedNode = tv.Nodes.Find("XVI", True).Single
+            Assert.Equal({"84713000"}, Ctl(Of DataGridView)(k, "dgvSOVA").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Code").Value)))
+        Finally
+            k.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Catalogue_OwnDescriptionOfAnotherChapter_PassesTheCheck()
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
+        For Each nv In {({"ID", Guid.NewGuid.ToString("N")}), ({"Kürzel", "84713000"}), ({"Sprachcode", "DE"}), ({"Text", "Notebook"})}
+            TypeFldVal_Set(fl, nv(0), nv(1))
+        Next
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Table_RecInsert(conn, "Warenbezeichnungen", fl, False, False, Nothing)
+        End Using
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
+        Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+        Try
+            Dim tv As TreeView = Ctl(Of TreeView)(k, "TreeView1")
+            tv.Nodes.Find("I", True).Single.Expand()
+            tv.SelectedNode = tv.Nodes.Find("01", True).Single ' chapter 1 chosen in the tree
+            Messages(Sub() k.Call_Fkt(15004, -1, ""))
+            Dim Zeile As DataGridViewRow = Ctl(Of DataGridView)(k, "dgvWBez").Rows.Cast(Of DataGridViewRow).Single(Function(r) String.Concat(r.Cells("Code").Value) = "84713000")
+            Assert.NotEqual(Drawing.Color.Yellow, Zeile.Cells("Code").Style.BackColor)
+        Finally
+            k.Close()
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_Select(conn, "DELETE FROM Warenbezeichnungen WHERE Kürzel = '84713000'")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Catalogue_WithoutTheSovaModule_TheMaskedNumberPassesTheCheck()
+        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, True)
+        Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
+        Dim conn As New Type_Conn
+        Try
+            Ctl(Of TabControl)(k, "TabControl1").SelectedIndex = 1
+            Dim sova As DataGridView = Ctl(Of DataGridView)(k, "dgvSOVA")
+            sova.ClearSelection()
+            sova.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Bezeichnung").Value).StartsWith("Tragbare")).Selected = True
+            k.Call_Fkt(15007, -1, "")
+            Messages(Sub() k.Call_Fkt(15004, -1, ""))
+            Dim Zeile As DataGridViewRow = Ctl(Of DataGridView)(k, "dgvWBez").Rows.Cast(Of DataGridViewRow).First(Function(r) String.Concat(r.Cells("Code").Value) = "8471XXXX")
+            Assert.NotEqual(Drawing.Color.Yellow, Zeile.Cells("Code").Style.BackColor)
+        Finally
+            k.Close()
+            Using DB_Open(DB_HDL_DATA, True, conn)
+                Table_Select(conn, "DELETE FROM Warenbezeichnungen WHERE Kürzel = '8471XXXX'")
+            End Using
+        End Try
+    End Sub
+
 End Class

@@ -417,4 +417,15 @@ Public Class FormsTests
         Assert.Equal("Anlage", w.Controls.Find("Text", True)(0).Text)
     End Sub
 
+    <Fact>
+    Public Sub WinQuery_DateCondition_SelectsTheRowsFromThatDayOn()
+        Dim q As WinQuery = Abfrage(Panel())
+        Ausfuehren("UPDATE Textbausteine SET Zeit_angelegt = '2024-05-01 10:00:00' WHERE Kuerzel = 'ZQA'", "UPDATE Textbausteine SET Zeit_angelegt = '2024-05-03 10:00:00' WHERE Kuerzel IN ('ZQB', 'ZQC')")
+        Bedingungen(q, {"Kuerzel", "LIKE", "ZQ%"}, {"Zeit_angelegt", ">=", "02.05.2024"})
+        Using d As New Dialoge("OK")
+            q.Call_Fkt(FKT.QUERY_CONDDEL)
+        End Using
+        Assert.Equal({"ZQB", "ZQC"}, q.dt_query.Rows.Cast(Of DataRow).Select(Function(r) CString(r("Kuerzel"))).OrderBy(Function(x) x))
+    End Sub
+
 End Class

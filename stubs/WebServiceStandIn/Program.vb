@@ -349,6 +349,9 @@ Public Module Program
         s = Regex.Replace(s, "\b(YEAR|MONTH|DAY)\s*\(\s*([\w.\[\]]+)\s*\)", Function(m) "CAST(strftime('%" & "Ymd"("YMD".IndexOf(Char.ToUpper(m.Value(0)))) & "', " & m.Groups(2).Value & ") AS INTEGER)", RegexOptions.IgnoreCase)
         s = Regex.Replace(s, "CONVERT\s*\(\s*DATETIME\s*,\s*('[^']*')\s*,\s*\d+\s*\)", "$1", RegexOptions.IgnoreCase)
         s = Regex.Replace(s, "\bLIKE\s+'([^']*\[[^']*)'", Function(m) "GLOB '" & m.Groups(1).Value.Replace("%", "*").Replace("_", "?") & "'", RegexOptions.IgnoreCase)
+        s = Regex.Replace(s, "\bLEN\s*\(", "LENGTH(", RegexOptions.IgnoreCase)
+        Dim top = Regex.Match(s, "^(\s*SELECT\s+(DISTINCT\s+)?)TOP\s*\(?\s*(\d+)\s*\)?", RegexOptions.IgnoreCase)
+        If top.Success Then s = top.Groups(1).Value & s.Substring(top.Length) & " LIMIT " & top.Groups(3).Value
         Return Regex.Replace(s, "'(\d{4})(\d{2})(\d{2}) (\d{2}:\d{2}:\d{2})'", "'$1-$2-$3 $4'")
     End Function
 

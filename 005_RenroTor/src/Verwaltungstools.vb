@@ -24,7 +24,7 @@ Public Module Verwaltungstools
     Public Function GetBelegNrNext(ByVal Belegart As String) As String
         Dim conn As New Type_Conn, dt As DataTable
         Using DB_Open(0, False, conn)
-            dt = Table_Select(conn, "SELECT MAX(Nummer) as Nr FROM ASP_" & Belegart & " WHERE Nummer LIKE '[0-9][0-9][0-9][0-9][0-9]' OR Nummer LIKE '[0-9][0-9][0-9][0-9][0-9][0-9]'")
+            dt = Table_Select(conn, "SELECT TOP 1 Nummer as Nr FROM ASP_" & Belegart & " WHERE Nummer LIKE '[0-9][0-9][0-9][0-9][0-9]' OR Nummer LIKE '[0-9][0-9][0-9][0-9][0-9][0-9]' ORDER BY LEN(Nummer) DESC, Nummer DESC")
         End Using
         If DataTable_IsEmpty(dt) OrElse CString(dt.Rows(0)("Nr")) = "" Then Return GetSystemTime.ToString("yy") & "0000"
         Return (CLong(dt.Rows(0)("Nr")) + 1).ToString

@@ -249,4 +249,24 @@ Public Class AdminTests
         f.Close()
     End Sub
 
+    ''' <summary>The next invoice number follows the highest number by value: a six-digit one beats a five-digit one that sorts after it as text.</summary>
+    <Fact>
+    Public Sub InvoiceNumber_FollowsTheHighestSixDigitNumber()
+        Dim conn As New Type_Conn
+        Using DB_Open(0, False, conn)
+            For Each Nr In {"99999", "260007"}
+                Dim fl() As Type_FldVal = Nothing
+                TypeFldVal_Set(fl, "ID", "NR" & Nr) : TypeFldVal_Set(fl, "Nummer", Nr)
+                Table_RecInsert(conn, "ASP_Rechnung", fl, False)
+            Next
+        End Using
+        Try
+            Assert.Equal("260008", Verwaltungstools.GetBelegNrNext("Rechnung"))
+        Finally
+            Using DB_Open(0, False, conn)
+                Table_Select(conn, "DELETE FROM ASP_Rechnung WHERE ID IN ('NR99999', 'NR260007')")
+            End Using
+        End Try
+    End Sub
+
 End Class

@@ -67,10 +67,10 @@ Partial Public Module COMDataToServer
         dY_Status += 1
         ' The label is printed only with the first wrapped line. If the split yields no pieces,
         ' neither the label nor any value is drawn, and the cursor does not move.
-        Dim SoldatenAusAderAbleitung As List(Of String) = COMModuleGlobals.String_Split(GRUND_ABLEHNUNG, 65, True)
-        For i = 0 To SoldatenAusAderAbleitung.Count - 1
+        Dim GrundAblehnung_Aufgesplittet As List(Of String) = COMModuleGlobals.String_Split(GRUND_ABLEHNUNG, 65, True)
+        For i = 0 To GrundAblehnung_Aufgesplittet.Count - 1
             If i = 0 Then COMModuleGlobals.pdfImportItemText(pObjects, iPlus, dY_Status, "Grund der Ablehnung", "Arial", 8, 0, True)
-            COMModuleGlobals.pdfImportItemText(pObjects, iBreak, dY_Status, SoldatenAusAderAbleitung(i), "Arial", 8, 0, False)
+            COMModuleGlobals.pdfImportItemText(pObjects, iBreak, dY_Status, GrundAblehnung_Aufgesplittet(i), "Arial", 8, 0, False)
             dY_Status += 3.5
         Next
 

@@ -309,9 +309,9 @@ Partial Public Module COMDataToServer
                 Val = CString(ds.Tables(tblName).Rows(RowIdx)(FeldName)).Trim
                 If (hasStart) Then
                     Dim start As Integer = CInteger(ExtractItem(0, arrFeldName(1), ",", True))
-                    Dim Lenght As Integer = CInteger(ExtractItem(1, arrFeldName(1), ",", True))
-                    If (start + Lenght) <= Val.Length Then
-                        Val = Val.Substring(start, Lenght)
+                    Dim Laenge As Integer = CInteger(ExtractItem(1, arrFeldName(1), ",", True))
+                    If (start + Laenge) <= Val.Length Then
+                        Val = Val.Substring(start, Laenge)
                     End If
 
                 End If

@@ -90,20 +90,20 @@ Partial Public Module COMDataToServer
                 ' The index selects the document to read from the source, and the name is the
                 ' destination column it goes into. Missing or empty documents are skipped, so
                 ' whatever the destination already holds stays.
-                For bistag As Integer = 0 To 5
-                    Dim bistagStr As String = ""
-                    Select Case bistag
-                        Case 0 : bistagStr = "Logbuch"
-                        Case 1 : bistagStr = "Statusmeldung"
-                        Case 2 : bistagStr = "[Fachliche Fehler]"
-                        Case 3 : bistagStr = "[Technische Fehler]"
-                        Case 4 : bistagStr = "Ausfuhrnachweis"
-                        Case 5 : bistagStr = "ABD"
+                For PDFTyp As Integer = 0 To 5
+                    Dim Spaltenname As String = ""
+                    Select Case PDFTyp
+                        Case 0 : Spaltenname = "Logbuch"
+                        Case 1 : Spaltenname = "Statusmeldung"
+                        Case 2 : Spaltenname = "[Fachliche Fehler]"
+                        Case 3 : Spaltenname = "[Technische Fehler]"
+                        Case 4 : Spaltenname = "Ausfuhrnachweis"
+                        Case 5 : Spaltenname = "ABD"
                     End Select
-                    Dim daten() As Byte = GetAMPDFFile(s_conn, "AES", bistag, IdIdent)
+                    Dim daten() As Byte = GetAMPDFFile(s_conn, "AES", PDFTyp, IdIdent)
                     If daten Is Nothing Then Continue For
                     If daten.Length = 0 Then Continue For
-                    Table_InsertBinary(d_conn, "AES", bistagStr, IdIdent, daten)
+                    Table_InsertBinary(d_conn, "AES", Spaltenname, IdIdent, daten)
                 Next
             End If
         Next
@@ -266,8 +266,8 @@ Partial Public Module COMDataToServer
         Dim FullArr() As String = fi.Name.Split("_"c)
         ' The time stamp is the last "_" part of the name without its extension, so
         ' 4711_X_987654.pdf gives 987654.
-        Dim WarrArr As String = FullArr(FullArr.Length - 1)
-        Return ExtractItem(0, WarrArr, ".", True)
+        Dim LetztesItem As String = FullArr(FullArr.Length - 1)
+        Return ExtractItem(0, LetztesItem, ".", True)
     End Function
 
     Public Function GetTimeStatus(ByVal dtStat As DataTable, ByVal Status As String) As String

@@ -670,34 +670,34 @@ Partial Public Module COMModuleGlobals
     ''' </summary>
     Function Romanum2Dec(ByVal sRomZahl As String) As Long
 
-        Dim rom As String
-        Dim tritt As String
+        Dim ZifferVorher As String
+        Dim Ziffer As String
         Dim wert As Long
 
 
         If Len(sRomZahl) >= 1 Then
             For stelle As Long = 1 To Len(sRomZahl)
-                tritt = UCase(Mid$(sRomZahl, stelle, 1))
+                Ziffer = UCase(Mid$(sRomZahl, stelle, 1))
 
-                Select Case rom
+                Select Case ZifferVorher
                     Case "I"
-                        If (InStr("VXLCDM", tritt)) Then wert = wert - 2
+                        If (InStr("VXLCDM", Ziffer)) Then wert = wert - 2
                     Case "V"
-                        If (InStr("XLCDM", tritt)) Then wert = wert - 10
+                        If (InStr("XLCDM", Ziffer)) Then wert = wert - 10
                     Case "X"
-                        If (InStr("LCDM", tritt)) Then wert = wert - 20
+                        If (InStr("LCDM", Ziffer)) Then wert = wert - 20
 
                     Case "L"
-                        If (InStr("CDM", tritt)) Then wert = wert - 100
+                        If (InStr("CDM", Ziffer)) Then wert = wert - 100
                     Case "C"
-                        If (InStr("DM", tritt)) Then wert = wert - 200
+                        If (InStr("DM", Ziffer)) Then wert = wert - 200
                     Case "D"
-                        Select Case tritt
+                        Select Case Ziffer
                             Case "M"
                                 wert = wert - 1000
                         End Select
                 End Select
-                Select Case UCase(tritt)
+                Select Case UCase(Ziffer)
                     Case "I"
                         wert = wert + 1
                     Case "V"
@@ -715,7 +715,7 @@ Partial Public Module COMModuleGlobals
                     Case Else
                         Exit Function
                 End Select
-                rom = tritt
+                ZifferVorher = Ziffer
             Next
             Romanum2Dec = wert
         End If

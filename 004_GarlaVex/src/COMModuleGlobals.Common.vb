@@ -42,7 +42,7 @@ Partial Public Module COMModuleGlobals
         Dim dgvcc_Bool As DataGridViewCheckBoxColumn
         Dim dgvc_ID As DataGridViewColumn
 
-        Dim If_ As Object
+        Dim FontItem As Object
 
         '====================================================================================================
         '1. INITIALISIERUNG
@@ -53,18 +53,18 @@ Partial Public Module COMModuleGlobals
         ' Uppercased for the SEARCH/ERROR check; dgv.Name below keeps the spelling of the row.
         TblName = CString(r.Item(FNam_Tabellenname)).ToUpper
 
-        If_ = f.Fonts.Item(FontNr)
-        Dim Font_H As COMFormProps.Type_Font = CType(If_, COMFormProps.Type_Font)
+        FontItem = f.Fonts.Item(FontNr)
+        Dim Font_H As COMFormProps.Type_Font = CType(FontItem, COMFormProps.Type_Font)
 
         '-----------------------------------------------------------------------------------------------
         '2. SCHRIFT
         FontNr = CInteger(r.Item("Schriftart"))
         If Not f.Fonts.ContainsKey(FontNr) Then FontNr = 4    'Standardfont
 
-        If_ = f.Fonts.Item(FontNr)
+        FontItem = f.Fonts.Item(FontNr)
 
 
-        Dim Font As COMFormProps.Type_Font = CType(If_, COMFormProps.Type_Font)
+        Dim Font As COMFormProps.Type_Font = CType(FontItem, COMFormProps.Type_Font)
 
         '====================================================================================================
 

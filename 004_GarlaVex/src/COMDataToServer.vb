@@ -90,15 +90,15 @@ Partial Public Module COMDataToServer
                 ' The index selects the document to read from the source, and the name is the
                 ' destination column it goes into. Missing or empty documents are skipped, so
                 ' whatever the destination already holds stays.
-                For PDFTyp As Integer = 0 To 5
+                For PDFTyp As Integer = PDFTYP_LOGBUCH To PDFTYP_AMABD
                     Dim Spaltenname As String = ""
                     Select Case PDFTyp
-                        Case 0 : Spaltenname = "Logbuch"
-                        Case 1 : Spaltenname = "Statusmeldung"
-                        Case 2 : Spaltenname = "[Fachliche Fehler]"
-                        Case 3 : Spaltenname = "[Technische Fehler]"
-                        Case 4 : Spaltenname = "Ausfuhrnachweis"
-                        Case 5 : Spaltenname = "ABD"
+                        Case PDFTYP_LOGBUCH : Spaltenname = "Logbuch"
+                        Case PDFTYP_STATUSMELDUNG : Spaltenname = "Statusmeldung"
+                        Case PDFTYP_FACHLICHEFEHLER : Spaltenname = "[Fachliche Fehler]"
+                        Case PDFTYP_TECHNISCHEFEHLER : Spaltenname = "[Technische Fehler]"
+                        Case PDFTYP_AMNACHWEIS : Spaltenname = "Ausfuhrnachweis"
+                        Case PDFTYP_AMABD : Spaltenname = "ABD"
                     End Select
                     Dim daten() As Byte = GetAMPDFFile(s_conn, "AES", PDFTyp, IdIdent)
                     If daten Is Nothing Then Continue For

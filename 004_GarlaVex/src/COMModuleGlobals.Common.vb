@@ -59,7 +59,7 @@ Partial Public Module COMModuleGlobals
         '-----------------------------------------------------------------------------------------------
         '2. SCHRIFT
         FontNr = CInteger(r.Item("Schriftart"))
-        If Not f.Fonts.ContainsKey(FontNr) Then FontNr = 4    'Standardfont
+        If Not f.Fonts.ContainsKey(FontNr) Then FontNr = DefaultFontHandle    'Standardfont
 
         FontItem = f.Fonts.Item(FontNr)
 

@@ -160,7 +160,7 @@ Partial Public Module COMDataToServer
 
                 'Daten an den Partner senden
                 If Send Then
-                    Dim Sendfileliste As List(Of String) = AES_SendDataToPartner(ConnN, Partner, TblName, dtConf, "*.XML", opt, ProtPath, TestMode, AutomatischSenden, ALLFILES)
+                    AES_SendDataToPartner(ConnN, Partner, TblName, dtConf, "*.XML", opt, ProtPath, TestMode, AutomatischSenden, ALLFILES)
                 End If
 
                 'Daten vom Partner empfangen

@@ -83,7 +83,7 @@ Partial Public Module COMDataToServer
                     ok = True
                 End If
             Else
-                Dim dbnr = Table_RecInsert(d_conn, TblDefDest, FldVal, False, False, StandardValue)
+                Table_RecInsert(d_conn, TblDefDest, FldVal, False, False, StandardValue)
                 ok = True
             End If
             If ok Then

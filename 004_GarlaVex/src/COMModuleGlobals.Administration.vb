@@ -102,7 +102,7 @@ Partial Public Module COMModuleGlobals
         ' Reports True after the update whether or not any row changed.
         If wert > 0 Then
             ' Update
-            Dim mee As Int32 = Table_RecUpdate(conn, "ASP_Verteiler", fldval, where)
+            Table_RecUpdate(conn, "ASP_Verteiler", fldval, where)
             Return True
         Else
             Dim tmpstd As Type_DBStandardValues ' Feld wird nicht gefüllt, da sonst die Systeminformation

@@ -708,8 +708,7 @@ Partial Public Module COMModuleGlobals
     Public Function File_OpenUnicode(ByVal Path As String) As StreamReader
         ' Reads UTF-16 LE. A byte order mark at the start still switches the StreamReader to the
         ' encoding it names.
-        Dim sr As StreamReader = New StreamReader(Path, System.Text.Encoding.Unicode)
-        Return sr
+        Return New StreamReader(Path, System.Text.Encoding.Unicode)
     End Function
 
     '********************************************************************
@@ -720,8 +719,7 @@ Partial Public Module COMModuleGlobals
     '********************************************************************
     Public Function File_OpenSR(ByVal Path As String) As StreamReader
         ' Encoding.Default is the ANSI code page of the system under .NET Framework.
-        Dim sr As StreamReader = New StreamReader(Path, System.Text.Encoding.Default)
-        Return sr
+        Return New StreamReader(Path, System.Text.Encoding.Default)
     End Function
 
     '********************************************************************
@@ -732,8 +730,7 @@ Partial Public Module COMModuleGlobals
     '********************************************************************
     Public Function File_OpenSW(ByVal Path As String) As StreamWriter
         ' False means overwrite, not append.
-        Dim sw As StreamWriter = New StreamWriter(Path, False, System.Text.Encoding.Default)
-        Return sw
+        Return New StreamWriter(Path, False, System.Text.Encoding.Default)
     End Function
 
     '********************************************************************

@@ -164,8 +164,7 @@ Partial Public Module COMModuleGlobals
             ' Reads the ANSI bytes as the named charset. An unknown charset name makes GetEncoding
             ' throw.
             Dim bdata() As Byte = System.Text.Encoding.Default.GetBytes(text)
-            Dim value As String = New String(System.Text.Encoding.GetEncoding(charset).GetChars(bdata))
-            Return value
+            Return New String(System.Text.Encoding.GetEncoding(charset).GetChars(bdata))
         End If
 
         Return text

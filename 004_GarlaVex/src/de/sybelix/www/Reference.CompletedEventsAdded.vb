@@ -1,4 +1,4 @@
-' The handlers and completion data for the calls of wsGetData that Reference.vb and Reference.2.vb do not declare,
+' The handlers and completion data for the calls of wsGetData that Reference.vb and Reference.CompletedEvents.vb do not declare,
 ' in their pattern: e.Result is the call's return value (results(0)).
 Namespace de.sybelix.www
 

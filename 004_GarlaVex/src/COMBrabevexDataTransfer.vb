@@ -1632,7 +1632,7 @@ Public Class COMBrabevexDataTransfer
         Dim AnzDL As Integer
 
         ' Any result other than 4000 from DB_Open aborts with Nothing, as does a missing spec row.
-        If DB_Open(1, conn) <> 4000 Then Return Nothing
+        If DB_Open(1, conn) <> ERR_SUCCESS Then Return Nothing
 
         TypeFldVal_Set(fldvalSpec, "Name", Spec)
         tblSpec = Table_Select(conn, TBL.FORMULARIMPORTSPEC, False, Nothing, fldvalSpec, Nothing, Nothing)
@@ -1654,7 +1654,7 @@ Public Class COMBrabevexDataTransfer
         Dim fldval() As Type_FldVal
         fldval = Nothing
 
-        If DB_Open(AusgangsdatasourceDBCode, Zielconn) <> 4000 Then
+        If DB_Open(AusgangsdatasourceDBCode, Zielconn) <> ERR_SUCCESS Then
             DB_Close(conn)
             Return Nothing
         End If
@@ -2084,7 +2084,7 @@ Public Class COMBrabevexDataTransfer
         connconf = New Type_Conn
         FelderConf = Nothing
 
-        If DB_Open(1, connconf) <> 4000 Then Return Nothing
+        If DB_Open(1, connconf) <> ERR_SUCCESS Then Return Nothing
 
         TypeFldVal_Set(FelderConf, "Name", Spec)
 
@@ -2116,7 +2116,7 @@ Public Class COMBrabevexDataTransfer
 
         conn = New Type_Conn
         Felder = Nothing
-        If DB_Open(dbcode, conn) <> 4000 Then
+        If DB_Open(dbcode, conn) <> ERR_SUCCESS Then
             DB_Close(connconf)
             Return Nothing
         End If

@@ -463,7 +463,7 @@ Public Class COMDB
             CallErrHandler(Err, MsgStr & "..." & SQL)
             fw_protokoll_write(ex.Message & "###" & SQL & "###" & MsgStr)
             conn.ErrorMessage = ex.Message
-            Return 4012
+            Return ERRCODE.DB_EXECUTE
         End Try
 
         Return ERR_SUCCESS
@@ -729,7 +729,7 @@ Public Class COMDB
         strProviderName = GetProviderName(dbTyp)
 
         If (strDBPath = "") Then
-            Return 4001
+            Return ERRCODE.DB_NOTFOUND
         End If
 
         Dim newConnection As SqlConnection
@@ -1018,7 +1018,7 @@ Public Class COMDB
             id = Table_RecInsert(conn, TblHandleDetails, fle, True, False, dframeneu)                     ' ID - Handler = Dimension
             If TypeOf id Is String Then
             ElseIf CLong(id) < 0 Then
-                Return 4009
+                Return ERRCODE.DB_SAVE
             End If
         End If
 
@@ -1028,7 +1028,7 @@ Public Class COMDB
             id = Table_RecInsert(conn, TblHandleDetails, fle, True, False, dframeneu)                     ' ID - Handler = Dimension
             If TypeOf id Is String Then
             ElseIf CLong(id) < 0 Then
-                Return 4009
+                Return ERRCODE.DB_SAVE
             End If
         End If
 
@@ -1231,11 +1231,11 @@ Public Class COMDB
         conn = New Type_Conn
 
         If DB_Open(DBHandle, conn) <> ERR_SUCCESS Then
-            Return 4007
+            Return ERRCODE.DB_OPEN
         End If
 
         If Table_Exists(conn, TblName) Then
-            Return 4002
+            Return ERRCODE.DB_TBLEXISTS
         End If
 
         ' Feldliste durch gehen und definieren; Ausserdem füllen der Schlüsseldefinitionen
@@ -1281,7 +1281,7 @@ Public Class COMDB
                         ReDim Preserve StrCreate(ok)
                         ReDim Preserve fls(ok)
                         StrCreate(ok) = "CREATE INDEX " & keys(ctr).Name & " ON " & TblName & " (" & SQL_MakeFieldList(conn, TBL.NOTBL, flUse) & ")"
-                        fls(ok) = 4004
+                        fls(ok) = ERRCODE.DB_CREATEINDEX
                     End If
                 End If
             Next
@@ -1292,10 +1292,10 @@ Public Class COMDB
         ReDim Preserve StrCreate(ok)
         ReDim Preserve fls(ok)
         StrCreate(ok) = "CREATE UNIQUE INDEX SECONDARYKEY_ID ON " & TblName & " (" & W(DBF_ID) & ")"
-        fls(ok) = 4004
+        fls(ok) = ERRCODE.DB_CREATEINDEX
 
         StrCreate(0) &= ")"
-        fls(0) = 4005
+        fls(0) = ERRCODE.DB_CREATETABLE
 
 
         ' SQL-Kommandos ausführen
@@ -3971,7 +3971,7 @@ Public Class COMDB
             SqlCmds(0) &= Table_NameFromHandle(TblDef) & " WHERE " & CString(wherePart)
         End If
 
-        errs(0) = 4003
+        errs(0) = ERRCODE.DB_DELETE
         Return DB_ExecuteSQLCommands(Conn, SqlCmds, errs)
 
     End Function

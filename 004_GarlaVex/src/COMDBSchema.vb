@@ -251,7 +251,7 @@ Public Class COMDBSchema
                                 Table_NameFromHandle(tblDef) &
                                 " (" & idxCol & ")"
 
-            If Table_ExecuteNonQuery(conn, SqlString) = 4000 Then Return True
+            If Table_ExecuteNonQuery(conn, SqlString) = ERR_SUCCESS Then Return True
             Return False
         Catch ex As Exception
             Return False
@@ -269,7 +269,7 @@ Public Class COMDBSchema
         End If
 
         Try
-            If Table_ExecuteNonQuery(conn, SqlString) = 4000 Then Return True
+            If Table_ExecuteNonQuery(conn, SqlString) = ERR_SUCCESS Then Return True
             Return False
         Catch ex As Exception
             Return False
@@ -1118,7 +1118,7 @@ Public Class COMDBSchema
         i_sl = 0
         jetdb = ""
         If (Table_Exists(Conn, Const_GetID(1, TblName))) Then
-            Return 4002
+            Return ERRCODE.DB_TBLEXISTS
         End If
 
         sl(0) = "CREATE TABLE " & TblName &
@@ -1139,12 +1139,12 @@ Public Class COMDBSchema
                     ReDim Preserve il(i_sl)
                     sl(i_sl) = "CREATE INDEX " & keys(keyIndex).Name & " ON " & TblName &
                                " (" & SQL_MakeFieldList(Conn, TBL.NOTBL, fl_ind) & ")"
-                    il(i_sl) = 4004
+                    il(i_sl) = ERRCODE.DB_CREATEINDEX
                 End If
             End If
         Next keyIndex
         sl(0) += ")"
-        il(0) = 4005
+        il(0) = ERRCODE.DB_CREATETABLE
 
         DB_MakeTable = DB_ExecuteSQLCommands(Conn, sl, il)
     End Function
@@ -1428,7 +1428,7 @@ Public Class COMDBSchema
         Tables_where(2).Name = "Fieldnumber"
 
         dbDefs = New Type_Conn
-        If (DB_Open(1, dbDefs) = 4000) Then
+        If (DB_Open(1, dbDefs) = ERR_SUCCESS) Then
             If (DBHandle = 0) And (Tblhandle = 0) Then
                 Tables_where_and = Nothing
             ElseIf Tblhandle = 0 Then
@@ -1474,7 +1474,7 @@ Public Class COMDBSchema
                 If PureTablename <> Tables_Selcol Then
                     If Not fl Is Nothing Then
                         n = DB_MakeTable(db, Tables_Selcol, fl, keys)
-                        If n = 4002 Then
+                        If n = ERRCODE.DB_TBLEXISTS Then
                             fw_protokoll_write(Tables_Selcol & " vorhanden")
                         End If
                     End If
@@ -1505,7 +1505,7 @@ Public Class COMDBSchema
             tb = Nothing
             If Not fl Is Nothing Then
                 n = DB_MakeTable(db, Tables_Selcol, fl, keys)
-                If n = 4002 Then
+                If n = ERRCODE.DB_TBLEXISTS Then
                     fw_protokoll_write(Tables_Selcol & " vorhanden")
                 End If
             End If

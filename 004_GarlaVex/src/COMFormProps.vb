@@ -326,7 +326,7 @@ Partial Public Class COMFormProps
         FldVal(0).Name = W(2006) : FldVal(0).Value = Fmt : FldVal(0).Typ = "INTEGER"
         ' Any result other than 4000 means the connection failed, and the caller gets an empty
         ' format.
-        If DB_Open(1, conn) <> 4000 Then Return ""
+        If DB_Open(1, conn) <> ERR_SUCCESS Then Return ""
 
         dt = Table_Select(conn, TBL.FELDFORMATE, False, Nothing, FldVal, Nothing, Nothing)
         DB_Close(conn)

@@ -370,7 +370,7 @@ Public Class COMRessource
 
         Conn52 = Nothing
         ' Any result other than 4000 aborts with Nothing.
-        If DB_Open(0, Conn52) <> 4000 Then Return Nothing
+        If DB_Open(0, Conn52) <> ERR_SUCCESS Then Return Nothing
 
         Select Case MaskenTyp
             Case FORMULARTYP.FORMULAR, FORMULARTYP.ENDLOSFORMULAR
@@ -543,7 +543,7 @@ Public Class COMRessource
     Public Sub ReadConfig(ByVal RessCode As String, ByVal TryOnline As Boolean)
         '-- Codetabelle lesen und Felder aufbereiten
         Try
-            If DB_Open(1, Conn) = 4000 Then
+            If DB_Open(1, Conn) = ERR_SUCCESS Then
 
                 ' Code must be set before Read_Ressources, which filters on it.
                 ' Read_Ressources must also run before the other two, because they read the ID

@@ -486,7 +486,7 @@ Public Class COMRessource
 
         '"SPUR" ausfiltern und extra Funktion "Ressource_GetSpurEntries()"
 
-        'ALL_ENTRIES Wird als Sonderwert verwendet und mit "Ressource_GetFavoritesFld" in FormularCC.vb aufgefüllt (#22846)
+        'ALL_ENTRIES Wird als Sonderwert verwendet und mit "Ressource_GetFavoritesFld" in FormularCC.vb aufgefüllt
 
         If ((RessCode = "ALL_ENTRIES") Or (RessCode = "SPUR")) Then Exit Sub
 

@@ -249,18 +249,14 @@ Public Class COMDB
                 Case DB_SQLSERVER
                     If conn.LocalHost = True Then
                         cmdSQL = New SqlCommand(SQL, conn.connSQL)
-                        Dim coresql As Object
-                        coresql = cmdSQL.ExecuteScalar
-                        Return coresql
+                        Return cmdSQL.ExecuteScalar
                     Else
                         Dim Service_obj As de.sybelix.www.wsGetData = ws_Get()
                         Return Service_obj.WsExecuteScalar(conn.DBHandle, SQL, MsgStr)
                     End If
                 Case DB_ACCESS
-                    Dim coresql As Object
                     cmd = New OleDbCommand(SQL, conn.connAccess)
-                    coresql = cmd.ExecuteScalar
-                    Return coresql
+                    Return cmd.ExecuteScalar
             End Select
         Catch ex As Exception
             If ShowErrMsg Then CallErrHandler(Err, MsgStr)

@@ -1175,9 +1175,7 @@ Public Class COMImport
             Dim conn As New Type_Conn
 
             Using dbconn = DB_Open(conn, _connstr, _dbtyp, _ServerHandle, _DBHandle)
-                Dim dt As DataTable
-                dt = Table_Select(conn, _txtSQL)
-                Return dt
+                Return Table_Select(conn, _txtSQL)
 
             End Using
         Catch ex As Exception

@@ -835,9 +835,7 @@ Public Module ComCompliance
             sql = sql & " GROUP BY " & SqlSelect & " HAVING " & SqlWhere
         End If
 
-        Dim dt As DataTable
-        dt = Table_Select(conn, sql)
-        Return dt
+        Return Table_Select(conn, sql)
 
     End Function
 
@@ -1517,10 +1515,7 @@ Public Module ComCompliance
     End Sub
 
     Public Function Compliance_GetGuys(ByVal conn As Type_Conn, ByVal TblName As String) As DataTable
-        Dim dt As DataTable
-
-        dt = Table_Select(conn, "SELECT * FROM " & TblName)
-        Return dt
+        Return Table_Select(conn, "SELECT * FROM " & TblName)
     End Function
 
 

@@ -346,7 +346,7 @@ Public Class ComImportBFC
         ' search; the brackets are removed when the result is returned.
         If (CurrentVal.IndexOf("<" + CString(Value) + ">") < 0) Then
           If CurrentVal <> "" Then CurrentVal &= SepStr
-          CurrentVal &= CString("<" & CString(Value) & ">")
+          CurrentVal &= "<" & CString(Value) & ">"
         End If
     End Select
     Me.HashTable_AddOrChangeValue(ht, CurrentKey, CurrentVal)

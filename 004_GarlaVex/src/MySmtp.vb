@@ -160,11 +160,11 @@ Public Class MySmtp
             Dim str_DisplayName As String
 
             ' --- Connection and sending
-            client.Host = myarr(0).ToString
+            client.Host = myarr(0)
             client.Port = CInteger(myarr(1))
-            nc.UserName = myarr(2).ToString
-            nc.Password = myarr(3).ToString
-            str_DisplayName = myarr(4).ToString
+            nc.UserName = myarr(2)
+            nc.Password = myarr(3)
+            str_DisplayName = myarr(4)
 
             ' The SMTP user name is also the sender address, so it must parse as a mail address.
             ' Mail_Save records it as the sender.

@@ -1254,16 +1254,16 @@ Public Module ComCompliance
                                     ByVal Schwellenwert As Double) As String
         Dim FL() As Type_FldVal
         Dim RecMark As Type_DBStandardValues
-        Dim strAnzUebereinstimmungen As Integer
+        Dim SessionStatus As Integer
 
         ' Any hit marks the session COMPLIANCE_STATUS_ERR ("mit Treffern, ungeprüft"). No hits
         ' gives COMPLIANCE_STATUS_OK.
-        strAnzUebereinstimmungen = 0
-        If AnzTreffer > 0 Then strAnzUebereinstimmungen = COMPLIANCE_STATUS_ERR
+        SessionStatus = 0
+        If AnzTreffer > 0 Then SessionStatus = COMPLIANCE_STATUS_ERR
 
         FL = Nothing
         TypeFldVal_Set(FL, W(2006), Nothing, W(7000))
-        TypeFldVal_Set(FL, W(2082), strAnzUebereinstimmungen, W(7001))
+        TypeFldVal_Set(FL, W(2082), SessionStatus, W(7001))
         TypeFldVal_Set(FL, "Prüfart", CheckType, W(7001))
         TypeFldVal_Set(FL, "Prüflisten", PruefListen, W(7001))
         TypeFldVal_Set(FL, "Prüfbereich", PruefBereich, W(7001))

@@ -152,19 +152,19 @@ Public Class MySmtp
             ' CONNECTIONDATA has the form host;port;user;password;displayname. With fewer than
             ' five parts, the indexing below throws, and this happens outside the Try.
             Dim dataval As String = CString(tbl_Con.Rows(0)(W(FLD.CONNECTIONDATA)))
-            Dim myarr() As String
-            myarr = dataval.Split(";"c)
+            Dim connParts() As String
+            connParts = dataval.Split(";"c)
 
             Dim nc As New NetworkCredential
             Dim client As New SmtpClient
             Dim str_DisplayName As String
 
             ' --- Connection and sending
-            client.Host = myarr(0)
-            client.Port = CInteger(myarr(1))
-            nc.UserName = myarr(2)
-            nc.Password = myarr(3)
-            str_DisplayName = myarr(4)
+            client.Host = connParts(0)
+            client.Port = CInteger(connParts(1))
+            nc.UserName = connParts(2)
+            nc.Password = connParts(3)
+            str_DisplayName = connParts(4)
 
             ' The SMTP user name is also the sender address, so it must parse as a mail address.
             ' Mail_Save records it as the sender.

@@ -1258,7 +1258,7 @@ Public Module ComCompliance
 
         ' Any hit marks the session COMPLIANCE_STATUS_ERR ("mit Treffern, ungeprüft"). No hits
         ' gives COMPLIANCE_STATUS_OK.
-        SessionStatus = 0
+        SessionStatus = COMPLIANCE_STATUS_OK
         If AnzTreffer > 0 Then SessionStatus = COMPLIANCE_STATUS_ERR
 
         FL = Nothing

@@ -615,9 +615,9 @@ Public Class COMGraphic
 
         If TypeOf GraphicContent Is iTextSharp.text.pdf.PdfContentByte Then
             Pdf = True
-            ' A PdfContentByte cannot measure text, so the hidden TextBox's screen Graphics is
-            ' used for all measurements and line breaks.
-            g = Graphics.FromHwnd(IntPtr.Zero) ' SCHRAFF (the screen's: one of TextB's window, never disposed, outlives it and breaks GDI+ under X11)
+            ' A PdfContentByte cannot measure text, so the screen's Graphics is used for all
+            ' measurements and line breaks.
+            g = Graphics.FromHwnd(IntPtr.Zero) ' SCHRAFF (not TextB's: that one is never disposed, outlives the TextBox and breaks GDI+ under X11)
         Else
             g = GraphicContent
         End If

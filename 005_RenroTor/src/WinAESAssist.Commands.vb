@@ -49,7 +49,7 @@ Partial Public Class WinAESAssist
         MainIDRec.LocalHost = True
 
         If MainID = "" Then
-            MainID = CStr(ID_Init(CType(9001, COMModuleGlobals.IDS)))
+            MainID = CStr(ID_Init(COMModuleGlobals.IDS.AES))
         End If
         MainIDRec.IDRec = MainID
         ErrorsRead = False
@@ -60,7 +60,7 @@ Partial Public Class WinAESAssist
         ' An IDRec of -4012 is not kept: a fresh ID is drawn and EM is cleared, so the record goes
         ' to Data_SaveRecord as not being edited.
         If MainIDRec.IDRec = "-4012" Then
-            MainIDRec.IDRec = ID_Init(CType(9001, COMModuleGlobals.IDS))
+            MainIDRec.IDRec = ID_Init(COMModuleGlobals.IDS.AES)
             EM = False
         End If
 
@@ -69,7 +69,7 @@ Partial Public Class WinAESAssist
 
         ' Emptied before saving so that the error list holds only the errors of this save.
         f.List_Details.Tables("AMFehlerprotokoll").Rows.Clear()
-        dsAM = f.Data_SaveRecord(CType(4010, COMModuleGlobals.FKT), MainIDRec, 0, 1, EM, 0, ErrorsRead, FirstRec, Protokoll, errNumber, ErrNr, Nothing, Nothing, FldValConstellation, "", False, xConn, True)
+        dsAM = f.Data_SaveRecord(COMModuleGlobals.FKT.FORMULAR_SPEICHERN, MainIDRec, 0, 1, EM, 0, ErrorsRead, FirstRec, Protokoll, errNumber, ErrNr, Nothing, Nothing, FldValConstellation, "", False, xConn, True)
 
         ' Nothing means the save failed. Its protocol entries go into the error list, and ErrNr is
         ' shown.

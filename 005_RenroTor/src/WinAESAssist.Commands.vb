@@ -82,9 +82,9 @@ Partial Public Class WinAESAssist
         End If
 
         EditMode_New = CString(MainIDRec.IDRec)
-        ' The ID after the save is judged by its length alone. One shorter than yTopField stops
+        ' The ID after the save is judged by its length alone. One shorter than 30 characters stops
         ' here with the connection's error text, even though Data_SaveRecord returned a dataset.
-        If EditMode_New.Length < yTopField Then
+        If EditMode_New.Length < 30 Then
             Me.Cursor = Cursors.Default
             ShowMessage(xConn.ErrorMessage)
             Return False

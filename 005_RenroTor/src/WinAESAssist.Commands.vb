@@ -24,9 +24,9 @@ Partial Public Class WinAESAssist
         Dim dsAM As DataSet
         Dim Protokoll As List(Of COMModuleGlobals.Type_Error)
         Dim errNumber As Long
-        Dim OldFirma, ErrNr, EditMode_New As String
+        Dim OldFirma, ErrNr, SavedID As String
         Dim MainIDRec As Type_RecDefine
-        Dim EM, FirstRec, ErrorsRead, AuswertungOK As Boolean
+        Dim EditRecord, FirstRec, ErrorsRead, AuswertungOK As Boolean
         Dim FldValConstellation() As Type_FldVal = Nothing
 
         'Keine Arbeitsliste & User muss lizenziert sein
@@ -43,7 +43,7 @@ Partial Public Class WinAESAssist
         TypeFldVal_Set(FldValConstellation, "Firmennummer", GetValue("AM", 0, "Firmennummer"))
         TypeFldVal_Set(FldValConstellation, "Zollstatus", "--")
 
-        EM = (AMSearchMode = MODE.AM_EDIT) 'Editiertest
+        EditRecord = (AMSearchMode = MODE.AM_EDIT) 'Editiertest
 
         MainIDRec = New Type_RecDefine
         MainIDRec.LocalHost = True
@@ -57,11 +57,11 @@ Partial Public Class WinAESAssist
         Protokoll = New List(Of COMModuleGlobals.Type_Error)
         ErrNr = ""
         xConn = New Type_Conn
-        ' An IDRec of -4012 is not kept: a fresh ID is drawn and EM is cleared, so the record goes
+        ' An IDRec of -4012 is not kept: a fresh ID is drawn and EditRecord is cleared, so the record goes
         ' to Data_SaveRecord as not being edited.
         If MainIDRec.IDRec = "-4012" Then
             MainIDRec.IDRec = ID_Init(COMModuleGlobals.IDS.AES)
-            EM = False
+            EditRecord = False
         End If
 
         Field_RemoveFatalErrors()
@@ -69,7 +69,7 @@ Partial Public Class WinAESAssist
 
         ' Emptied before saving so that the error list holds only the errors of this save.
         f.List_Details.Tables("AMFehlerprotokoll").Rows.Clear()
-        dsAM = f.Data_SaveRecord(COMModuleGlobals.FKT.FORMULAR_SPEICHERN, MainIDRec, 0, 1, EM, 0, ErrorsRead, FirstRec, Protokoll, errNumber, ErrNr, Nothing, Nothing, FldValConstellation, "", False, xConn, True)
+        dsAM = f.Data_SaveRecord(COMModuleGlobals.FKT.FORMULAR_SPEICHERN, MainIDRec, 0, 1, EditRecord, 0, ErrorsRead, FirstRec, Protokoll, errNumber, ErrNr, Nothing, Nothing, FldValConstellation, "", False, xConn, True)
 
         ' Nothing means the save failed. Its protocol entries go into the error list, and ErrNr is
         ' shown.
@@ -81,10 +81,10 @@ Partial Public Class WinAESAssist
             Return False
         End If
 
-        EditMode_New = CString(MainIDRec.IDRec)
+        SavedID = CString(MainIDRec.IDRec)
         ' The ID after the save is judged by its length alone. One shorter than 30 characters stops
         ' here with the connection's error text, even though Data_SaveRecord returned a dataset.
-        If EditMode_New.Length < 30 Then
+        If SavedID.Length < 30 Then
             Me.Cursor = Cursors.Default
             ShowMessage(xConn.ErrorMessage)
             Return False
@@ -184,7 +184,7 @@ Partial Public Class WinAESAssist
             PathAusgelagert = PATH_DB & "\AES\Ausgelagert"
             Dir_Make(PathAusgelagert)
 
-            fileName = COMDataToServer.AES_GetPDFName(EditMode_New)
+            fileName = COMDataToServer.AES_GetPDFName(SavedID)
             dsAM.WriteXml(System.IO.Path.Combine(PathAusgelagert, fileName & ".XML"), XmlWriteMode.WriteSchema)
 
         End If

@@ -156,14 +156,14 @@ Partial Public Class WinAESAssist
                 lErr = 8029
                 Field_RemoveError(lErr)
                 If GesamtRohmasse < 1 Then
-                    Field_UpdateErrorProtokoll("AM", "Rohmasse", CStr(0), 1, 0, lErr.ToString, "")
+                    Field_UpdateErrorProtokoll("AM", "Rohmasse", "0", 1, 0, lErr.ToString, "")
                     res = False
                 End If
 
                 lErr = 8030
                 Field_RemoveError(lErr)
                 If GesamtEigenmasse < 1 Then
-                    Field_UpdateErrorProtokoll("AM", "Eigenmasse", CStr(0), 1, 0, lErr.ToString, "")
+                    Field_UpdateErrorProtokoll("AM", "Eigenmasse", "0", 1, 0, lErr.ToString, "")
                     res = False
                 End If
             End If
@@ -361,7 +361,7 @@ Partial Public Class WinAESAssist
         ' position.
         If Anzahl = 0 Then
             'G8033
-            Field_UpdateErrorProtokoll("AM", "Vorpapierart", CStr(0), PosNr, 0, lErr.ToString, "")
+            Field_UpdateErrorProtokoll("AM", "Vorpapierart", "0", PosNr, 0, lErr.ToString, "")
             Return False
         End If
 

@@ -43,7 +43,7 @@ Partial Public Class WinAESRGImportAssist
     Public Sub ListInvoices2(ByVal Path As String)
 
         Dim Backcolor As Color = color.LightGray
-        Dim KNrPreview As String = ""
+        Dim KNrPrevious As String = ""
         Dim KNr As String = ""
 
         Dim ds As New DataSet
@@ -76,13 +76,13 @@ Partial Public Class WinAESRGImportAssist
             KNr = CString(dtInvoice.Rows(i).Item("Kundennummer"))
             ' The colour flips only when the customer changes, so one customer's invoices share a
             ' shade. The first row turns White unless its Kundennummer is empty.
-            If KNr <> KNrPreview Then
+            If KNr <> KNrPrevious Then
                 If Backcolor = color.White Then Backcolor = color.LightGray Else Backcolor = color.White
             End If
             ' This shading relies on the rows being sorted by Kundennummer. It also assumes grid
             ' row i is table row i, which breaks if the grid is re-sorted before this loop.
             dgvInvoices.Rows(i).DefaultCellStyle.BackColor = Backcolor
-            KNrPreview = KNr
+            KNrPrevious = KNr
 
         Next
 
@@ -104,7 +104,7 @@ Partial Public Class WinAESRGImportAssist
 
         Dim Backcolor As Color = color.LightGray
         Dim KNr As String = ""
-        Dim KNrPreview As String = ""
+        Dim KNrPrevious As String = ""
         Dim i As Integer
 
         If File_Exists("Invoices.XML") Then
@@ -142,11 +142,11 @@ Partial Public Class WinAESRGImportAssist
         For i = 0 To dtInvoice.Rows.Count - 1
 
             KNr = CString(dtInvoice.Rows(i).Item("Kundennummer"))
-            If KNr <> KNrPreview Then
+            If KNr <> KNrPrevious Then
                 If Backcolor = color.White Then Backcolor = color.LightGray Else Backcolor = color.White
             End If
             dgvInvoices.Rows(i).DefaultCellStyle.BackColor = Backcolor
-            KNrPreview = KNr
+            KNrPrevious = KNr
 
         Next
 

@@ -160,16 +160,16 @@ Partial Public Class WinAESRGImportAssist
     ''' </summary>
     Public Function CountErr() As Integer
 
-        Dim b, spalte As Integer
+        Dim zeile, spalte As Integer
         Dim s As DataGridViewCellStyle
 
         CountErr = 0
 
-        For b = 0 To dgvInvoicePos.Rows.Count - 1
+        For zeile = 0 To dgvInvoicePos.Rows.Count - 1
 
-            For spalte = 0 To dgvInvoicePos.Rows(b).Cells.Count - 1
+            For spalte = 0 To dgvInvoicePos.Rows(zeile).Cells.Count - 1
 
-                s = dgvInvoicePos.Rows(b).Cells(spalte).Style
+                s = dgvInvoicePos.Rows(zeile).Cells(spalte).Style
                 If s.BackColor = color.Yellow Then CountErr += 1
 
             Next

@@ -58,7 +58,7 @@ Partial Public Class WinAESList
                     Dim tblAMFile As ArrayList = Nothing
 
                     'Aus C3 Vorlage geeignete Daten übernehmen
-                    ATLAS.AES_DocumentsFromAM(vorgid, DocArt, CString(ExtractItem(11, IDs.Item(i).ToString, ";", True)), CString(ExtractItem(12, IDs.Item(i).ToString, ";", True)), "", True, _Container, tblAMFile, Nothing, Nothing, Progress)
+                    ATLAS.AES_DocumentsFromAM(vorgid, DocArt, ExtractItem(11, IDs.Item(i).ToString, ";", True), ExtractItem(12, IDs.Item(i).ToString, ";", True), "", True, _Container, tblAMFile, Nothing, Nothing, Progress)
                 Next
 
             Case 2 + 3500 : AM_Kopieren()

@@ -31,10 +31,10 @@ Partial Public Class WinAESList
 
                 SetAESLists(AMArt, Nothing)
             Case 0 + 3500, 7 + 3500, 21 + 3500 To 24 + 3500
-                Dim dgv As DataGridViewRow
+                Dim Row As DataGridViewRow
                 If dgvActive().SelectedRows.Count = 1 Then
-                    dgv = dgvActive().SelectedRows(0)
-                    ATLAS.AES_PDFAnfordern(glb_AMTblName, FktID, _Container, CString(dgv.Cells(W(2006)).Value), CString(dgv.Cells("Bezugsnummer").Value), CString(dgv.Cells("EmpfaengerName").Value), CString(dgv.Cells("MRN").Value), True, True)
+                    Row = dgvActive().SelectedRows(0)
+                    ATLAS.AES_PDFAnfordern(glb_AMTblName, FktID, _Container, CString(Row.Cells(W(2006)).Value), CString(Row.Cells("Bezugsnummer").Value), CString(Row.Cells("EmpfaengerName").Value), CString(Row.Cells("MRN").Value), True, True)
                 End If
             Case 11 + 3500 : ResetFilter()
             Case 55 + 3500 'Es werden alle Rechnungssendungen zusammengefasst.

@@ -57,7 +57,6 @@ Partial Public Module ATLAS
 
     Public Function MakeNumberStringFromLong(ByVal s As Long, ByVal Stellen As Integer) As String
         Dim Val As Double
-        Dim Res As String
         Dim i As Integer
 
         Val = CDouble(s)
@@ -67,8 +66,7 @@ Partial Public Module ATLAS
             Val /= 10
         Next i
 
-        Res = Double_FormatString(Val, Stellen)
-        Return Res
+        Return Double_FormatString(Val, Stellen)
 
     End Function
 

@@ -157,13 +157,9 @@ Partial Public Class SYRIROKundensuche
         Dim conn As Type_Conn
 
         Using DB_Open(0, False, conn)
-            Dim dt As DataTable
-
             ' Only companies activated with the fixed PartnerAES and a five-digit CustomerAES are
             ' returned.
-            dt = Table_Select(conn, "SELECT * FROM ASP_Firmen WHERE PartnerAES = '102501' AND CustomerAES LIKE '[0-9][0-9][0-9][0-9][0-9]'")
-
-            Return dt
+            Return Table_Select(conn, "SELECT * FROM ASP_Firmen WHERE PartnerAES = '102501' AND CustomerAES LIKE '[0-9][0-9][0-9][0-9][0-9]'")
         End Using
     End Function
 

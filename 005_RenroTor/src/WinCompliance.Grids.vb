@@ -213,7 +213,6 @@ Partial Public Class WinCompliance
         ' ID=Hashcode
         Dim conn As Type_Conn
         Dim dts As DataTable
-        Dim x As Integer
         Dim y As Integer
         Dim yneu As Integer
         Dim ymore As Integer
@@ -281,10 +280,9 @@ Partial Public Class WinCompliance
 
             Dim InsertUpdate2() As Type_FldVal = Nothing
             Call TypeFldVal_Set(InsertUpdate2, W(2078), CString(obj))
-            Dim WhereClause3 As String = "Compliance_ChecklistHits"
 
             ' digo berechung nachzählen
-            dts = Table_Select(conn, WhereClause3, False, Nothing, InsertUpdate2, Nothing, Nothing)
+            dts = Table_Select(conn, "Compliance_ChecklistHits", False, Nothing, InsertUpdate2, Nothing, Nothing)
             y = dts.Rows.Count
             ykeine = 0
             ymore = 0
@@ -307,15 +305,12 @@ Partial Public Class WinCompliance
             ' gives 3, otherwise 2. Example: codes {2,3,2} give 3 and codes {3,1} give 1. With no
             ' sibling rows the result is 2, and the count in ymore never changes it.
             If ykeine > 0 Then
-                x = 1
-                Return x
+                Return 1
             End If
             If yneu > 0 Then
-                x = 3
-                Return x
+                Return 3
             End If
-            x = 2
-            Return x
+            Return 2
         End Using
 
     End Function

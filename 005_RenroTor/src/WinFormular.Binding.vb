@@ -212,15 +212,11 @@ Partial Public Class WinFormular
         If (c Is Nothing) Then Return Nothing
 
         If (TypeOf c Is TextBox) Then
-            Dim box As TextBox = DirectCast(c, TextBox)
-            Dim Attribut As DataRow = box.Tag
-            Return Attribut
+            Return DirectCast(c, TextBox).Tag
         End If
 
         ' Anything that is not a TextBox is cast as a Label, so other control types throw.
-        Dim l As Label = DirectCast(c, Label)
-        Dim Attribut2 As DataRow = l.Tag
-        Return Attribut2
+        Return DirectCast(c, Label).Tag
     End Function
 
     Private Sub Form_SetControlAttr(ByVal Ctr As Control, ByRef Status As RECSTAT)

@@ -584,10 +584,7 @@ Partial Public Class WinFormular
 
 
     Private Function rtb_Find(ByVal FieldName As String) As Control
-        Dim aDummy As Control
-
         On Error GoTo L0
-        aDummy = Nothing
         ' "[Name]" becomes "Name". A name starting with "*", an empty name or a control that
         ' cannot be found returns Nothing through the error handler.
         If FieldName.StartsWith("[") Then FieldName = FieldName.Substring(1, (Len(FieldName) - 1))
@@ -596,7 +593,7 @@ Partial Public Class WinFormular
         If FieldName.Substring(0, 1) <> "*" Then
             Return Me.Controls.Find(FieldName, True)(0)
         Else
-            Return aDummy
+            Return Nothing
         End If
 L0:
         Return Nothing

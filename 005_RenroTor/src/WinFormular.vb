@@ -571,7 +571,7 @@ DoNotListenForThisField:
 
         Dim C As New WINFormCalendar
 
-        Value = CStr(C.GetDate("DATETIME", tx1, ty1, WertA, FormatA))
+        Value = C.GetDate("DATETIME", tx1, ty1, WertA, FormatA)
 
         ' Other field types keep only values that parse as dates, and anything else becomes empty.
         ' "D" fields keep the returned string as it is.

@@ -239,10 +239,10 @@ Partial Public Class WinCompliance
             TableName = ""
             Bemerkung = ""
             Select Case Status
-                Case 2
+                Case COMPLIANCE_STATUS_CHECKED_OK
                     TableName = "Compliance_GoodGuys"
                     Bemerkung = "Datensatz in Goodguy-Liste speichern, Bemerkung dazu :"
-                Case 3
+                Case COMPLIANCE_STATUS_CHECKED_NOTOK
                     TableName = "Compliance_BadGuys"
                     Bemerkung = "Datensatz in Badguy-Liste speichern, Bemerkung dazu :"
             End Select

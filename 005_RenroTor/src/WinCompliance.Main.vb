@@ -53,7 +53,7 @@ Partial Public Class WinCompliance
             TypeFldVal_Set(v, "Prüfer", Pruefer)
             TypeFldVal_Set(v, "Prüfdatum", Pruefdatum, W(7006))
             Table_RecUpdate(conn, "Compliance_ChecklistHits", v, wh)
-            Dim Liste As String = If(Status = 2, "Compliance_GoodGuys", If(Status = 3, "Compliance_BadGuys", ""))
+            Dim Liste As String = If(Status = COMPLIANCE_STATUS_CHECKED_OK, "Compliance_GoodGuys", If(Status = COMPLIANCE_STATUS_CHECKED_NOTOK, "Compliance_BadGuys", ""))
             If IsUpdate AndAlso Liste <> "" Then
                 Dim p() As Type_FldVal = Nothing
                 For Each nv() As String In New String()() {New String() {"Referenznummer", Nummer}, New String() {"Name", Name}, New String() {"Strasse", Strasse}, New String() {"Ort", Ort},

@@ -389,18 +389,18 @@ Partial Public Module ATLAS
         Dim tb As New TextBox
         Dim MaxCharsPerLine As Integer
         Dim lines() As String
-        Dim tailings As String
+        Dim Fuellzeile As String
         Dim nlines As Integer
         Dim lines_to_add As Integer
-        Dim sjumps As Integer
-        Dim Start As Int32
-        Dim LastCharToDo As Int32
+        Dim i As Integer
+        Dim Zeichen As Int32
+        Dim Zeilen As Int32
 
         a = Nothing
 
         f.Zoom = 1
         ''get field attributes
-        f.Field_FindAttributes(feldname, LastCharToDo, Start, W, H, a)
+        f.Field_FindAttributes(feldname, Zeilen, Zeichen, W, H, a)
         lines = Nothing
 
         tb.SetBounds(0, 0, CInt(W), CInt(H))
@@ -415,13 +415,13 @@ Partial Public Module ATLAS
         GarlaVex.COMModuleGlobals.TextBox_GetLines(tb, 0, 0, lines)
         ''get number of lines
         nlines = lines.Length
-        lines_to_add = LastCharToDo - nlines
-        tailings = StrDup(MaxCharsPerLine, "X")
-        ' The loop bound is inclusive, so LastCharToDo - nlines + 1 filler lines are added, e.g. 4
-        ' for LastCharToDo 5 and 2 text lines; none when the text already has more lines.
-        For sjumps = 0 To lines_to_add
-            derText &= tailings & vbCrLf
-        Next sjumps
+        lines_to_add = Zeilen - nlines
+        Fuellzeile = StrDup(MaxCharsPerLine, "X")
+        ' The loop bound is inclusive, so Zeilen - nlines + 1 filler lines are added, e.g. 4
+        ' for Zeilen 5 and 2 text lines; none when the text already has more lines.
+        For i = 0 To lines_to_add
+            derText &= Fuellzeile & vbCrLf
+        Next i
         Dim tbFont As System.Drawing.Font = tb.Font
         tb.Dispose()
         tbFont.Dispose()

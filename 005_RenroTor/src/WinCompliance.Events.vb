@@ -394,10 +394,10 @@ Partial Public Class WinCompliance
 
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
 
-        Dim CLIDummy As Type_Conn
-        Dim UDummy As System.Data.DataTable
-        Dim CLIDummy1 As Type_Conn
-        Dim UDummy1 As System.Data.DataTable
+        Dim connGoodGuys As Type_Conn
+        Dim dtGoodGuys As System.Data.DataTable
+        Dim connBadGuys As Type_Conn
+        Dim dtBadGuys As System.Data.DataTable
 
         'Listenprüfung ausgewählt?
         If Me.TabControl1.SelectedTab Is TabPageListenpruefung Then
@@ -422,13 +422,13 @@ Partial Public Class WinCompliance
         'GoodGuys Liste angezeigt?
         If Me.TabControl1.SelectedTab Is TabPageGoodGuys Then
 
-            Using conn As DbConnection = DB_Open(DBHandleDATA, LocalHostDATA, CLIDummy)
+            Using conn As DbConnection = DB_Open(DBHandleDATA, LocalHostDATA, connGoodGuys)
                 dgvGoodGuys.AutoGenerateColumns = False ' False, weil die Columns sonst doppelt aufpoppen
                 ' The query runs inside the Using block, while the connection opened by DB_Open is
                 ' still open.
-                UDummy = Compliance_GetGuys(CLIDummy, "Compliance_GoodGuys")
+                dtGoodGuys = Compliance_GetGuys(connGoodGuys, "Compliance_GoodGuys")
                 dgv_Config(dgvGoodGuys, Nothing, Nothing, True, False)
-                dgvGoodGuys.DataSource = UDummy
+                dgvGoodGuys.DataSource = dtGoodGuys
             End Using
 
         End If
@@ -436,11 +436,11 @@ Partial Public Class WinCompliance
         'BadGuys Liste angezeigt?
         If Me.TabControl1.SelectedTab Is TabPageBadGuys Then
 
-            Using conn As DbConnection = DB_Open(DBHandleDATA, LocalHostDATA, CLIDummy1)
+            Using conn As DbConnection = DB_Open(DBHandleDATA, LocalHostDATA, connBadGuys)
                 dgvBadGuys.AutoGenerateColumns = False ' False, weil die Columns sonst doppelt aufpoppen
-                UDummy1 = Compliance_GetGuys(CLIDummy1, "Compliance_BadGuys")
+                dtBadGuys = Compliance_GetGuys(connBadGuys, "Compliance_BadGuys")
                 dgv_Config(dgvBadGuys, Nothing, Nothing, True, False)
-                dgvBadGuys.DataSource = UDummy1
+                dgvBadGuys.DataSource = dtBadGuys
             End Using
 
         End If
@@ -460,8 +460,8 @@ Partial Public Class WinCompliance
             Timer1.Start()
             TimerCounter = -1
 
-            Dim CLIDummy2 As Type_Conn
-            Using conn2 As DbConnection = DB_Open(DBHandleDATA, LocalHostDATA, CLIDummy2)
+            Dim connLists As Type_Conn
+            Using conn2 As DbConnection = DB_Open(DBHandleDATA, LocalHostDATA, connLists)
                 ' The four tables are loaded only while FirstFilterSet is false. Otherwise the
                 ' existing dtSessionList is used as it is.
                 If Not FirstFilterSet Then
@@ -469,9 +469,9 @@ Partial Public Class WinCompliance
                     Filter()
                     f.List_Details = New System.Data.DataSet
                     f.List_Details.Tables.Add(dtSessionList)
-                    f.List_Details.Tables.Add(Table_Select(CLIDummy2, "SELECT * FROM Compliance_CheckListHits"))
-                    f.List_Details.Tables.Add(Table_Select(CLIDummy2, "SELECT * FROM Compliance_CheckListHitsFindsName"))
-                    f.List_Details.Tables.Add(Table_Select(CLIDummy2, "SELECT * FROM Compliance_CheckListHitsFindsAddress"))
+                    f.List_Details.Tables.Add(Table_Select(connLists, "SELECT * FROM Compliance_CheckListHits"))
+                    f.List_Details.Tables.Add(Table_Select(connLists, "SELECT * FROM Compliance_CheckListHitsFindsName"))
+                    f.List_Details.Tables.Add(Table_Select(connLists, "SELECT * FROM Compliance_CheckListHitsFindsAddress"))
 
                     ' Names are assigned by position, so the order of the four Tables.Add calls
                     ' above must not change.

@@ -90,15 +90,15 @@ Partial Public Class WinCompliance
     ''' label stay identical.
     ''' </summary>
     Private Function AddOptNode(ByRef Nodes As TreeNodeCollection, ByVal Thema As String, ByVal ImageIdx As Integer) As TreeNode
-        Dim naN As TreeNode
+        Dim Node As TreeNode
 
-        naN = New TreeNode
-        naN.Name = Thema
-        naN.Text = Thema
-        naN.ImageIndex = ImageIdx
-        naN.ForeColor = Color.Black
-        Nodes.Add(naN)
-        Return naN
+        Node = New TreeNode
+        Node.Name = Thema
+        Node.Text = Thema
+        Node.ImageIndex = ImageIdx
+        Node.ForeColor = Color.Black
+        Nodes.Add(Node)
+        Return Node
     End Function
 
     ''' <summary>
@@ -159,19 +159,19 @@ Partial Public Class WinCompliance
     ''' </summary>
     Private Sub MakeOptionTreeView()
         Dim Themen() As String
-        Dim iligrp() As Integer
-        Dim naN As TreeNode
+        Dim ThemenImageIdx() As Integer
+        Dim RootNode As TreeNode
         Dim i As Integer
 
         ReDim Themen(2)
-        ReDim iligrp(3)
+        ReDim ThemenImageIdx(3)
         Themen(0) = "Sanktionslisten"
         Themen(1) = "Suchbereich"
         Themen(2) = "Ausschlusswörter"
-        iligrp(0) = 178
-        iligrp(1) = 371
-        iligrp(2) = 109
-        iligrp(3) = 27
+        ThemenImageIdx(0) = 178
+        ThemenImageIdx(1) = 371
+        ThemenImageIdx(2) = 109
+        ThemenImageIdx(3) = 27
 
         ' The tree stays hidden while it is rebuilt and is shown and expanded once all nodes
         ' exist.
@@ -182,16 +182,16 @@ Partial Public Class WinCompliance
         TreeView1.SelectedImageIndex = 382
         TreeView1.TabStop = False
 
-        naN = New TreeNode
-        naN.Name = "Einstellungen für"
-        naN.Text = "Einstellungen für"
-        naN.ForeColor = Color.Black
-        naN.ImageIndex = 560
-        TreeView1.Nodes.Add(naN)
+        RootNode = New TreeNode
+        RootNode.Name = "Einstellungen für"
+        RootNode.Text = "Einstellungen für"
+        RootNode.ForeColor = Color.Black
+        RootNode.ImageIndex = 560
+        TreeView1.Nodes.Add(RootNode)
 
         ' The loop runs over Themen, so only as many image indices are used as there are topics.
         For i = 0 To Themen.Length - 1
-            AddOptNode(naN.Nodes, Themen(i), iligrp(i))
+            AddOptNode(RootNode.Nodes, Themen(i), ThemenImageIdx(i))
         Next
 
         TreeView1.Visible = True
@@ -278,11 +278,11 @@ Partial Public Class WinCompliance
             Dim obj As Object
             obj = Table_GetFieldValue(conn, "Compliance_ChecklistHits", WhereClause4, W(2078))
 
-            Dim InsertUpdate2() As Type_FldVal = Nothing
-            Call TypeFldVal_Set(InsertUpdate2, W(2078), CString(obj))
+            Dim WhereIDMain() As Type_FldVal = Nothing
+            Call TypeFldVal_Set(WhereIDMain, W(2078), CString(obj))
 
             ' digo berechung nachzählen
-            dts = Table_Select(conn, "Compliance_ChecklistHits", False, Nothing, InsertUpdate2, Nothing, Nothing)
+            dts = Table_Select(conn, "Compliance_ChecklistHits", False, Nothing, WhereIDMain, Nothing, Nothing)
             y = dts.Rows.Count
             ykeine = 0
             ymore = 0

@@ -64,7 +64,7 @@ Partial Public Class SYRIROKundensuche
         Dim conn As New Type_Conn
         Dim dt As DataTable
         Dim lizversionm() As String
-        Dim vieww As String
+        Dim Hauptversion As String
 
         ' combobox hinzufügen
         Using DB_Open(0, False, conn)
@@ -118,8 +118,8 @@ Partial Public Class SYRIROKundensuche
                 For i = 0 To dt.Rows.Count - 1
                     ' Only the first character of Version counts. For example, "7.1" gives 7 and
                     ' the licence is kept, while "5.9" gives 5 and it is skipped.
-                    vieww = CInteger(CString(dt.Rows(i)("Version")).Substring(0, 1))
-                    If vieww >= 6 Then
+                    Hauptversion = CInteger(CString(dt.Rows(i)("Version")).Substring(0, 1))
+                    If Hauptversion >= 6 Then
                         ii = ii + 1
                         ' The array grows by one slot for each qualifying licence, and the
                         ' existing numbers are kept.
@@ -358,7 +358,7 @@ Partial Public Class SYRIROKundensuche
     ' Sucht Firma(n) nach der Lizenznummer
     Private Sub SucheFirmaNachLizenznr(ByVal LizNr As String)
         Dim dt As DataTable
-        Dim FirmenNrr As String
+        Dim FirmenNr As String
         Dim i As Integer
 
         If dtlizenzen_alle Is Nothing Then
@@ -375,10 +375,10 @@ Partial Public Class SYRIROKundensuche
         ' !! bei fehler wird keine meldung ausgegeben
 
         If dt.Rows.Count = 1 Then
-            FirmenNrr = CString(dt.Rows(0)("Firmennummer"))
+            FirmenNr = CString(dt.Rows(0)("Firmennummer"))
             ' Only five-character company numbers are taken over into the form.
-            If FirmenNrr.Length = 5 Then
-                txtFirmenNummer.Text = FirmenNrr
+            If FirmenNr.Length = 5 Then
+                txtFirmenNummer.Text = FirmenNr
                 txtLizenzNr.Text = CString(dt.Rows(0)("Lizenznummer"))
 
                 'Firma markieren

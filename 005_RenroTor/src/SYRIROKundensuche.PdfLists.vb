@@ -190,13 +190,13 @@ Partial Public Class SYRIROKundensuche
 #Region "PDF: Allgemeine Userliste"
     Private Sub pdfATLASUserListe()
         Dim conn As Type_Conn, dtAES As DataTable, Sql As String
-        Dim i As Integer, j As Integer, anwender As Object
+        Dim i As Integer, j As Integer, PdfDatei As Object
         Dim Seite As Integer
         Dim Schriftgroesse As Single, strSchriftart As String, Kopfzeille As Boolean
         Dim Kopfdicke As Double, yPosKopf As Double, PdfObjects As List(Of Type_PDFObj)
         Dim yPos As Double, XDim As Double, BrabevexPrint As BrabevexPrintDocument
         Dim Kopfposition As Double, ListFile1 As String, dblDesignHeight As Double
-        Dim strOrtVW As String, PdfDuff As String
+        Dim strOrtVW As String, Trennlinie As String
 
         conn = New Type_Conn
         Using DB_Open(0, False, conn)
@@ -212,14 +212,14 @@ Partial Public Class SYRIROKundensuche
                 ' Zielverzeichnis erstellen:
                 Dir_Make(PATH_DB & "\AES\Userlisten")
 
-                anwender = FileName_Auto(Now, "PDF")
-                ListFile1 = PATH_DB & "\" & "AES\Userlisten\" & anwender
+                PdfDatei = FileName_Auto(Now, "PDF")
+                ListFile1 = PATH_DB & "\" & "AES\Userlisten\" & PdfDatei
 
                 Kopfposition = 15 : yPosKopf = 15 : dblDesignHeight = 270 : XDim = 3.5 : Kopfdicke = 180
 
                 PdfObjects = New List(Of Type_PDFObj)
                 yPos = yPosKopf
-                PdfDuff = "___________________________________________________________________________"
+                Trennlinie = "___________________________________________________________________________"
 
                 ' Liste ausgeben:
                 Kopfzeille = True
@@ -245,7 +245,7 @@ Partial Public Class SYRIROKundensuche
                 BrabevexPrint = New BrabevexPrintDocument(PdfObjects, 217, 308.7, True, ListFile1)
 
                 ' The PDF is opened by folder and file name relative to PATH_DB.
-                WinFunctions.OEM_ShowPDF("AES\Userlisten", CStr(anwender), _Container, "Userliste-ATLAS (PDF)", "", False, "Protokoll", "", "", "", "")
+                WinFunctions.OEM_ShowPDF("AES\Userlisten", CStr(PdfDatei), _Container, "Userliste-ATLAS (PDF)", "", False, "Protokoll", "", "", "", "")
             End If
         End Using
     End Sub
@@ -255,13 +255,13 @@ Partial Public Class SYRIROKundensuche
     ''' <summary>Offene ATLAS-User finden und Aktivierungsliste erstellen</summary>
     Private Sub pdfAktivierungsListe(ByVal Modus As Integer)
         Dim conn As Type_Conn, dtUser As DataTable, dtKunden As DataTable, Sql As String
-        Dim i As Integer, j As Integer, anwender As Object
+        Dim i As Integer, j As Integer, PdfDatei As Object
         Dim Seite As Integer
         Dim Schriftgroesse As Single, strSchriftart As String, Kopfzeille As Boolean
         Dim Kopfdicke As Double, yPosKopf As Double, PdfObjects As List(Of Type_PDFObj)
         Dim yPos As Double, XDim As Double, BrabevexPrint As BrabevexPrintDocument
         Dim Kopfposition As Double, ListFile1 As String, dblDesignHeight As Double
-        Dim PdfDuff As String, FirmenName As String
+        Dim Trennlinie As String, FirmenName As String
         Dim Strasse As String, Ort As String, PLZ As String, RowsKunden() As DataRow
         Dim AuferneuteAktivierung As Boolean, strFirmennummer As String
         Dim dtFirma As DataTable
@@ -289,14 +289,14 @@ Partial Public Class SYRIROKundensuche
             ' Zielverzeichnis erstellen:
             Dir_Make(PATH_DB & "\AES\Aktivierung")
 
-            anwender = FileName_Auto(Now, "PDF")
-            ListFile1 = PATH_DB & "\" & "AES\Aktivierung\" & anwender
+            PdfDatei = FileName_Auto(Now, "PDF")
+            ListFile1 = PATH_DB & "\" & "AES\Aktivierung\" & PdfDatei
 
             Kopfposition = 15 : yPosKopf = 15 : dblDesignHeight = 270 : XDim = 3.5 : Kopfdicke = 180
 
             PdfObjects = New List(Of Type_PDFObj)
             yPos = yPosKopf
-            PdfDuff = "___________________________________________________________________________"
+            Trennlinie = "___________________________________________________________________________"
 
             ' Liste ausgeben:
             Kopfzeille = True
@@ -349,11 +349,11 @@ Partial Public Class SYRIROKundensuche
                             pdfImportItemText(PdfObjects, Kopfposition + 1, yPos, CString(dtUser.Rows(j)("EMail")).Trim, strSchriftart, Schriftgroesse, 0, True)
 
                             ' Trennzeile:
-                            pdfImportItemText(PdfObjects, Kopfposition + 1, yPos, PdfDuff, strSchriftart, Schriftgroesse, 0, True)
+                            pdfImportItemText(PdfObjects, Kopfposition + 1, yPos, Trennlinie, strSchriftart, Schriftgroesse, 0, True)
                             pdfAddYPos(yPos, XDim, yPosKopf, dblDesignHeight, XDim, PdfObjects, Nothing)
 
                             pdfImportItemText(PdfObjects, Kopfposition + 1, yPos, "Zollnummer: " & CString(dtUser.Rows(j)("Zollnummer")).Trim, strSchriftart, Schriftgroesse, 0, True)
-                            pdfImportItemText(PdfObjects, Kopfposition + 1, yPos, PdfDuff, strSchriftart, Schriftgroesse, 0, True)
+                            pdfImportItemText(PdfObjects, Kopfposition + 1, yPos, Trennlinie, strSchriftart, Schriftgroesse, 0, True)
 
                             ' The double gap separates one company block from the next.
                             pdfAddYPos(yPos, 2 * XDim, yPosKopf, dblDesignHeight, XDim, PdfObjects, Nothing)
@@ -370,7 +370,7 @@ Partial Public Class SYRIROKundensuche
             ' PDF:
             BrabevexPrint = New BrabevexPrintDocument(PdfObjects, 217, 308.7, True, ListFile1)
 
-            WinFunctions.OEM_ShowPDF("AES\Aktivierung", CStr(anwender), _Container, "Aktivierungsliste (PDF)", "", False, "Protokoll", "", "", "", "")
+            WinFunctions.OEM_ShowPDF("AES\Aktivierung", CStr(PdfDatei), _Container, "Aktivierungsliste (PDF)", "", False, "Protokoll", "", "", "", "")
             ' Sending to the provider is offered only for modes 0 and 1.
             If Modus = 0 Or Modus = 1 Then
                 If GetYesNoStorno("Bitte wählen Sie eine Option", "Aktivierungsliste zum Provider senden ?") = vbYes Then

@@ -233,7 +233,7 @@ Partial Public Class WinFormular
             Dim val As String = CString(Vals(idx)).Trim
 
             Dim j As Integer = 0
-            Dim exf As Boolean = False
+            Dim Fertig As Boolean = False
             ' Replacement runs only for merged lines (Verdichtung > 1) or a blank target. A single
             ' unmerged line keeps its own value.
             If Verdichtung > 1 Or val = "" Then
@@ -245,9 +245,9 @@ Partial Public Class WinFormular
                     ' Stops at the first non-blank result or after the last formula, whose result
                     ' is kept even if blank. Each entry needs at least one formula after "^".
                     If CString(Vals(idx)).Trim <> "" Or j = fieldName1.Length - 1 Then
-                        exf = True
+                        Fertig = True
                     End If
-                Loop Until exf
+                Loop Until Fertig
             End If
         Next
 

@@ -514,13 +514,13 @@ Partial Public Class WinFormular
         If dgv_HasName(dgv, NAME_SEARCH_ERROR) Then Return
         If dgv.IsCurrentCellInEditMode Then dgv.CurrentCell.Value = dgv.CurrentCell.ParseFormattedValue(dgv.CurrentCell.EditedFormattedValue, dgv.CurrentCell.InheritedStyle, Nothing, Nothing) ' Mono raises CellValidated before it commits the edit
 
-        Dim zustemp As Boolean = F.ZuSpeichern
+        Dim ZuSpeichernVorher As Boolean = F.ZuSpeichern
         ' The dirty flag is recomputed only after a key press or a grid click. The menus are
         ' refreshed only when the flag actually changed.
         If _KeyPressed Or GridClicked Then
             F.ZuSpeichern = DataSet_Changed()
         End If
-        If (zustemp <> F.ZuSpeichern) Then
+        If (ZuSpeichernVorher <> F.ZuSpeichern) Then
             ControlMenuItemsStatus()
             ControlMenuUndoRedo()
         End If

@@ -1196,21 +1196,21 @@ Public Class SYRIROPartnerTool
         c20i.Visible = True
         dgvToDo.Columns.Add(c20i)
 
-        ' cStatusTodo is added to dgvLizenzen. The order Status, LizenzNr, Datum, Gesperrt,
+        ' cStatusLizenz is added to dgvLizenzen. The order Status, LizenzNr, Datum, Gesperrt,
         ' Lizenzmodule makes Lizenzmodule column index 4, which dgvLizenzen_CellValidated relies
         ' on.
-        Dim cStatusTodo As New DataGridViewComboBoxColumn
-        cStatusTodo.Items.Add("unverändert")
-        cStatusTodo.Items.Add("sperren")
-        cStatusTodo.Items.Add("ändern")
-        cStatusTodo.Items.Add("hinzufügen")
+        Dim cStatusLizenz As New DataGridViewComboBoxColumn
+        cStatusLizenz.Items.Add("unverändert")
+        cStatusLizenz.Items.Add("sperren")
+        cStatusLizenz.Items.Add("ändern")
+        cStatusLizenz.Items.Add("hinzufügen")
 
-        cStatusTodo.Name = "Status"
-        cStatusTodo.FlatStyle = FlatStyle.Flat
-        cStatusTodo.DataPropertyName = "Status"
-        cStatusTodo.ReadOnly = True
-        cStatusTodo.Frozen = True
-        dgvLizenzen.Columns.Add(cStatusTodo)
+        cStatusLizenz.Name = "Status"
+        cStatusLizenz.FlatStyle = FlatStyle.Flat
+        cStatusLizenz.DataPropertyName = "Status"
+        cStatusLizenz.ReadOnly = True
+        cStatusLizenz.Frozen = True
+        dgvLizenzen.Columns.Add(cStatusLizenz)
 
         c2 = New DataGridViewTextBoxColumn
         c2.Name = "LizenzNr"

@@ -454,11 +454,11 @@ Public Class WinWarenKatalog
                 End If
 
                 nd1.Name = CString(dt.Rows(i).Item("Code"))
-                Dim srprache As String = ""
+                Dim KapitelPraefix As String = ""
                 ' The "[Kapitel] " prefix in the node text is parsed back by FilterWBez and
                 ' GetKapitelTexte, so the bracket format must stay.
-                If ki <> "" Then srprache = srprache & "[" & ki & "] "
-                nd1.Text = srprache & CString(dt.Rows(i).Item(opt.Sprache))
+                If ki <> "" Then KapitelPraefix = KapitelPraefix & "[" & ki & "] "
+                nd1.Text = KapitelPraefix & CString(dt.Rows(i).Item(opt.Sprache))
                 ' The Tag has the form "level;Kapitel;previous Kapitel". The previous Kapitel is
                 ' "" for the first row.
                 nd1.Tag = (Lev + 1).ToString & ";" & ki & ";" & ki_1
@@ -1038,10 +1038,10 @@ Public Class WinWarenKatalog
                             WriteAllowed = Masseinheit <> "ungültig"
                         End If
 
-                        Dim dta As List(Of String) = SplitText(WBez, 64)
-                        Dim dtm As List(Of String) = SplitText(Masseinheit, 20)
+                        Dim BezZeilen As List(Of String) = SplitText(WBez, 64)
+                        Dim EinheitZeilen As List(Of String) = SplitText(Masseinheit, 20)
 
-                        Dim rows As Integer = Math.Max(dta.Count, dtm.Count)
+                        Dim rows As Integer = Math.Max(BezZeilen.Count, EinheitZeilen.Count)
 
                         ' Neue Seite, wenn nicht abgeschlossen
                         If fct + (rows + 1) * Zwischenraum > TextEndLeft Then
@@ -1053,13 +1053,13 @@ Public Class WinWarenKatalog
 
                         pdfImportItemText(Content, Margin, fct, Code1, FntName, FntHgt, 0, True)
                         pdfImportItemText(Content, Margin + 11.5, fct, Code2, FntName, FntHgt, 0, WriteAllowed)
-                        pdfImportItemText(Content, Margin + 29, fct, dtm(0), FntName, FntHgt, 0, WriteAllowed)
-                        pdfImportItemText(Content, Margin + 69, fct, dta(0), FntName, FntHgt, 0, True)
+                        pdfImportItemText(Content, Margin + 29, fct, EinheitZeilen(0), FntName, FntHgt, 0, WriteAllowed)
+                        pdfImportItemText(Content, Margin + 69, fct, BezZeilen(0), FntName, FntHgt, 0, True)
                         pdfAddYPos(fct, Zwischenraum, STP, TextEndLeft, Zwischenraum, Content, po)
 
                         For j As Integer = 1 To rows - 1
-                            If j < dtm.Count Then pdfImportItemText(Content, Margin + 29, fct, dtm(j), FntName, FntHgt, 0, WriteAllowed)
-                            If j < dta.Count Then pdfImportItemText(Content, Margin + 69, fct, dta(j), FntName, FntHgt, 0, True)
+                            If j < EinheitZeilen.Count Then pdfImportItemText(Content, Margin + 29, fct, EinheitZeilen(j), FntName, FntHgt, 0, WriteAllowed)
+                            If j < BezZeilen.Count Then pdfImportItemText(Content, Margin + 69, fct, BezZeilen(j), FntName, FntHgt, 0, True)
                             pdfAddYPos(fct, Zwischenraum, STP, TextEndLeft, Zwischenraum, Content, po)
                         Next
 

@@ -463,7 +463,6 @@ Public Class WinDocumentSearch
     Private Sub ControlMenuItemSenden()
         'nur wenn PDF gefiltert sind können sie auch versendet werden
         'siehe SendPDF
-        '#0013 von 2.10.2007
         If PDFGefiltert And Not FormularMode And SelectedRecs > 0 Then
             Mnu.Function_ToolStripItemsStatus(3007, MENUITEM_STATUS.ENABLED, "", "", Nothing)
         Else

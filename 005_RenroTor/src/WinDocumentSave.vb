@@ -21,16 +21,16 @@ Public Class WinDocumentSave
         Dim lay As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2}
         Dim cmbName As New ComboBox With {.Text = CString(DokumentName), .Width = 260}
         If ActDataTable IsNot Nothing Then cmbName.Items.AddRange(ActDataTable.Rows.Cast(Of DataRow).Select(Function(r) CString(r(W(2057)))).Distinct.ToArray)
-        Dim t1 As New TextBox With {.Text = CString(Bezugsnummer1), .Width = 260}, t2 As New TextBox With {.Text = CString(Bezugsnummer2), .Width = 260}
-        Dim t3 As New TextBox With {.Text = CString(DocName), .Width = 260}
+        Dim tBezug1 As New TextBox With {.Text = CString(Bezugsnummer1), .Width = 260}, tBezug2 As New TextBox With {.Text = CString(Bezugsnummer2), .Width = 260}
+        Dim tVorlage As New TextBox With {.Text = CString(DocName), .Width = 260}
         Dim ok As New Button With {.Text = "Archivieren", .DialogResult = DialogResult.OK}
-        For Each p As Object() In {New Object() {"Dokumentname", cmbName}, New Object() {"Bezugsnummer 1", t1}, New Object() {"Bezugsnummer 2", t2}, New Object() {"Vorlagenname", t3}}
+        For Each p As Object() In {New Object() {"Dokumentname", cmbName}, New Object() {"Bezugsnummer 1", tBezug1}, New Object() {"Bezugsnummer 2", tBezug2}, New Object() {"Vorlagenname", tVorlage}}
             lay.Controls.Add(New Label With {.Text = CStr(p(0)), .AutoSize = True}) : lay.Controls.Add(CType(p(1), Control))
         Next
         lay.Controls.Add(New Label) : lay.Controls.Add(ok)
         Controls.Add(lay) : AcceptButton = ok
         DokumentName = ""
         If ShowDialog() <> DialogResult.OK Then Exit Sub
-        DokumentName = cmbName.Text.Trim : Bezugsnummer1 = t1.Text.Trim : Bezugsnummer2 = t2.Text.Trim : DocName = t3.Text.Trim
+        DokumentName = cmbName.Text.Trim : Bezugsnummer1 = tBezug1.Text.Trim : Bezugsnummer2 = tBezug2.Text.Trim : DocName = tVorlage.Text.Trim
     End Sub
 End Class

@@ -17,24 +17,24 @@ Public Class WINGetMonths
 
     Private Sub SetCheckBox(ByVal dgv As DataGridView, ByVal cb As CheckBox, ByRef Liste() As String)
         Dim z As Integer
-        Dim zz As Integer
+        Dim AnzMarkiert As Integer
 
         ' The list is rebuilt from scratch on every call. It stays Nothing when no row is ticked,
         ' and the caller reads Nothing as "all".
         Liste = Nothing
-        zz = 0
+        AnzMarkiert = 0
         For z = 0 To dgv.Rows.Count - 1
             ' Relies on GridsInit's column order: column 0 is the tick box and column 1 is the
             ' code column.
             If CBool(dgv.Rows(z).Cells(0).Value) Then
-                zz += 1
-                ReDim Preserve Liste(zz - 1)
-                Liste(zz - 1) = CString(dgv.Rows(z).Cells(1).Value)
+                AnzMarkiert += 1
+                ReDim Preserve Liste(AnzMarkiert - 1)
+                Liste(AnzMarkiert - 1) = CString(dgv.Rows(z).Cells(1).Value)
             End If
         Next
         ' No ticked rows means no filter. Re-ticking the "all" box raises CheckedChanged, which
         ' clears the grid and the list again. Unticking it switches to that grid's tab.
-        cb.Checked = zz = 0
+        cb.Checked = AnzMarkiert = 0
     End Sub
 
     Private Sub GridsInit(ByVal dtLd As DataTable, ByVal dtWNr As DataTable)

@@ -80,7 +80,7 @@ Public Class WinSendMailToServer
                 TypeFldVal_Set(fields, W(2007), txtName.Text.TrimEnd())
                 Dim MailNr As Object = Table_RecInsert(Conn, "ASP_MailService", fields, True, False, Nothing)
                 ' A key of length 34 counts as a successful insert. Otherwise no attachment
-                ' records are written.
+                ' records are written and False is returned.
                 If CString(MailNr).Length = 34 Then
                     ''--- jetzt die Anlagen senden:
                     For n As Integer = 0 To ListView1.Items.Count - 1

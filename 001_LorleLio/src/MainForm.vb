@@ -277,8 +277,8 @@ Public Class MainForm
             lstTabellen.Add("AMPositionen")
             lstTabellen.Add("AM")
             Tables_Delete(CONN, "AM", "NachweiseSendenAn", lstTabellen)
-            ' If AMPositionen is gone after the first pass, nothing more is done. Otherwise the
-            ' delete runs again without the NachweiseSendenAn argument.
+            ' The first pass deletes the tables only while AM lacks the NachweiseSendenAn column.
+            ' If AMPositionen is gone after it, the delete runs again without that check.
             If Not Table_Exists(CONN, "AMPositionen") Then
                 Tables_Delete(CONN, "AM", Nothing, lstTabellen)
             End If

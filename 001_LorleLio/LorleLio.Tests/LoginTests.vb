@@ -1,4 +1,4 @@
-' Issue 4: the login refuses without a valid key file or a licence the licence server knows.
+' The login refuses without a valid key file or a licence the licence server knows.
 Public Class LoginTests
 
     Private Shared Function Feld(ByVal f As Form, ByVal Name As String) As Control

@@ -1,7 +1,7 @@
 Imports WeifenLuo.WinFormsUI
 Imports XPExplorerBar
 
-' Issues 4 and 8: the main window behind the login, on the stand-ins.
+' The main window behind the login, on the stand-ins.
 Public Class MainFormTests
 
     Private Shared Sub Warten(ByVal bis As Func(Of Boolean), Optional ByVal ms As Integer = 5000)
@@ -208,7 +208,7 @@ Public Class MainFormTests
         End Using
     End Sub
 
-    ''' <summary>Issue 25: 2104, a code list's row changed in its grid is marked changed ("G") and "Veröffentlichen (alle)" sends it: the server row changes.</summary>
+    ''' <summary>2104, a code list's row changed in its grid is marked changed ("G") and "Veröffentlichen (alle)" sends it: the server row changes.</summary>
     <Fact>
     Public Sub Codelisten_ChangedRow_IsMarkedAndPublished()
         Einloggen("VERWALTUNG")

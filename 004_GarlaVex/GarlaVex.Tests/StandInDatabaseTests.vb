@@ -1,4 +1,4 @@
-' Issue 6: COMDB against the SQL Server stand-in that build.sh starts (127.0.0.1,14330; connection strings in App.config).
+' COMDB against the SQL Server stand-in that build.sh starts (127.0.0.1,14330; connection strings in App.config).
 ' The tests share the module's texts (W) with the other classes, so the assembly's tests run one after another.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

@@ -1,4 +1,4 @@
-' Issue 7: GarlaVex's web-service proxies against the stand-in that build.sh starts on http://127.0.0.1:8088/ (URLs in App.config).
+' GarlaVex's web-service proxies against the stand-in that build.sh starts on http://127.0.0.1:8088/ (URLs in App.config).
 Public Class StandInWebServiceTests
 
     Public Sub New()

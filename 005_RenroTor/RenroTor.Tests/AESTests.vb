@@ -1,4 +1,4 @@
-' Issue 9: the jobs of the export declarations (WinAESAssist, WinAESList) behind the login, on the stand-ins.
+' The jobs of the export declarations (WinAESAssist, WinAESList) behind the login, on the stand-ins.
 Public Class AESTests
     Implements IDisposable
 
@@ -451,7 +451,7 @@ Public Class AESTests
         Assert.Contains("Rohmasse: Pflichtfeld ist nicht ausgefüllt", Fehlerliste(w))
     End Sub
 
-    ''' <summary>Issue 29: a package line typed into the new line stays in the grid when the grid is left, and so does the new line.</summary>
+    ''' <summary>A package line typed into the new line stays in the grid when the grid is left, and so does the new line.</summary>
     <Fact>
     Public Sub Positionsseite_ZeigtDiePackstueckzeileNachDemVerlassenDesGrids()
         Dim w = Seite("Rohmasse"), g = CType(Ctl(w, "AMPositionenPackstuecke"), DataGridView)
@@ -460,7 +460,7 @@ Public Class AESTests
         Assert.True(g.NewRowIndex >= 0)
     End Sub
 
-    ''' <summary>Issue 29: after a click into the new line, nothing typed, and out of the grid, a package can still be typed into that line.</summary>
+    ''' <summary>After a click into the new line, nothing typed, and out of the grid, a package can still be typed into that line.</summary>
     <Fact>
     Public Sub Positionsseite_NimmtNachLeeremKlickInDieNeueZeileNochEinPackstueckAn()
         Dim w = Seite("Rohmasse"), g = CType(Ctl(w, "AMPositionenPackstuecke"), DataGridView)

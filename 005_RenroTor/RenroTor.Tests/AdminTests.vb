@@ -1,4 +1,4 @@
-' Issue 12: the administration's jobs (customers, receipts, code lists, authentication code) behind the login, on the stand-ins.
+' The administration's jobs (customers, receipts, code lists, authentication code) behind the login, on the stand-ins.
 Public Class AdminTests
 
     Public Sub New()

@@ -227,7 +227,7 @@ Public Class ComplianceTests
         End Try
     End Function
 
-    ''' <summary>Issue 25: the positions typed into a new CSV source's field grid, the last (Land) too, are stored with it.</summary>
+    ''' <summary>The positions typed into a new CSV source's field grid, the last (Land) too, are stored with it.</summary>
     <Fact>
     Public Sub DataSource_NewCsvSource_StoresEveryTypedPosition()
         Assert.Equal("Firmenname(1);Straße(2);Ort(4);Land(5)", NeueCsvQuelle("Exempla Trading Ltd;Hafenstrasse 99;;Port Fiktiv;Utopien", "Adressen neu",
@@ -239,7 +239,7 @@ Public Class ComplianceTests
             End Sub))
     End Sub
 
-    ''' <summary>Issue 29: the last position (ISO-Code) typed into a new CSV source's field grid and ended with Return is stored when the window is closed.</summary>
+    ''' <summary>The last position (ISO-Code) typed into a new CSV source's field grid and ended with Return is stored when the window is closed.</summary>
     <Fact>
     Public Sub DataSource_LastPositionEndedWithReturn_IsStored()
         Assert.EndsWith(";Land(7);ISO-Code(8)", NeueCsvQuelle("Exempla Trading Ltd;;;Hafenstrasse 99;;Port Fiktiv;Utopien;UT", "Adressen ISO",
@@ -253,7 +253,7 @@ Public Class ComplianceTests
             End Sub))
     End Sub
 
-    ''' <summary>Issue 25: a comment typed into a check's "Kommentar" cell of the overview is stored with the check.</summary>
+    ''' <summary>A comment typed into a check's "Kommentar" cell of the overview is stored with the check.</summary>
     <Fact>
     Public Sub Overview_CommentTypedIntoTheList_IsStored()
         WinFunctions.OEM_OpenCompliance("Sanktionslistenprüfung", Nothing, Nothing)
@@ -278,7 +278,7 @@ Public Class ComplianceTests
         Return Text.Encoding.GetEncoding(1252).GetString(New iTextSharp.text.pdf.PdfReader(Datei).GetPageContent(1))
     End Function
 
-    ''' <summary>Issue 26: the goods number list of the SOVA tab is a PDF with its header and the goods found.</summary>
+    ''' <summary>The goods number list of the SOVA tab is a PDF with its header and the goods found.</summary>
     <Fact>
     Public Sub Catalogue_SovaGoodsNumberList_IsAPdfWithHeaderAndGoods()
         WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
@@ -504,7 +504,7 @@ Public Class ComplianceTests
         End Using
     End Sub
 
-    ''' <summary>Issue 32: the EU index, made anew from the list, holds the names the list gives whole (WHOLENAME) too.</summary>
+    ''' <summary>The EU index, made anew from the list, holds the names the list gives whole (WHOLENAME) too.</summary>
     <Fact>
     Public Sub IndexList_EuNamesGivenWhole_AreIndexedToo()
         Dim conn As New Type_Conn
@@ -528,7 +528,7 @@ Public Class ComplianceTests
         End Using
     End Sub
 
-    ''' <summary>Issue 32: in the review of open hits, sorted by a column, the rating goes to the address selected.</summary>
+    ''' <summary>In the review of open hits, sorted by a column, the rating goes to the address selected.</summary>
     <Fact>
     Public Sub OpenHitsReview_SortedList_RatesTheSelectedAddress()
         Dim conn As New Type_Conn, Namen() As String = {"Exempla Trading", "Jose Ejemplo Garcia"}, Refs() As String = {"I32-A", "I32-B"}

@@ -1,6 +1,6 @@
 Imports WeifenLuo.WinFormsUI
 
-' Issue 10: the jobs of forms, documents and queries (WinFormular, WinDocumentSearch, WinQuery, BrabevexPrintDocument) behind the login,
+' The jobs of forms, documents and queries (WinFormular, WinDocumentSearch, WinQuery, BrabevexPrintDocument) behind the login,
 ' on the SQL Server stand-in.
 Public Class FormsTests
     Implements IDisposable
@@ -135,7 +135,7 @@ Public Class FormsTests
         End Using
     End Sub
 
-    ''' <summary>Issue 25: a line typed into a grid of a form changes the form, so closing it asks to save. The grid: Textbausteine's detail lines (DocumentDetails) as the form designer adds one.</summary>
+    ''' <summary>A line typed into a grid of a form changes the form, so closing it asks to save. The grid: Textbausteine's detail lines (DocumentDetails) as the form designer adds one.</summary>
     <Fact>
     Public Sub FormGrid_LineTyped_AsksToSaveOnClosing()
         Dim Objekte As Action(Of String) = Sub(s)

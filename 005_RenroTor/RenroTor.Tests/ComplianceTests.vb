@@ -531,12 +531,12 @@ Public Class ComplianceTests
     ''' <summary>In the review of open hits, sorted by a column, the rating goes to the address selected.</summary>
     <Fact>
     Public Sub OpenHitsReview_SortedList_RatesTheSelectedAddress()
-        Dim conn As New Type_Conn, Namen() As String = {"Exempla Trading", "Jose Ejemplo Garcia"}, Refs() As String = {"I32-A", "I32-B"}
+        Dim conn As New Type_Conn, Namen() As String = {"Exempla Trading", "Jose Ejemplo Garcia"}, Refs() As String = {"SORT-A", "SORT-B"}
         Using DB_Open(DB_HDL_DATA, True, conn)
             For i As Integer = 0 To 1
                 Dim e = Check(Namen(i))
                 e.RefNr = Refs(i)
-                Compliance_SaveHits(conn, e, Compliance_SaveSession(conn, COMPLIANCE_CHECK_SINGLE, 15, 3, "Issue 32 " & Refs(i), 1, 0.2), 0.2)
+                Compliance_SaveHits(conn, e, Compliance_SaveSession(conn, COMPLIANCE_CHECK_SINGLE, 15, 3, "Review " & Refs(i), 1, 0.2), 0.2)
             Next
         End Using
         Dim Status = Function(Ref As String) As Integer
@@ -545,22 +545,22 @@ Public Class ComplianceTests
                          End Using
                      End Function
         Dim w As New WinComplianceCheck With {.DBHandle = DB_HDL_DATA, .ServerHandle = 0,
-            .dtFinds = WinCompliance.GetListUncheckedItems(DB_HDL_DATA, 0).Select("Referenznummer LIKE 'I32-%'", "Referenznummer").CopyToDataTable}
+            .dtFinds = WinCompliance.GetListUncheckedItems(DB_HDL_DATA, 0).Select("Referenznummer LIKE 'SORT-%'", "Referenznummer").CopyToDataTable}
         Try
             w.Show()
             Dim Liste As DataGridView = Ctl(Of DataGridView)(w, "dgvListe")
             Liste.Sort(Liste.Columns("colReferenznummer"), System.ComponentModel.ListSortDirection.Descending)
             Liste.ClearSelection()
             Liste.Rows(0).Selected = True
-            Assert.Equal("I32-B", Liste.Rows(0).Cells("colReferenznummer").Value)
+            Assert.Equal("SORT-B", Liste.Rows(0).Cells("colReferenznummer").Value)
             Ctl(Of RadioButton)(w, "rbNotOk").Checked = True
             Ctl(Of Button)(w, "Button1").PerformClick()
-            Assert.Equal({COMPLIANCE_STATUS_ERR, COMPLIANCE_STATUS_CHECKED_NOTOK}, {Status("I32-A"), Status("I32-B")})
+            Assert.Equal({COMPLIANCE_STATUS_ERR, COMPLIANCE_STATUS_CHECKED_NOTOK}, {Status("SORT-A"), Status("SORT-B")})
         Finally
             w.Close()
             Using DB_Open(DB_HDL_DATA, True, conn)
-                Table_Select(conn, "DELETE FROM Compliance_CheckListHits WHERE Referenznummer LIKE 'I32-%'")
-                Compliance_DeleteGuys(conn, New List(Of Object) From {Compliance_MakeItemHashCode("I32-A", Namen(0), "", "", "", "", ""), Compliance_MakeItemHashCode("I32-B", Namen(1), "", "", "", "", "")}, "Compliance_BadGuys")
+                Table_Select(conn, "DELETE FROM Compliance_CheckListHits WHERE Referenznummer LIKE 'SORT-%'")
+                Compliance_DeleteGuys(conn, New List(Of Object) From {Compliance_MakeItemHashCode("SORT-A", Namen(0), "", "", "", "", ""), Compliance_MakeItemHashCode("SORT-B", Namen(1), "", "", "", "", "")}, "Compliance_BadGuys")
             End Using
         End Try
     End Sub

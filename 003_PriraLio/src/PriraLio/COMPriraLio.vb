@@ -558,7 +558,7 @@ Public Module COMPriraLio
                     conn.DataSource = sqlconx.DataSource
                     conn.DBIsOpen = True
                     conn.connSQL = sqlconx
-                    conn.DBType = 1
+                    conn.DBType = DB_TYP.SQLSERVER
                     conn.DBHandle = dbh
                     conn.ServerHandle = ServerHandle
                     Return conn.connSQL
@@ -577,7 +577,7 @@ Public Module COMPriraLio
                 conn.DataSource = accx.DataSource
                 conn.DBIsOpen = True
                 conn.connAccess = accx
-                conn.DBType = 0
+                conn.DBType = DB_TYP.ACCESS
                 conn.DBHandle = dbh
                 conn.ServerHandle = ServerHandle
                 Return conn.connAccess

@@ -112,20 +112,20 @@ Partial Public Class WinCustoms
             Dim KFZ As String = CString(r(W(2058)))
 
             'nachrichtensatz schreiben
-            Dim f_rUG() As Type_FldVal = Nothing
-            TypeFldVal_Set(f_rUG, "IDAM", CString(r(W(2006))))
-            TypeFldVal_Set(f_rUG, W(2058), KFZ)
-            TypeFldVal_Set(f_rUG, W(2095), CString(r(W(2095))))
-            TypeFldVal_Set(f_rUG, "Fehlercode", ResultSend, W(7001))
-            TypeFldVal_Set(f_rUG, "Nachrichtenart", EDIMSG_DEXPDA, W(7001))
-            TypeFldVal_Set(f_rUG, "Anmelder", CString(r("Anmelder")))
-            TypeFldVal_Set(f_rUG, "Zollstatus", "00")
-            TypeFldVal_Set(f_rUG, "Datum", Now, W(7006))
-            TypeFldVal_Set(f_rUG, "Username", CString(r("Username")))
-            TypeFldVal_Set(f_rUG, "Bezugsnummer", CString(r("Bezugsnummer")))
-            TypeFldVal_Set(f_rUG, "Nachrichtenname", EDIName)
-            TypeFldVal_Set(f_rUG, W(2006), Nothing, W(7001))
-            Table_RecInsert(ConnProt, "Nachrichten", f_rUG, True, False, Nothing)
+            Dim NachrichtFV() As Type_FldVal = Nothing
+            TypeFldVal_Set(NachrichtFV, "IDAM", CString(r(W(2006))))
+            TypeFldVal_Set(NachrichtFV, W(2058), KFZ)
+            TypeFldVal_Set(NachrichtFV, W(2095), CString(r(W(2095))))
+            TypeFldVal_Set(NachrichtFV, "Fehlercode", ResultSend, W(7001))
+            TypeFldVal_Set(NachrichtFV, "Nachrichtenart", EDIMSG_DEXPDA, W(7001))
+            TypeFldVal_Set(NachrichtFV, "Anmelder", CString(r("Anmelder")))
+            TypeFldVal_Set(NachrichtFV, "Zollstatus", "00")
+            TypeFldVal_Set(NachrichtFV, "Datum", Now, W(7006))
+            TypeFldVal_Set(NachrichtFV, "Username", CString(r("Username")))
+            TypeFldVal_Set(NachrichtFV, "Bezugsnummer", CString(r("Bezugsnummer")))
+            TypeFldVal_Set(NachrichtFV, "Nachrichtenname", EDIName)
+            TypeFldVal_Set(NachrichtFV, W(2006), Nothing, W(7001))
+            Table_RecInsert(ConnProt, "Nachrichten", NachrichtFV, True, False, Nothing)
 
             'Ausgangsverzeichnis - unbearbeitet
             Dim AusgangPath As String = IO.Path.Combine(PATH_EDI, KFZ)

@@ -790,7 +790,7 @@ Public Class Update
         lblInfo.Text = "Download wird initialisiert"
         Me.Refresh()
         Try
-            Dim allcht() As CalsaTec.de.sybelix.www.chunk
+            Dim chunks() As CalsaTec.de.sybelix.www.chunk
             Dim totalsize As Long
             Dim restchunk As Long
 
@@ -831,17 +831,17 @@ Public Class Update
                 pbar1.Step = chunkSize
                 restchunk = totalsize - (chunkSize * AnzahlKompletteChunks)
 
-                ReDim allcht(AnzahlKompletteChunks)
+                ReDim chunks(AnzahlKompletteChunks)
 
                 Dim idxchunk As Integer
 
                 For idxchunk = 0 To AnzahlKompletteChunks - 1
-                    allcht(idxchunk) = wsGetData.CreateNewChunk(idxchunk, source, chunkSize, False)
+                    chunks(idxchunk) = wsGetData.CreateNewChunk(idxchunk, source, chunkSize, False)
                     pbar1.PerformStep()
                     lblInfo.Text = ((idxchunk + 1) * chunkSize).ToString & " Bytes von insgesamt " & totalsize.ToString & " Bytes geladen"
                     Me.Refresh()
                 Next
-                allcht(AnzahlKompletteChunks) = wsGetData.CreateNewChunk(AnzahlKompletteChunks, source, restchunk, True)
+                chunks(AnzahlKompletteChunks) = wsGetData.CreateNewChunk(AnzahlKompletteChunks, source, restchunk, True)
             End Using
             pbar1.PerformStep()
             lblInfo.Text = totalsize.ToString & " Bytes geladen"
@@ -849,33 +849,33 @@ Public Class Update
 
             'downloaden der einzelnen chunks, idx 0...n
             '2. phase, die "compliance.zip" zusammensetzen
-            Dim strReturnString() As Byte
+            Dim fileBytes() As Byte
 
-            ReDim strReturnString(totalsize - 1)
+            ReDim fileBytes(totalsize - 1)
 
             'die kompletten
             Dim joinIdx As Integer
             Dim arrIdx As Integer
 
-            For joinIdx = 0 To allcht.Length - 2
-                For arrIdx = 0 To allcht(joinIdx).b.Length - 1
-                    Dim ergebnisIDX As Integer = joinIdx * allcht(joinIdx).b.Length + arrIdx
-                    strReturnString(ergebnisIDX) = allcht(joinIdx).b(arrIdx)
+            For joinIdx = 0 To chunks.Length - 2
+                For arrIdx = 0 To chunks(joinIdx).b.Length - 1
+                    Dim ergebnisIDX As Integer = joinIdx * chunks(joinIdx).b.Length + arrIdx
+                    fileBytes(ergebnisIDX) = chunks(joinIdx).b(arrIdx)
                 Next
             Next
 
             'der restchunk
             Dim idxRestChunk As Integer = totalsize - restchunk
-            Dim chkChunk As CalsaTec.de.sybelix.www.chunk = allcht(allcht.Length - 1)
+            Dim chkChunk As CalsaTec.de.sybelix.www.chunk = chunks(chunks.Length - 1)
 
             For idxRestChunkByte As Integer = 0 To restchunk - 1
-                strReturnString(idxRestChunk) = chkChunk.b(idxRestChunkByte)
+                fileBytes(idxRestChunk) = chkChunk.b(idxRestChunkByte)
                 idxRestChunk += 1
             Next
 
             'File zusammenbauen
             Dim bw As New BinaryWriter(File.Open(dest, FileMode.Create))
-            bw.Write(strReturnString)
+            bw.Write(fileBytes)
             bw.Close()
 
             lblInfo.Text = " fertig...."

@@ -514,7 +514,7 @@ Public Module COMPriraLio
 
             Dim cn As String = ""
             Dim dbh As Integer
-            Dim tt As String
+            Dim provNameLower As String
             Dim provName As String
 
             conn.Target = ""
@@ -550,8 +550,8 @@ Public Module COMPriraLio
 
             If cn = "" Then Return Nothing
 
-            tt = provName.ToLower
-            If tt = "system.data.sqlclient" Then
+            provNameLower = provName.ToLower
+            If provNameLower = "system.data.sqlclient" Then
                 Try
                     Dim sqlconx As New System.Data.SqlClient.SqlConnection(cn)
                     sqlconx.Open()
@@ -570,7 +570,7 @@ Public Module COMPriraLio
                     Return Nothing
                 End Try
 
-            ElseIf tt = "system.data.oledb" Then
+            ElseIf provNameLower = "system.data.oledb" Then
                 ' An OleDb open failure is not caught here and throws to the caller.
                 Dim accx As New System.Data.OleDb.OleDbConnection(cn)
                 accx.Open()

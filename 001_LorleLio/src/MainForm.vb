@@ -502,7 +502,6 @@ Public Class MainForm
         If glb_Messenger.Messages.ToMeNewCount > 0 Then
             Call OEM_OpenMessenger("Nachrichten-Center", frmMDI, mnu.Function_GetToolStripItem(WIN_MENU_FUNCTION.MeldeCenter), glb_Messenger, True)
         End If
-        Dim aktMessenger As Messenger = glb_Messenger
 
         InitRGImport()
         BackgroundWorker1.RunWorkerAsync()

@@ -373,15 +373,21 @@ Public Class ComplianceTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub Catalogue_OwnDescriptions_TakenOverCheckedPrintedAndDeleted()
+    ''' <summary>An own description of a goods number, stored as the catalogue's list keeps them.</summary>
+    Private Shared Sub EigeneBezeichnung(ByVal Kuerzel As String, ByVal Text As String)
         Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
-        For Each nv In {({"ID", Guid.NewGuid.ToString("N")}), ({"Kürzel", "01019999"}), ({"Sprachcode", "DE"}), ({"Text", "Nicht mehr im Katalog"})}
+        For Each nv In {({"ID", Guid.NewGuid.ToString("N")}), ({"Kürzel", Kuerzel}), ({"Sprachcode", "DE"}), ({"Text", Text})}
             TypeFldVal_Set(fl, nv(0), nv(1))
         Next
         Using DB_Open(DB_HDL_DATA, True, conn)
             Table_RecInsert(conn, "Warenbezeichnungen", fl, False, False, Nothing)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Catalogue_OwnDescriptions_TakenOverCheckedPrintedAndDeleted()
+        Dim conn As New Type_Conn
+        EigeneBezeichnung("01019999", "Nicht mehr im Katalog")
         WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
         Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
         Dim Eigene As DataGridView = Ctl(Of DataGridView)(k, "dgvWBez")
@@ -436,6 +442,9 @@ Public Class ComplianceTests
             Dim Codes = Ctl(Of DataGridView)(k, "dgvWBez").Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Concat(r.Cells("Code").Value))
             Assert.Contains("8471XXXX", Codes)
             Assert.DoesNotContain("84713000", Codes)
+            ' The check takes the masked number for one of the catalogue's.
+            Messages(Sub() k.Call_Fkt(15004, -1, ""))
+            Assert.NotEqual(Drawing.Color.Yellow, Ctl(Of DataGridView)(k, "dgvWBez").Rows.Cast(Of DataGridViewRow).First(Function(r) String.Concat(r.Cells("Code").Value) = "8471XXXX").Cells("Code").Style.BackColor)
         Finally
             k.Close()
             Dim conn As New Type_Conn
@@ -580,13 +589,8 @@ Public Class ComplianceTests
 
     <Fact>
     Public Sub Catalogue_OwnDescriptionOfAnotherChapter_PassesTheCheck()
-        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
-        For Each nv In {({"ID", Guid.NewGuid.ToString("N")}), ({"Kürzel", "84713000"}), ({"Sprachcode", "DE"}), ({"Text", "Notebook"})}
-            TypeFldVal_Set(fl, nv(0), nv(1))
-        Next
-        Using DB_Open(DB_HDL_DATA, True, conn)
-            Table_RecInsert(conn, "Warenbezeichnungen", fl, False, False, Nothing)
-        End Using
+        Dim conn As New Type_Conn
+        EigeneBezeichnung("84713000", "Notebook")
         WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, False)
         Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
         Try
@@ -600,28 +604,6 @@ Public Class ComplianceTests
             k.Close()
             Using DB_Open(DB_HDL_DATA, True, conn)
                 Table_Select(conn, "DELETE FROM Warenbezeichnungen WHERE Kürzel = '84713000'")
-            End Using
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub Catalogue_WithoutTheSovaModule_TheMaskedNumberPassesTheCheck()
-        WinFunctions.OEM_Warenkatalog("Warenkatalog", Nothing, Nothing, True)
-        Dim k As WinWarenKatalog = Application.OpenForms.OfType(Of WinWarenKatalog).Last
-        Dim conn As New Type_Conn
-        Try
-            Ctl(Of TabControl)(k, "TabControl1").SelectedIndex = 1
-            Dim sova As DataGridView = Ctl(Of DataGridView)(k, "dgvSOVA")
-            sova.ClearSelection()
-            sova.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Bezeichnung").Value).StartsWith("Tragbare")).Selected = True
-            k.Call_Fkt(15007, -1, "")
-            Messages(Sub() k.Call_Fkt(15004, -1, ""))
-            Dim Zeile As DataGridViewRow = Ctl(Of DataGridView)(k, "dgvWBez").Rows.Cast(Of DataGridViewRow).First(Function(r) String.Concat(r.Cells("Code").Value) = "8471XXXX")
-            Assert.NotEqual(Drawing.Color.Yellow, Zeile.Cells("Code").Style.BackColor)
-        Finally
-            k.Close()
-            Using DB_Open(DB_HDL_DATA, True, conn)
-                Table_Select(conn, "DELETE FROM Warenbezeichnungen WHERE Kürzel = '8471XXXX'")
             End Using
         End Try
     End Sub

@@ -49,4 +49,18 @@ Public Class UpdateTests
             File.Delete(ziel)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub LibraryTheServerCannotDeliverIsLeftAsItIs()
+        Dim ordner As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(ordner)
+        Try
+            Using f As New CalsaTec.Update()
+                CallPrivate(f, "CopyFileRemoteToLocal", CalsaTec.COMRefreshDatabases.ws_Get(), "C:\Inetpub\Www_root\App_Executables\FremdDlls", ordner, "fehlt.dll", Date.Today)
+            End Using
+            Assert.Empty(Directory.GetFiles(ordner))
+        Finally
+            Directory.Delete(ordner, True)
+        End Try
+    End Sub
 End Class

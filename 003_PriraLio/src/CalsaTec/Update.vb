@@ -377,6 +377,8 @@ Public Class Update
             bw.Write(rs.b)
             bw.Close()
             fs.Close()
+        Else
+            Exit Sub
         End If
 
 

@@ -276,6 +276,26 @@ Public Class MainFormTests
         mf.Close()
     End Sub
 
+    ''' <summary>The customs job sends a declaration of status "00" once; its send fails here (no Edi4All), so it gets "97".</summary>
+    <Fact>
+    Public Sub Customs_SendsADeclarationOnce_AndSetsItsStatus()
+        Einloggen("AESNORMAL")
+        Dim conn As New Type_Conn, am() As Type_FldVal = Nothing, ID As String = "ZOLL" & Now.Ticks
+        For Each c As String In {"ID=" & ID, "Zollstatus=00", "Firmennummer=04711", "PartnerNr=FVN", "Anmelder=Muster", "Username=TEST", "Bezugsnummer=RE1", "XML="}
+            TypeFldVal_Set(am, c.Split("="c)(0), c.Split("="c)(1))
+        Next
+        DB_Open(0, False, conn)
+        Table_RecInsert(conn, "AESDEMO", am, False, False, Nothing)
+        Using w As New LorleLio.WinCustoms
+            w.Show()
+            Warten(Function() CString(Zeilen(conn, "AESDEMO", "ID", ID)(0)("Zollstatus")) <> "00", 3000)
+        End Using
+        Assert.Equal("97", CString(Zeilen(conn, "AESDEMO", "ID", ID)(0)("Zollstatus")))
+        Using DB_Open(DB_HDL_CUSTOMS, True, conn)
+            Assert.Single(Zeilen(conn, "Nachrichten", "IDAM", ID))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Closing_AnsweredNo_KeepsTheFilesThatTheEndDeletes()
         Einloggen("AESNORMAL")

@@ -98,8 +98,8 @@ Partial Public Class WinCustoms
     End Function
 
     ''' <summary>
-    ''' Always returns True. The protocol row is inserted whatever happened, and the send outcome
-    ''' shows only in its Fehlercode.
+    ''' Always returns True. The protocol row is inserted whatever happened, with the send outcome
+    ''' in its Fehlercode; the declaration's Zollstatus becomes "01" when sent, "97" when not.
     ''' </summary>
     Private Function Customs_SendAM(ByVal r As DataRow) As Boolean
 
@@ -130,6 +130,15 @@ Partial Public Class WinCustoms
             'Ausgangsverzeichnis - unbearbeitet
             Dim AusgangPath As String = IO.Path.Combine(PATH_EDI, KFZ)
 
+        End Using
+
+        ' The declaration leaves status "00", sent or failed, so the next tick does not send it again.
+        Dim ConnForm As Type_Conn
+        Using dbform As System.Data.Common.DbConnection = DB_Open(0, False, ConnForm)
+            Dim StatusFV() As Type_FldVal = Nothing, IDFV() As Type_FldVal = Nothing
+            TypeFldVal_Set(StatusFV, "Zollstatus", If(ResultSend = 0, ZOLLSTATUS_VORGANGGESENDETWARTEN, ZOLLSTATUS_FEHLERSENDEN))
+            TypeFldVal_Set(IDFV, W(2006), CString(r(W(2006))))
+            Table_RecUpdate(ConnForm, "AESDEMO", StatusFV, IDFV)
         End Using
 
         Return True

@@ -60,8 +60,8 @@ INSERT INTO ASP_Termine (Jahr, Monat, Tag, Beginn, Ende, PLZ, Firma) VALUES (200
 INSERT INTO ASP_SQLAbfragen VALUES (1, 'Kunden nach Ort', 'SELECT Firmennummer, Firma, Ort FROM ASP_Firmen ORDER BY Ort'), (2, 'Offene Posten', 'SELECT * FROM ASP_OffenePosten');
 INSERT INTO ASP_Tabellen VALUES (1, 'ADMIN', 'Verwaltung', -1, 380, 0, 0, 1), (2, 'ASP_Artikel', 'Artikel', 1, 41, 0, 0, 0), (3, 'ASP_PreisModell', 'Preismodelle', 1, 41, 0, 0, 0);
 -- The declarations sent to the server (OEM_SendAMasXML): table glb_AMTblName (AES; AESDEMO and AESTEST for demo and test), head and XML,
--- the customs' answers (status, MRN, ABD and export proof as PDF) written by the server's own job.
-CREATE TABLE AES (ID TEXT, PartnerNr TEXT, Mandantennummer TEXT, Firmennummer TEXT, Username TEXT, Vorgangsnummer INTEGER, Bezugsnummer TEXT, MRN TEXT, Zollstatus TEXT, Statustext TEXT, EmpfaengerName TEXT, AnmelderName TEXT, Positionen INTEGER, XML TEXT, Stornierungsart TEXT, Stornierungsgrund TEXT, Stornierungsdatum DATETIME, ABD BLOB, Ausfuhrnachweis BLOB, User_angelegt TEXT, Zeit_angelegt DATETIME, User_geaendert TEXT, Zeit_geaendert DATETIME);
+-- the customs' answers (status, MRN, ABD and export proof as PDF) written by the server's own job; Anmelder as the customs job (WinCustoms) reads it.
+CREATE TABLE AES (ID TEXT, PartnerNr TEXT, Mandantennummer TEXT, Firmennummer TEXT, Username TEXT, Vorgangsnummer INTEGER, Bezugsnummer TEXT, MRN TEXT, Zollstatus TEXT, Statustext TEXT, EmpfaengerName TEXT, AnmelderName TEXT, Anmelder TEXT, Positionen INTEGER, XML TEXT, Stornierungsart TEXT, Stornierungsgrund TEXT, Stornierungsdatum DATETIME, ABD BLOB, Ausfuhrnachweis BLOB, User_angelegt TEXT, Zeit_angelegt DATETIME, User_geaendert TEXT, Zeit_geaendert DATETIME);
 CREATE TABLE AESDEMO AS SELECT * FROM AES WHERE 0;
 CREATE TABLE AESTEST AS SELECT * FROM AES WHERE 0;
 -- The current declarations on the server as the list reads them (table AM, Hauptmenü 2101): the sent ones of the three tables above.

@@ -96,6 +96,22 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub DrawFieldContents_DetailValueNull_PrintsTheOtherFields()
+        ReDim Preserve FLDTexts(77) : FLDTexts(46) = "Format" : FLDTexts(77) = "Feldtyp"
+        ' What the form's constructor would have loaded from the form database.
+        Dim F = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(COMFormProps)), COMFormProps)
+        F.FrmName = "TEST" : F.PageNumber = 1 : F.Zoom = 1 : F.Einheit = "MM" : F.Fonts = New Hashtable : F.page = New COMFormProps.Type_PageProps(0) {}
+        F.List_Fields = New DataTable : F.List_Details = New DataSet
+        For Each c In {"Seitennummer", W(2046), W(2077), "Schriftart", "Höhe", "Feldname", "X1", "Y1", "Länge"} : F.List_Fields.Columns.Add(c) : Next
+        F.List_Fields.Rows.Add(1, "", "", 0, 5, "Leer", 10, 10, 50) : F.List_Fields.Rows.Add(1, "", "", 0, 5, "Name", 10, 20, 50)
+        F.List_Details.Tables.Add.Columns.Add("Leer") : F.List_Details.Tables(0).Columns.Add("Name") : F.List_Details.Tables(0).Rows.Add(DBNull.Value, "Muster")
+        Dim doc As New iTextSharp.text.Document, Pdf = iTextSharp.text.pdf.PdfWriter.GetInstance(doc, New IO.MemoryStream)
+        doc.Open()
+        COMGraphic.Form_DrawFieldContents(Pdf.DirectContent, F, -1, False, False, True)
+        Assert.Contains("(Muster)", Pdf.DirectContent.ToString)
+    End Sub
+
+    <Fact>
     Public Sub PdfAddYPos_PageBreak_RedrawsTheHeaderLineAtItsOwnLength()
         Dim Kopf As New Collections.Generic.List(Of Type_PDFObj), Seite As New Collections.Generic.List(Of Type_PDFObj), y As Double = 270
         pdfImportItemLine(Kopf, 20, 10, 150, 10, 0.2)

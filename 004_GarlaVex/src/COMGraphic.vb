@@ -650,7 +650,7 @@ Public Class COMGraphic
 
                 ' Without UseListFields the value comes from the first row of the first table in
                 ' List_Details.
-                If UseListFields Then sText = CString(dt.Rows(z).Item("Text")) Else sText = CStr(F.List_Details.Tables(0).Rows(0).Item(Field))
+                If UseListFields Then sText = CString(dt.Rows(z).Item("Text")) Else sText = CString(F.List_Details.Tables(0).Rows(0).Item(Field))
 
                 fw_protokoll_write(z.ToString & ".." & UseListFields.ToString & "..." & sText)
 

@@ -112,6 +112,16 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub DrawGrid_SkippedIdColumn_HeaderStandsOverItsData()
+        Dim dgv As New DataGridView, dt As New DataTable, bmp As New Bitmap(400, 60)
+        dgv.Columns.Add("ID", "ID") : dgv.Columns(0).Width = 200 : dgv.Columns.Add("Name", "WWWWW")
+        dt.Columns.Add("ID") : dt.Columns.Add("Name") : dt.Rows.Add(1, "WWWWW")
+        COMGraphic.Form_DrawGrid(Graphics.FromImage(bmp), dgv, dt, 0, 0, 100, 0, 0, 0, 1, "MM", 297, True)
+        ' The ID column is left out, so the data of "Name" begin 7 mm (26 px) in: its header must stand there too.
+        Assert.True(Enumerable.Range(35, 40).Any(Function(x) Enumerable.Range(5, 12).Any(Function(y) bmp.GetPixel(x, y).A > 0)))
+    End Sub
+
+    <Fact>
     Public Sub PdfAddYPos_PageBreak_RedrawsTheHeaderLineAtItsOwnLength()
         Dim Kopf As New Collections.Generic.List(Of Type_PDFObj), Seite As New Collections.Generic.List(Of Type_PDFObj), y As Double = 270
         pdfImportItemLine(Kopf, 20, 10, 150, 10, 0.2)

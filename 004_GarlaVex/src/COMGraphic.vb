@@ -550,10 +550,10 @@ Public Class COMGraphic
             'Wert finden
             If dgv.Columns(SpalPos).Name.ToUpper <> W(2006).ToUpper Then 'Beschreibung weglassen
                 Form_DrawText(GraphicContent, Fn.Name, Fn.Size, FontStyle_FromAttrINT(Fn.Bold, Fn.Italic, Fn.Underline), CString(dgv.Columns(SpalPos).HeaderCell.Value), ColWidth, y1 + 1, 0, Col_R, Col_G, Col_B, 0, Zoom, Einh, FHgt, Vorschau)
+                ' The on-screen column width in pixels is divided by 4, so a 100 px column takes 25
+                ' units. A left-out column takes none, as in the data rows.
+                ColWidth += dgv.Columns(SpalPos).Width / 4
             End If
-            ' The on-screen column width in pixels is divided by 4, so a 100 px column takes 25
-            ' units.
-            ColWidth += dgv.Columns(SpalPos).Width / 4
         Next
 
         ' The first data row starts 6 units below the top of the header.

@@ -53,6 +53,11 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub StringDistance_HitAtTheEndOfAShorterOriginal()
+        Assert.Equal(0.0, String_Distance("MEIER", "MUELLER MEIER", "MÜLLER MEIER", 0, 0))
+    End Sub
+
+    <Fact>
     Public Sub COMCrypto_RoundTripNeedsTheKey()
         Dim c As String = COMCrypto.Encrypt("00001;Firma;;12345;Ort;Str;AES", "schluessel")
         Assert.NotEqual("00001;Firma;;12345;Ort;Str;AES", c)

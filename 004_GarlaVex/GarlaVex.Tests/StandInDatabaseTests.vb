@@ -113,4 +113,15 @@ Public Class StandInDatabaseTests
         Assert.Equal({"K1 3"}, ci.ImportDef(0).data.Rows.Cast(Of Data.DataRow).Select(Function(r) CString(r("Kundennummer")) & " " & CString(r("Menge"))))
     End Sub
 
+    <Fact>
+    Public Sub DgvLoad_GridThatNoFieldNames_GetsOnlyTheIDColumn()
+        Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
+        Dim r As Data.DataRow = f.List_FormGrids.NewRow
+        r("ID") = 1 : r("Tabellenname") = "Positionen" : r("Schriftart") = 4 : r("SchriftartHeader") = 4
+        r("X1") = 10 : r("Y1") = 10 : r("Länge") = 100 : r("Höhe") = 50
+        Using b As New Drawing.Bitmap(10, 10), g = Drawing.Graphics.FromImage(b)
+            Assert.Equal({"ID"}, dgv_Load(g, f, r, TblName).Columns.Cast(Of Windows.Forms.DataGridViewColumn).Select(Function(c) c.Name))
+        End Using
+    End Sub
+
 End Class

@@ -115,7 +115,7 @@ Partial Public Module COMModuleGlobals
         '=========================================================================================
         If TblName <> "SEARCH" And TblName <> "ERROR" Then
 
-            FldVal = Nothing
+            FldVal = {}
             MaxPos = 0
 
             ' GridVerweis is read as FieldName;Position;Width with Width optional; only fields
@@ -608,7 +608,7 @@ Partial Public Module COMModuleGlobals
 
                     '----------------------------------------------------------------------------
                     'Rechts testen
-                    If PosLen + Suchwort.Length >= TestWort.Length Then
+                    If PosLen + Suchwort.Length >= TestWortOriginal.Length Then
                         Return bestnorm
                     End If
 

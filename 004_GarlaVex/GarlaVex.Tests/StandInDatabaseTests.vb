@@ -114,6 +114,23 @@ Public Class StandInDatabaseTests
     End Sub
 
     <Fact>
+    Public Sub DataAddDoc50_TakesOverAnOldDocumentAndKeepsTheUser()
+        Dim src As New Type_Conn, dst As New Type_Conn, Satz As String = "Alt" & Now.Ticks
+        glb_Par.User = "ANWENDER"
+        Using DB_Open(DB_HDL_COMPLIANCE, True, src)
+            Table_ExecuteNonQuery(src, "CREATE TABLE Dokument (Formularname NVARCHAR(60), Dokumentname NVARCHAR(60), Angelegt NVARCHAR(20), Wann_Angelegt DATETIME, Stichwort NVARCHAR(60))")
+            Table_ExecuteNonQuery(src, "CREATE TABLE AltFormular (Nr INTEGER, Dokumentname NVARCHAR(60), Ware NVARCHAR(60))")
+            Table_ExecuteNonQuery(src, "INSERT INTO Dokument VALUES ('AltFormular', '" & Satz & "', 'ALT', '2007-03-01', '')")
+        End Using
+        Using DB_Open(DB_HDL_DATA, True, dst)
+            Table_ExecuteNonQuery(dst, "DELETE FROM Document") ' the take-over numbers its documents on from the highest ID, which must be a number
+            Assert.True(Data_AddDoc50(CStr(DB_HDL_COMPLIANCE)))
+            Assert.Equal("ANWENDER", glb_Par.User)
+            Assert.Equal(1, Table_Select(dst, TBL.DOCUMENT, False, Nothing, Where("Satzname", Satz)).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DgvLoad_GridThatNoFieldNames_GetsOnlyTheIDColumn()
         Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
         Dim r As Data.DataRow = f.List_FormGrids.NewRow

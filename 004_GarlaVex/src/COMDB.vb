@@ -1384,7 +1384,7 @@ Public Class COMDB
         DetailFlds(4).Name = "Feldinhalt"
         DetailFlds(5).Name = "Typ"
 
-        DetailFlds(6).Typ = W(7000)
+        DetailFlds(4).Typ = W(7000)
 
         sd = Table_Select(ConnObj, Sql_Doc)
 
@@ -1454,6 +1454,7 @@ Public Class COMDB
             End If
 
         Next
+        glb_Par.User = UserOld
 
         Return True
 

@@ -131,12 +131,12 @@ Public Class WINInsertTable
         Controls.Add(lbl)
     End Sub
     ''' <summary>
-    ''' Item 190000 ends up active only while nothing differs from the baseline.
+    ''' Item 190000 ends up active only while the input differs from the baseline.
     ''' </summary>
     Private Sub ControlMenuItems()
         ' das eigentliche Sperren
         mnu.Function_ToolStripItemsStatus(190000, MENUITEM_STATUS.active, "", "", Nothing)
-        If Geaendert Then
+        If Not Geaendert Then
             mnu.Function_ToolStripItemsStatus(190000, MENUITEM_STATUS.inactive, "", "", Nothing)
         End If
     End Sub

@@ -551,4 +551,18 @@ Public Class AESTests
         w.Call_Fkt(60010, "")
         Assert.Equal({"FR", "DE"}, Daten(w).Tables("AMPositionen").Rows.Cast(Of DataRow).Select(Function(r) CString(r("Ursprungsland"))))
     End Sub
+
+    ''' <summary>All tabs reloaded at once (as the filter does): "Neue Vorgänge" newest first.</summary>
+    <Fact>
+    Public Sub Liste_AlleReiterNeuGeladenZeigenNeueVorgaengeNeuesteZuerst()
+        For Each Name In {"Erste GmbH", "Zweite GmbH"}
+            Dim w = Neu()
+            Ausfuellen(w)
+            Daten(w).Tables("AM").Rows(0)("EmpfaengerName") = Name
+            w.Call_Fkt(60007, "")
+            glb_Par.Systemzeit = glb_Par.Systemzeit.AddMinutes(1) ' the server's clock goes on
+        Next
+        Dim l = Liste()
+        Assert.Equal({"Zweite GmbH", "Erste GmbH"}, CType(Feld(l, "dgvAESListUnversendet"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("EmpfaengerName").Value)))
+    End Sub
 End Class

@@ -277,26 +277,26 @@ Partial Public Class WinAESList
                 ' VB's Or evaluates both sides, so every selected tab is still reloaded after an
                 ' earlier one reported a change; OrElse would skip the remaining SetAESList calls
                 ' once bChanged is True.
-                If AMArt < 0 Or AMArt = TABPAGE_UNERLEDIGT Then bChanged = bChanged Or SetAESList(conn, AMArt, TableName, SEL, SortFieldsUnerledigt, dt_unerl_vorh, dt_unerl, IDs_unerl, dt_unerl_firstrow, Me.dgvAESListInBearbeitung, "In Bearbeitung")
+                If AMArt < 0 Or AMArt = TABPAGE_UNERLEDIGT Then bChanged = bChanged Or SetAESList(conn, TABPAGE_UNERLEDIGT, TableName, SEL, SortFieldsUnerledigt, dt_unerl_vorh, dt_unerl, IDs_unerl, dt_unerl_firstrow, Me.dgvAESListInBearbeitung, "In Bearbeitung")
 
                 'Read Erledigt
                 Dim SortFieldsErledigt() As String = COMModuleGlobals._ZollStatus_erledigt
-                If AMArt < 0 Or AMArt = TABPAGE_ERLEDIGT Then bChanged = bChanged Or SetAESList(conn, AMArt, TableName, SEL, SortFieldsErledigt, dt_erl_vorh, dt_erl, IDs_erl, dt_erl_firstrow, Me.dgvAESListErledigt, "Erledigt")
+                If AMArt < 0 Or AMArt = TABPAGE_ERLEDIGT Then bChanged = bChanged Or SetAESList(conn, TABPAGE_ERLEDIGT, TableName, SEL, SortFieldsErledigt, dt_erl_vorh, dt_erl, IDs_erl, dt_erl_firstrow, Me.dgvAESListErledigt, "Erledigt")
 
                 'Read Storniert
                 Dim SortFieldsStorniert() As String = COMModuleGlobals._ZollStatus_storniert
-                If AMArt < 0 Or AMArt = TABPAGE_STORNIERT Then bChanged = bChanged Or SetAESList(conn, AMArt, TableName, SEL, SortFieldsStorniert, dt_storno_vorh, dt_storno, IDs_storno, dt_storno_firstrow, Me.dgvAESListStorniert, "Storniert/ungültig/abgelehnt")
+                If AMArt < 0 Or AMArt = TABPAGE_STORNIERT Then bChanged = bChanged Or SetAESList(conn, TABPAGE_STORNIERT, TableName, SEL, SortFieldsStorniert, dt_storno_vorh, dt_storno, IDs_storno, dt_storno_firstrow, Me.dgvAESListStorniert, "Storniert/ungültig/abgelehnt")
 
                 'Read Unversendet
                 Dim SortFieldsUnversendet() As String = COMModuleGlobals._ZollStatus_unversendet
-                If AMArt < 0 Or AMArt = TABPAGE_UNVERSENDET Then bChanged = bChanged Or SetAESList(conn, AMArt, TableName, SEL, SortFieldsUnversendet, dt_unvers_vorh, dt_unvers, IDs_unvers, dt_unvers_firstrow, Me.dgvAESListUnversendet, "Neue Vorgänge/Vorlagen")
+                If AMArt < 0 Or AMArt = TABPAGE_UNVERSENDET Then bChanged = bChanged Or SetAESList(conn, TABPAGE_UNVERSENDET, TableName, SEL, SortFieldsUnversendet, dt_unvers_vorh, dt_unvers, IDs_unvers, dt_unvers_firstrow, Me.dgvAESListUnversendet, "Neue Vorgänge/Vorlagen")
             End If
 
             'Read Historie
             Dim SortFieldsHistorie() As String = COMModuleGlobals._ZollStatus_historie
             ' In ProgrammMode 5 the history list gets Nothing as its status list.
             If COMModuleGlobals.glb_Par.ProgrammMode = 5 Then SortFieldsHistorie = Nothing
-            If AMArt < 0 Or AMArt = TABPAGE_HISTORIE Then bChanged = bChanged Or SetAESList(conn, AMArt, TableName, SEL, SortFieldsHistorie, dt_historie_vorh, dt_historie, IDs_historie, dt_historie_firstrow, Me.dgvAESListHistorie, "Alle Vorgänge")
+            If AMArt < 0 Or AMArt = TABPAGE_HISTORIE Then bChanged = bChanged Or SetAESList(conn, TABPAGE_HISTORIE, TableName, SEL, SortFieldsHistorie, dt_historie_vorh, dt_historie, IDs_historie, dt_historie_firstrow, Me.dgvAESListHistorie, "Alle Vorgänge")
 
         End Using
 

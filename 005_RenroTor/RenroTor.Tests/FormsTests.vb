@@ -170,6 +170,15 @@ Public Class FormsTests
         End Try
     End Sub
 
+    ''' <summary>A click into the empty area of the form's value list (no entry chosen) takes nothing.</summary>
+    <Fact>
+    Public Sub ValueList_ClickWithoutEntry_TakesNothing()
+        Dim w As WinFormular = Textbausteine()
+        Dim lb As ListBox = CType(GetType(WinFormular).GetField("LB", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w), ListBox)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lb, {EventArgs.Empty})
+        Assert.Equal("", w.Controls.Find("Kuerzel", True)(0).Text)
+    End Sub
+
     <Fact>
     Public Sub Textbausteine_RequiredFieldLeftEmpty_IsRefusedWithItsMessage()
         Leeren("Textbausteine", "Text = 'ZT ohne Kürzel'")

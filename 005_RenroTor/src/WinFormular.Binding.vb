@@ -221,7 +221,7 @@ Partial Public Class WinFormular
 
     Private Sub Form_SetControlAttr(ByVal Ctr As Control, ByRef Status As RECSTAT)
         Dim ok As Boolean = False
-        If Status = RECSTAT.EDIT Then ok = True
+        If Status = RECSTAT.LOCKED Then ok = True
 
         For Each s As Control In Ctr.Controls
             If s.Name.ToUpper <> "EDITCONTROL" Then
@@ -297,6 +297,7 @@ Partial Public Class WinFormular
 
         ' Items must be DataRowView. The first column is the value taken.
         Dim rowView As DataRowView = DirectCast(lb.SelectedItem, DataRowView)
+        If rowView Is Nothing Then Exit Sub
         Field_Fill(rowView.Row(0).ToString)
         If FilterMode Then LoadFilteredRecord()
         F.ZuSpeichern = DataSet_Changed()
@@ -307,7 +308,7 @@ Partial Public Class WinFormular
         If (e.KeyCode = Keys.Enter) Then
             Dim lb As ListBox = CType(sender, ListBox)
             Dim rowView As DataRowView = DirectCast(lb.SelectedItem, DataRowView)
-            Field_Fill(rowView.Row(0).ToString)
+            If rowView IsNot Nothing Then Field_Fill(rowView.Row(0).ToString)
         End If
     End Sub
 

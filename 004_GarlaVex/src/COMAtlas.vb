@@ -24,10 +24,9 @@ Public Module COMAtlas
             Case "Überlassen (ABD vorhanden)" : Return "19i"
             Case "Überlassen (erg./vollst. AM erwartet)" : Return "30"
             Case "Überlassen (erg./vollst. AM liegt vor)" : Return "31"
-            ' Codes 32 and 33 share this text, and Select Case takes the first matching Case, so
-            ' this text always maps back to 32.
+            ' The "(33)" suffix keeps code 33 apart from 32, whose text is otherwise the same.
             Case "Ausgang ganz/teilweise bestätigt" : Return "32"
-            Case "Ausgang ganz/teilweise bestätigt" : Return "33"
+            Case "Ausgang ganz/teilweise bestätigt (33)" : Return "33"
             Case "Erledigt (Ausfuhrnachweis vorhanden)" : Return "35"
             Case "Ausgang untersagt" : Return "36"
             Case "Bearbeitung außerhalb AES" : Return "37"
@@ -63,7 +62,7 @@ Public Module COMAtlas
             Case "30" : Return "Überlassen (erg./vollst. AM erwartet)"
             Case "31" : Return "Überlassen (erg./vollst. AM liegt vor)"
             Case "32" : Return "Ausgang ganz/teilweise bestätigt"
-            Case "33" : Return "Ausgang ganz/teilweise bestätigt"
+            Case "33" : Return "Ausgang ganz/teilweise bestätigt (33)"
             Case "35" : Return "Erledigt (Ausfuhrnachweis vorhanden)"
             Case "36" : Return "Ausgang untersagt"
             Case "37" : Return "Bearbeitung außerhalb AES"

@@ -37,8 +37,7 @@ Public Class RenroTorTests
         For Each code As String In _ZollStatus_historie.Concat(_ZollStatus_unversendet)
             Dim text As String = ATLAS.Zollstatus_GetText(code)
             Assert.NotEqual("", text)
-            ' 32 and 33 share one text, which the status filter turns into 32.
-            Assert.Equal(If(code = "33", "32", code), ATLAS.Zollstatus_Get(text))
+            Assert.Equal(code, ATLAS.Zollstatus_Get(text))
         Next
         Assert.Equal("", ATLAS.Zollstatus_Get("Alle"))
     End Sub

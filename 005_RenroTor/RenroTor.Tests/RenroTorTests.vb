@@ -43,6 +43,22 @@ Public Class RenroTorTests
     End Sub
 
     <Fact>
+    Public Sub InputText_ReturnsTheTextConfirmed_AndTheDefaultOnCancel()
+        Dim Knopf As String = "Ok"
+        Using t As New Timer With {.Interval = 200, .Enabled = True}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.OfType(Of WinInput).ToList
+                                       f.Controls.Find("TextBox1", True)(0).Text = "VIP"
+                                       f.Controls.OfType(Of Button).Single(Function(b) b.Text.Replace("&", "") = Knopf).PerformClick()
+                                   Next
+                               End Sub
+            Assert.Equal("VIP", WINModuleGlobals.Input_Text("Markierung:", False, "", 50))
+            Knopf = "Abbrechen"
+            Assert.Equal("alt", WINModuleGlobals.Input_Text("Markierung:", False, "alt", 50))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SplitText_WrapsAtBlanksAndCutsLongWords()
         Assert.Equal({"Ware aus", "Stahl"}, ATLAS.SplitText("Ware aus Stahl", 8).ToArray)
         Assert.Equal({"ab", "cdef", "ghij", "k"}, ATLAS.SplitText("ab cdefghijk", 4).ToArray)

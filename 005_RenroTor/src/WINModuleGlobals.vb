@@ -364,13 +364,15 @@ Public Module WINModuleGlobals
     Public Function Input_Text(ByVal Titel As String, ByVal pwmode As Boolean, ByVal DefaultText As String, ByVal MaxLen As String) As String
 
         Dim inp As WinInput
+        Dim Eingabe As String = DefaultText
 
         inp = New WinInput
-        If Not inp.Ok(Titel, pwmode, DefaultText, CInt(MaxLen)) Then
+        If Not inp.Ok(Titel, pwmode, Eingabe, CInt(MaxLen)) Then
             Return DefaultText
         End If
 
-        Return ""
+        ' Ok gives Nothing back for a text never changed (empty default, nothing typed).
+        Return CString(Eingabe)
 
     End Function
 

@@ -565,4 +565,20 @@ Public Class AESTests
         Dim l = Liste()
         Assert.Equal({"Zweite GmbH", "Erste GmbH"}, CType(Feld(l, "dgvAESListUnversendet"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("EmpfaengerName").Value)))
     End Sub
+
+    ''' <summary>The overview's company filter (160003) returns the number of the company taken over in its dialog.</summary>
+    <Fact>
+    Public Sub Uebersicht_FirmenfilterGibtDieGewaehlteNummer()
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
+        TypeFldVal_Set(fl, "Firmennummer", "07001") : TypeFldVal_Set(fl, "Firma", "Filter GmbH") : TypeFldVal_Set(fl, "PartnerAES", "102501")
+        Using DB_Open(0, False, conn)
+            Table_RecInsert(conn, "ASP_Firmen", fl, False)
+        End Using
+        Antwort = "Übernehmen" : Eingabe = "07001" : glb_Server = 1 ' the companies are on the server
+        Try
+            Assert.Equal("07001", New FAWAESVorgaenge().GetFilterFirmenNr())
+        Finally
+            glb_Server = 0
+        End Try
+    End Sub
 End Class

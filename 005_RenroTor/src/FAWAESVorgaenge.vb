@@ -46,12 +46,14 @@ Public Class FAWAESVorgaenge
         End If
 
         ' The four widths belong to the four selected columns Nr, Firma, Plz and Ort.
-        Dim CO1 As New COMRessource("Firma suchen", dtFirmen, New Integer() {5, 25, 5, 15}, "Firmennummer", "Firmennummer")
+        Dim CO1 As New COMRessource("Firma suchen", dtFirmen, New Integer() {5, 25, 5, 15}, "Firmennummer", "Nr")
         Dim CO As COMRessource() = {CO1}
         Dim WD As New WinDialog
         Dim ERGEBNIS_dgv() As Type_RessourceFelder = WD.dgv_Dialog(CO, "", False)
         If ERGEBNIS_dgv Is Nothing Then
             erg = ""
+        Else
+            erg = ERGEBNIS_dgv(0).FeldInhalt
         End If
         Return erg
     End Function

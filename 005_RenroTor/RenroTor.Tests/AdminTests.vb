@@ -184,6 +184,26 @@ Public Class AdminTests
         w.Close()
     End Sub
 
+    ''' <summary>An appointment the calendar cannot place (from 07:00) is reported in a message.</summary>
+    <Fact>
+    Public Sub Appointments_ErrorIsReported()
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
+        TypeFldVal_Set(fl, "Jahr", 2010) : TypeFldVal_Set(fl, "Monat", 1) : TypeFldVal_Set(fl, "Tag", 1)
+        TypeFldVal_Set(fl, "Beginn", "07:00") : TypeFldVal_Set(fl, "Ende", "09:00") : TypeFldVal_Set(fl, "PLZ", "80331") : TypeFldVal_Set(fl, "Firma", "Gamma AG")
+        Using DB_Open(0, False, conn)
+            Table_RecInsert(conn, "ASP_Termine", fl, False)
+        End Using
+        Meldungen.Clear()
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, AddressOf Dialoge
+        t.Start()
+        Dim w As New SYRIROTermine With {.MinDate = "1.1.2010", .MaxDate = "1.1.2010"}
+        w.Show()
+        t.Stop()
+        w.Close()
+        Assert.Single(Meldungen)
+    End Sub
+
     ''' <summary>The administration writes customers on the server, the login still finds no partner for a serial number and no licence.</summary>
     <Fact>
     Public Sub Login_StillFindsNoPartnerNorLicence()

@@ -129,9 +129,10 @@ Public Class SYRIROTermine
 
             IsFirst = False
         Loop While MinD <= MaxD
+        Exit Sub
 
 ErrorHandler:
-        Beep()
+        ShowMessage(Err.Description)
     End Sub
 
     Private Sub SYRIROTermine_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -81,6 +81,46 @@ Public Class AdminTests
         Assert.Equal(380.8, CDbl(op.Single()("BetragBrutto")), 2)
     End Sub
 
+    ''' <summary>Runs the document search ID of the customer window over the document Code (number 100) of table Tbl, its resource Code naming the fields Felder, and takes the row over.</summary>
+    Private Shared Function Belegsuche(ByVal ID As Long, ByVal Code As String, ByVal Tbl As String, ByVal Felder As String) As SYRIROBelegVerwaltung
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
+        TypeFldVal_Set(fl, "ID", Code) : TypeFldVal_Set(fl, "Nummer", "100") : TypeFldVal_Set(fl, "Firmennummer", "01001") : TypeFldVal_Set(fl, "Betrag", 100)
+        Using DB_Open(0, False, conn)
+            Table_RecInsert(conn, Tbl, fl, False)
+        End Using
+        fl = Nothing
+        TypeFldVal_Set(fl, "Code", Code) : TypeFldVal_Set(fl, "Datenbankhandle", 0) : TypeFldVal_Set(fl, "LocalHost", 0) : TypeFldVal_Set(fl, "Tabelle", "SELECT * FROM " & Tbl & " WHERE ID = '" & Code & "'")
+        Using DB_Open(1, True, conn)
+            Table_RecInsert(conn, "Ressource", fl, False)
+            For Each f In Felder.Split(","c)
+                fl = Nothing : TypeFldVal_Set(fl, "ID", Code) : TypeFldVal_Set(fl, "FeldnameFormular", f) : TypeFldVal_Set(fl, "FeldnameTabelle", f)
+                Table_RecInsert(conn, "RessourceFelder", fl, False)
+            Next
+        End Using
+        Dim k As New SYRIROKundensuche With {.TableName = "ASP_Firmen"}, t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of WinDialog).ToList.ForEach(Sub(d) CType(d.AcceptButton, Button).PerformClick())
+        k.Show() : t.Start()
+        k.Call_Fkt(ID)
+        t.Stop() : k.Close()
+        Return Application.OpenForms.OfType(Of SYRIROBelegVerwaltung).Last
+    End Function
+
+    ''' <summary>An invoice search whose resource names twelve fields, up to the order number, opens the invoice taken over.</summary>
+    <Fact>
+    Public Sub InvoiceSearch_TwelveFields_OpensTheInvoice()
+        Dim b = Belegsuche(6527, "RECHNUNGSUCHE", "ASP_Rechnung", "Nummer,Firmennummer,Firma,Zusatz,Strasse,Plz,Ort,Anrede,Ansprechpartner,EMail,Betrag,Bestellnummer")
+        Assert.Equal("100", C(Of TextBox)(b, "txtBelegNr").Text)
+        b.Close()
+    End Sub
+
+    ''' <summary>A quote without an order date opens from the quote search that also names the order date.</summary>
+    <Fact>
+    Public Sub QuoteSearch_WithoutOrderDate_OpensTheQuote()
+        Dim b = Belegsuche(6522, "ANGEBOTSUCHE", "ASP_Angebot", "Nummer,Firmennummer,Firma,Zusatz,Strasse,Plz,Ort,Anrede,Ansprechpartner,EMail,Betrag,Bestellnummer,Bestelldatum")
+        Assert.Equal("100", C(Of TextBox)(b, "txtBelegNr").Text)
+        b.Close()
+    End Sub
+
     ''' <summary>Answers the open or save dialog with the file Datei.</summary>
     Private Shared Datei As String
     Private Shared Sub Dateidialog(ByVal s As Object, ByVal e As EventArgs)

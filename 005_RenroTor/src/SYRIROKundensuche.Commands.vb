@@ -129,12 +129,13 @@ Partial Public Class SYRIROKundensuche
                 EMail = rfv(9).FeldInhalt
                 Betrag = CDouble(rfv(10).FeldInhalt)
                 ' Order number and order date are only filled when the search resource delivers
-                ' more than eleven fields; otherwise the caller's values stay unchanged.
+                ' them (more than eleven and more than twelve fields); otherwise the caller's
+                ' values stay unchanged.
                 If rfv.Length > 11 Then
                     Bestellnummer = CString(rfv(11).FeldInhalt)
                     ' The order date is reformatted to a two-digit year, e.g. 2024-03-05 becomes
-                    ' "05.03.24".
-                    Bestelldatum = CDate(rfv(12).FeldInhalt).ToString("dd.MM.yy")
+                    ' "05.03.24"; a document without one keeps the caller's value.
+                    If rfv.Length > 12 AndAlso IsDate(rfv(12).FeldInhalt) Then Bestelldatum = CDate(rfv(12).FeldInhalt).ToString("dd.MM.yy")
                 End If
                 Exit Function
             End If

@@ -283,6 +283,31 @@ Public Class AdminTests
         b.Close()
     End Sub
 
+    ''' <summary>A selected mail shows its status, type and mark in the combos, also after its status was set from the menu.</summary>
+    <Fact>
+    Public Sub Mail_SelectedShowsItsAttributes()
+        Dim conn As New Type_Conn, ID = Now.Ticks Mod 1000000000
+        Using DB_Open(0, False, conn)
+            For Each m In {({ID, 2, 3, 1}), ({ID + 1, 0, 0, 0})}
+                Dim fl() As Type_FldVal = Nothing
+                TypeFldVal_Set(fl, "ID", m(0)) : TypeFldVal_Set(fl, "Status", m(1)) : TypeFldVal_Set(fl, "Art", m(2)) : TypeFldVal_Set(fl, "Markierung", m(3)) : TypeFldVal_Set(fl, "From", "info@unbekannt.test")
+                Table_RecInsert(conn, "ASP_MailEingang", fl, False)
+            Next
+        End Using
+        Dim Info As New SYRIROWinInfo
+        Info.Show()
+        C(Of TabControl)(Info, "TabControl1").SelectedTab = C(Of TabPage)(Info, "TabPageMailEingang")
+        Dim g = C(Of DataGridView)(Info, "dgvMailEingang"), Zeile = Function(n As Long) g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CLng(r.Cells("ID").Value) = n)
+        Dim Waehlen = Sub(n As Long) g.CurrentCell = Zeile(n).Cells("Subject")
+        Waehlen(ID)
+        Assert.Equal({2, 3, 1}, {"cmbStatus", "cmbArt", "cmbMarkierung"}.Select(Function(s) C(Of ComboBox)(Info, s).SelectedIndex))
+        Zeile(ID).Selected = True
+        Info.Call_Fkt(92007) ' gelesen
+        Waehlen(ID + 1) : Waehlen(ID)
+        Assert.Equal(1, C(Of ComboBox)(Info, "cmbStatus").SelectedIndex)
+        Info.Close()
+    End Sub
+
     ''' <summary>Maintenance billing: a contract the user unticks stays unticked when the window is activated again, and the invoice names the current quarter.</summary>
     <Fact>
     Public Sub Maintenance_UntickedContractNotBilled_InvoiceNamesTheQuarter()

@@ -360,6 +360,7 @@ Public Class SYRIROWinInfo
 
                     End Select
 
+                    CType(dgvMailEingang.SelectedRows(Row).DataBoundItem, DataRowView).Row(FeldName) = Val
                     dgvMailEingang.SelectedRows(Row).Cells(FeldName).Value = img
                     dgvMailEingang.Refresh()
 
@@ -367,8 +368,9 @@ Public Class SYRIROWinInfo
             End If
 
         Finally
-            ' The connection is disposed even if an update throws.
-            conn.Dispose()
+            ' The connection, where there is one (a server's is Nothing), is disposed even if an
+            ' update throws.
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Sub
@@ -391,7 +393,7 @@ Public Class SYRIROWinInfo
 
             Return CStr(Table_GetFieldValue(Status, "ASP_MailEingang", fa_Where, "BodyPlainText"))
         Finally
-            conn.Dispose()
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Function
@@ -424,7 +426,7 @@ Public Class SYRIROWinInfo
             End If
 
         Finally
-            conn.Dispose()
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Sub
@@ -461,7 +463,7 @@ Public Class SYRIROWinInfo
             End If
 
         Finally
-            db.Dispose()
+            If db IsNot Nothing Then db.Dispose()
         End Try
 
 
@@ -486,7 +488,7 @@ Public Class SYRIROWinInfo
             Table_RecUpdate(Status, "ASP_MailEingang", fa_Val, fa_Where)
 
         Finally
-            conn.Dispose()
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
     End Sub
 
@@ -524,12 +526,13 @@ Public Class SYRIROWinInfo
                     ' SetMailAttribute.
                     TypeFldVal_Set(fa_Val, W(2082), 3)
                     Table_RecUpdate(Status, "ASP_MailEingang", fa_Val, fa_Where)
+                    CType(dgvMailEingang.SelectedRows(Row).DataBoundItem, DataRowView).Row(W(2082)) = 3
                     dgvMailEingang.SelectedRows(Row).Cells(W(2082)).Value = ImageStatus(3)
 
                 Next
             End If
         Finally
-            conn.Dispose()
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Sub
@@ -1636,10 +1639,12 @@ Public Class SYRIROWinInfo
         ' the current row.
         txtBody.Text = GetMailText(IDAktuell)
 
+        ' The cells of these three columns hold images; the numbers are in the bound row.
+        Dim Werte As DataRowView = CType(dgv.Rows(Row).DataBoundItem, DataRowView)
         SetComboAttr(
-            CInt(CLong(dgv.Rows(Row).Cells(W(2082)).Value)),
-            CInt(CLong(dgv.Rows(Row).Cells(W(2099)).Value)),
-            CInt(CLong(dgv.Rows(Row).Cells("Markierung").Value)))
+            CInt(CLong(Werte(W(2082)))),
+            CInt(CLong(Werte(W(2099)))),
+            CInt(CLong(Werte("Markierung"))))
 
         DisplayFoundMails()
 

@@ -154,13 +154,13 @@ Public Class AdminTests
         w.Close()
     End Sub
 
-    ''' <summary>Answers the InputBox with the next of Eingaben and the message boxes with OK, keeping their texts in Meldungen.</summary>
+    ''' <summary>Answers the InputBox with the next of Eingaben and the message boxes with OK (a question with No), keeping their texts in Meldungen.</summary>
     Private Shared Eingaben As New Queue(Of String), Meldungen As New List(Of String)
     Private Shared Sub Dialoge(ByVal s As Object, ByVal e As EventArgs)
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
             Dim m = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If m IsNot Nothing Then Meldungen.Add(CStr(m.GetValue(f))) Else Alle(f).OfType(Of TextBox).First.Text = Eingaben.Dequeue
-            Alle(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick()
+            Alle(f).OfType(Of Button).First(Function(b) {"OK", "No"}.Contains(b.Text.Replace("&", ""))).PerformClick()
         Next
     End Sub
 
@@ -306,6 +306,35 @@ Public Class AdminTests
         Waehlen(ID + 1) : Waehlen(ID)
         Assert.Equal(1, C(Of ComboBox)(Info, "cmbStatus").SelectedIndex)
         Info.Close()
+    End Sub
+
+    ''' <summary>The automatic assignment of mails to companies by the sender's domain saves no candidate the user answers with No.</summary>
+    <Fact>
+    Public Sub Mail_AssignmentAnsweredNo_LeavesTheMailUnassigned()
+        Dim conn As New Type_Conn, ID = Now.Ticks Mod 1000000000, fl() As Type_FldVal = Nothing
+        Using DB_Open(0, False, conn)
+            TypeFldVal_Set(fl, "Firmennummer", "07020") : TypeFldVal_Set(fl, "Firma", "Zuordnung GmbH") : TypeFldVal_Set(fl, "Ort", "Musterstadt")
+            Table_RecInsert(conn, "ASP_Firmen", fl, False)
+            fl = Nothing : TypeFldVal_Set(fl, "FANr", "07020") : TypeFldVal_Set(fl, "Anrede", "Herr") : TypeFldVal_Set(fl, "Name", "Zu") : TypeFldVal_Set(fl, "EMail", "zu@zuordnung.test")
+            Table_RecInsert(conn, "ASP_Personen", fl, False)
+            fl = Nothing : TypeFldVal_Set(fl, "ID", ID) : TypeFldVal_Set(fl, "From", "info@zuordnung.test")
+            Table_RecInsert(conn, "ASP_MailEingang", fl, False)
+        End Using
+        Dim Info As New SYRIROWinInfo
+        Info.Show()
+        C(Of TabControl)(Info, "TabControl1").SelectedTab = C(Of TabPage)(Info, "TabPageMailEingang")
+        C(Of DataGridView)(Info, "dgvMailEingang").ClearSelection()
+        Meldungen.Clear()
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, AddressOf Dialoge
+        t.Start()
+        Info.Call_Fkt(92000)
+        t.Stop()
+        Info.Close()
+        Assert.Single(Meldungen)
+        Using DB_Open(0, False, conn)
+            Assert.Equal("", CString(Table_Select(conn, "SELECT Firmennummer FROM ASP_MailEingang WHERE ID = " & ID).Rows(0)(0)))
+        End Using
     End Sub
 
     ''' <summary>Maintenance billing: a contract the user unticks stays unticked when the window is activated again, and the invoice names the current quarter.</summary>

@@ -609,13 +609,10 @@ Public Class SYRIROWinInfo
                         If dr.Length > 0 Then
 
 
-                            ' The first match is saved before any prompt, and the answers below do
-                            ' not change it. Yes stops the prompts for this mail, No moves on to
-                            ' the next candidate, and Cancel ends the whole pass. Only the
-                            ' database is written; the grid shows the new number after the next
-                            ' load.
-                            SaveFirmenDaten(CString(dr(0).Item("Firmennummer")), CLong(dtMails.Rows(Row).Item(W(2006))))
-
+                            ' Yes saves that candidate and stops the prompts for this mail, No
+                            ' moves on to the next candidate, and Cancel ends the whole pass. Only
+                            ' the database is written; the grid shows the new number after the
+                            ' next load.
                             For i = 0 To dr.Length - 1
                                 EmailCheck = CString(dr(i).Item("EMail")).ToLower
                                 If EmailCheck <> EMailAfter Then
@@ -632,6 +629,7 @@ Public Class SYRIROWinInfo
                                                        "Zuordnung vornehmen?", MsgBoxStyle.YesNoCancel)
 
                                         Case MsgBoxResult.Yes
+                                            SaveFirmenDaten(CString(dr(i).Item("Firmennummer")), CLong(dtMails.Rows(Row).Item(W(2006))))
                                             Exit For
                                         Case MsgBoxResult.No
                                         Case MsgBoxResult.Cancel

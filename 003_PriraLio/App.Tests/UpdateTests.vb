@@ -63,4 +63,33 @@ Public Class UpdateTests
             Directory.Delete(ordner, True)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub FilesTheServerLists_OnlyNewOnesAreReported_AReadOnlyOneIsSkipped()
+        Dim namen() As String = {"aktuell", "schreibgeschuetzt", "neu"}.Select(Function(n) n & Guid.NewGuid().ToString("N") & ".txt").ToArray
+        Dim lokal() As String = namen.Concat({"LorleLio.exe"}).Select(Function(n) Path.Combine(System.Windows.Forms.Application.StartupPath, n)).ToArray
+        Try
+            ' The updater stands beside the program, whose version names the server's folder.
+            File.Copy(Path.Combine(System.Windows.Forms.Application.StartupPath, "App.exe"), lokal(3))
+            Using f As New CalsaTec.Update()
+                Dim ws As Object = CalsaTec.COMRefreshDatabases.ws_Get()
+                Dim ordner As String = "C:\Inetpub\Www_root\App_Executables\" & f.File_GetInfo(lokal(3), CalsaTec.Update.FileInfo_Version)
+                ' A file as new as the server's: nothing to report to a company without automatic update.
+                ws.File_Upload(Path.Combine(ordner, namen(0)), New Byte() {1})
+                File.WriteAllText(lokal(0), "") : File.SetLastWriteTime(lokal(0), Now.AddDays(1))
+                CallPrivate(f, "GetFiles_CurrentVersion")
+                Assert.False(f.Msg_NoAutoUpdate)
+                ' An old read-only file is passed over, and the file the program lacks is still found.
+                ws.File_Upload(Path.Combine(ordner, namen(1)), New Byte() {1})
+                ws.File_Upload(Path.Combine(ordner, namen(2)), New Byte() {1})
+                File.WriteAllText(lokal(1), "") : File.SetLastWriteTime(lokal(1), Now.AddDays(-1)) : File.SetAttributes(lokal(1), FileAttributes.ReadOnly)
+                CallPrivate(f, "GetFiles_CurrentVersion")
+                Assert.True(f.Msg_NoAutoUpdate)
+            End Using
+        Finally
+            For Each d In lokal.Concat(lokal.Select(Function(l) l & "_"))
+                If File.Exists(d) Then File.SetAttributes(d, FileAttributes.Normal) : File.Delete(d)
+            Next
+        End Try
+    End Sub
 End Class

@@ -143,7 +143,7 @@ Public Class Update
 
                         If lokalerFileInfo.Attributes = FileAttributes.ReadOnly Then
                             'Infodatei des EXE wird nicht vom Server überschrieben
-                            Exit Sub
+                            Continue For
                         End If
 
 
@@ -241,7 +241,7 @@ Public Class Update
                 Dim lokalerFilename As String
                 Dim ersetzen As Boolean
 
-                If Not blnFirmaAn Then
+                If Not blnFirmaAn AndAlso anzAutodownloads > 0 Then
                     'Aktuelle Version liegt zwar vor, aber ein automatischer Download wird nicht vorgenommen
                     lblStartBrabevex.Text = "Neue Dateiversionen liegen vor. Ihre Firma ist aber nicht für das automatische Update registriert." & vbCrLf
                     lblStartBrabevex.Text &= "Laden Sie bitte den aktuellen Patch für die Software manuell herunter!"

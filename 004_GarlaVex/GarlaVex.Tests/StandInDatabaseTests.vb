@@ -141,4 +141,38 @@ Public Class StandInDatabaseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MailReceive_TwoMessages_ReadsBothAndQuits()
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0), conn As New Type_Conn, fl() As Type_FldVal = Nothing, Befehle As New List(Of String)
+        l.Start()
+        ' A POP3 server on loopback holding two messages: it answers RETR 1 and 2 only and notes what it is sent.
+        Dim Server = Threading.Tasks.Task.Run(
+            Sub()
+                Using c = l.AcceptTcpClient, rd As New IO.StreamReader(c.GetStream), wr As New IO.StreamWriter(c.GetStream) With {.AutoFlush = True, .NewLine = vbCrLf}
+                    wr.WriteLine("+OK bereit")
+                    Dim z As String = rd.ReadLine
+                    Do Until z Is Nothing
+                        Befehle.Add(z)
+                        Select Case z
+                            Case "STAT" : wr.WriteLine("+OK 2 200")
+                            Case "RETR 1", "RETR 2" : wr.WriteLine("+OK" & vbCrLf & "From: a@b.example" & vbCrLf & "Date: Fri, 1 Mar 2024 08:30:00 +0100" & vbCrLf & "Subject: Nr " & z.Substring(5) & vbCrLf & vbCrLf & "Text" & vbCrLf & ".")
+                            Case "USER a", "PASS b", "QUIT" : wr.WriteLine("+OK")
+                            Case Else : wr.WriteLine("-ERR")
+                        End Select
+                        If z = "QUIT" Then Exit Do
+                        z = rd.ReadLine
+                    Loop
+                End Using
+            End Sub)
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            Table_ExecuteNonQuery(conn, "CREATE TABLE MailConnections (Connectionname NVARCHAR(60), Connectiondata NVARCHAR(255))")
+            TypeFldVal_Set(fl, W(FLD.CONNECTIONNAME), "Eingang") : TypeFldVal_Set(fl, W(FLD.CONNECTIONDATA), "127.0.0.1;" & CType(l.LocalEndpoint, Net.IPEndPoint).Port & ";a;b")
+            Table_RecInsert(conn, TBL.MAILCONNECTIONS, fl, False)
+        End Using
+        Dim dt = Pop3Receive.Mail_Receive({New Type_MailReceive With {.ConnectionName = "Eingang"}}, New ArrayList, "", True)
+        Assert.Equal({"Nr 1", "Nr 2"}, dt.Rows.Cast(Of Data.DataRow).Select(Function(r) CStr(r("Betreff"))))
+        Assert.True(Server.Wait(5000))
+        Assert.Contains("QUIT", Befehle)
+    End Sub
+
 End Class

@@ -21,6 +21,10 @@ Public Class MyPop3
         MessageCount = client.GetMessageCount
     End Sub
 
+    Public Sub Disconnect()
+        client.Disconnect(True)
+    End Sub
+
     Public Function GetMessage(ByVal Number As Integer) As Pop3Message
         Dim m As MimeKit.MimeMessage = client.GetMessage(Number - 1)
         Return New Pop3Message With {.FromAddress = m.From.ToString, .ToAddress = m.To.ToString, .Timestamp = m.Date.LocalDateTime,

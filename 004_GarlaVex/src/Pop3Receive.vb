@@ -189,19 +189,21 @@ Public Class Pop3Receive
                             newMail.Login()
                         Catch ex As Exception
                             Protokoll.Add(ex.Message)
+                            newMail.Disconnect()
                             Continue For
                         End Try
                         Try
                             newMail.GetAccountStat()
                         Catch ex As Exception
                             Protokoll.Add(ex.Message)
+                            newMail.Disconnect()
                             Continue For
                         End Try
                         Dim i As Integer
                         Dim MailMessage As Pop3Message
-                        ' Reads message numbers 1 to 4. Errors here are not caught, so they end
-                        ' the whole receive.
-                        For i = 1 To 4
+                        ' Reads every message the account holds. Errors here are not caught, so
+                        ' they end the whole receive.
+                        For i = 1 To newMail.MessageCount
                             MailMessage = newMail.GetMessage(i)
                             'Cr, NULL und andere Steuerzeichen am Ende des BodyText wegfiltern
                             Mail_FilterBody(MailMessage.Body)
@@ -216,6 +218,7 @@ Public Class Pop3Receive
                                                  "")
                             MailMessage = Nothing
                         Next i
+                        newMail.Disconnect()
                     End If
                 End If
             Next a

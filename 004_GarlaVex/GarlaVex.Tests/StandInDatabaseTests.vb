@@ -142,6 +142,18 @@ Public Class StandInDatabaseTests
     End Sub
 
     <Fact>
+    Public Sub DgvLoad_HeaderFontNotInTheForm_TakesTheStandardFont()
+        Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
+        Dim r As Data.DataRow = f.List_FormGrids.NewRow
+        r("ID") = 1 : r("Tabellenname") = "Positionen" : r("Schriftart") = 4 : r("SchriftartHeader") = 99
+        r("X1") = 10 : r("Y1") = 10 : r("Länge") = 100 : r("Höhe") = 50
+        Using b As New Drawing.Bitmap(10, 10), g = Drawing.Graphics.FromImage(b)
+            Dim dgv = dgv_Load(g, f, r, TblName)
+            Assert.Equal(dgv.DefaultCellStyle.Font.Name, dgv.ColumnHeadersDefaultCellStyle.Font.Name)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MailReceive_TwoMessages_ReadsBothAndQuits()
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0), conn As New Type_Conn, fl() As Type_FldVal = Nothing, Befehle As New List(Of String)
         l.Start()

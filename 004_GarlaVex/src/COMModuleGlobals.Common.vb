@@ -48,8 +48,9 @@ Partial Public Module COMModuleGlobals
         '1. INITIALISIERUNG
 
         FeldName = r.Item(FNam_ID)
-        ' The header font number is used without the fallback that the cell font gets below.
+        ' The header font falls back to the standard font like the cell font below.
         FontNr = CInteger(r.Item("SchriftartHeader"))
+        If Not f.Fonts.ContainsKey(FontNr) Then FontNr = DefaultFontHandle    'Standardfont
         ' Uppercased for the SEARCH/ERROR check; dgv.Name below keeps the spelling of the row.
         TblName = CString(r.Item(FNam_Tabellenname)).ToUpper
 

@@ -73,4 +73,13 @@ Public Class StandInWebServiceTests
         IO.File.Delete(local)
     End Sub
 
+    <Fact>
+    Public Sub DirRead_WithPattern_GivesOnlyTheMatchingFiles()
+        Dim local As String = IO.Path.GetTempFileName(), server As String = "C:\Inetpub\Upload\" & Guid.NewGuid.ToString("N") & "\"
+        Assert.Equal("", File_Upload(2, local, server & "AES1.xml"))
+        Assert.Equal("", File_Upload(2, local, server & "AES1.pdf"))
+        Assert.Equal({"\AES1.xml"}, WebService_DirRead(2, server, "*.XML").Rows.Cast(Of Data.DataRow).Select(Function(r) CStr(r("FileName"))))
+        IO.File.Delete(local)
+    End Sub
+
 End Class

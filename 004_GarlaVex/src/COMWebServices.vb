@@ -479,11 +479,19 @@ Public Module COMWebServices
                 Case 2
                     Dim ws As de.priralio.wsGetData = ws_GetFromCloudPriraLio()
                     Dim ds As de.priralio.DataSetAndMessage = ws.wsGetFileInfos(StartPath)
+                    ' Only the files whose name (after the last "\") matches Pattern2 stay, in any case.
+                    For Each r As DataRow In ds.ds.Tables(0).Select
+                        If Not Mid(CString(r("FileName")), InStrRev(CString(r("FileName")), "\") + 1).ToUpper Like CString(Pattern2).ToUpper Then ds.ds.Tables(0).Rows.Remove(r)
+                    Next
                     Return ds.ds.Tables(0)
 
                 Case 1
                     Dim ws As CloudSybelix.wsGetData = ws_GetFromCloudSybelix()
                     Dim ds As CloudSybelix.DataSetAndMessage = ws.wsGetFileInfos(StartPath)
+                    ' Only the files whose name (after the last "\") matches Pattern2 stay, in any case.
+                    For Each r As DataRow In ds.ds.Tables(0).Select
+                        If Not Mid(CString(r("FileName")), InStrRev(CString(r("FileName")), "\") + 1).ToUpper Like CString(Pattern2).ToUpper Then ds.ds.Tables(0).Rows.Remove(r)
+                    Next
                     Return ds.ds.Tables(0)
                 Case Else
                     Throw New Exception("WebService_DirRead2 fehlt")

@@ -127,6 +127,19 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub DrawImagePdf_BoxUpToTheSecondCorner_ImageFillsIt()
+        Dim Pfad As String = IO.Path.Combine(IO.Path.GetTempPath, "Bild" & Now.Ticks & ".png")
+        Using b As New Bitmap(10, 10) : b.Save(Pfad, Imaging.ImageFormat.Png) : End Using
+        Dim doc As New iTextSharp.text.Document, w = iTextSharp.text.pdf.PdfWriter.GetInstance(doc, New IO.MemoryStream)
+        doc.Open()
+        COMGraphicPdf.Form_DrawImagePdf(w.DirectContent, Pfad, 10, 20, 60, 40, 1, 297)
+        ' The image's "a 0 0 d e f cm" in whole mm: 50 wide, 20 high, lower left corner at 10 and 297 - 40.
+        Dim t = w.DirectContent.ToString.Split({" "c, vbLf(0)}, StringSplitOptions.RemoveEmptyEntries), i = Array.IndexOf(t, "cm")
+        Assert.Equal({50.0, 0, 0, 20, 10, 257}, t.Skip(i - 6).Take(6).Select(Function(v) Math.Round(Double.Parse(v, Globalization.CultureInfo.InvariantCulture) * 25.4 / 72)))
+        IO.File.Delete(Pfad)
+    End Sub
+
+    <Fact>
     Public Sub PdfAddYPos_PageBreak_RedrawsTheHeaderLineAtItsOwnLength()
         Dim Kopf As New Collections.Generic.List(Of Type_PDFObj), Seite As New Collections.Generic.List(Of Type_PDFObj), y As Double = 270
         pdfImportItemLine(Kopf, 20, 10, 150, 10, 0.2)

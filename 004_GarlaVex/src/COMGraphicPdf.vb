@@ -131,8 +131,10 @@ Public Class COMGraphicPdf
         Dim picture As iTextSharp.text.Image
 
         picture = iTextSharp.text.Image.GetInstance(Path)
-        ' SetAbsolutePosition places the lower-left corner, so the image extends upward from Y1.
-        picture.SetAbsolutePosition(mmToPoints(X1), mmToPoints(fhgt - Y1))
+        ' The image fills the box up to the second corner X2, Y2; without a box it keeps its own size times Zoom.
+        If X2 > X1 And Y2 > Y1 Then picture.ScaleAbsolute(mmToPoints(X2 - X1), mmToPoints(Y2 - Y1)) Else picture.ScalePercent(Zoom * 100)
+        ' SetAbsolutePosition places the lower-left corner, so it lies one image height below Y1, the top.
+        picture.SetAbsolutePosition(mmToPoints(X1), mmToPoints(fhgt - Y1) - picture.ScaledHeight)
         contentByte.AddImage(picture)
     End Sub
 

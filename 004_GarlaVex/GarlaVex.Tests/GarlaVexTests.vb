@@ -127,6 +127,15 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub DrawGrid_SeveralColumns_DrawsNothingRightOfTheGrid()
+        Dim dgv As New DataGridView, dt As New DataTable, bmp As New Bitmap(500, 40)
+        dgv.Columns.Add("A", "A") : dgv.Columns.Add("B", "B") : dt.Columns.Add("A") : dt.Columns.Add("B") : dt.Rows.Add("x", "y")
+        COMGraphic.Form_DrawGrid(Graphics.FromImage(bmp), dgv, dt, 0, 0, 50, 0, 0, 0, 1, "MM", 297, True)
+        ' The grid is 50 mm (189 px) wide; its data row (5 to 9 mm, 19 to 34 px) shows nothing beyond.
+        Assert.False(Enumerable.Range(200, 300).Any(Function(x) Enumerable.Range(19, 16).Any(Function(y) bmp.GetPixel(x, y).A > 0)))
+    End Sub
+
+    <Fact>
     Public Sub DrawImagePdf_BoxUpToTheSecondCorner_ImageFillsIt()
         Dim Pfad As String = IO.Path.Combine(IO.Path.GetTempPath, "Bild" & Now.Ticks & ".png")
         Using b As New Bitmap(10, 10) : b.Save(Pfad, Imaging.ImageFormat.Png) : End Using

@@ -575,7 +575,7 @@ Public Class COMGraphic
                     ColWidth += dgv.Columns(ColName).Width / 4
 
                 End If
-                Form_DrawLine(GraphicContent, ColWidth + wid, y1 - 1, ColWidth + wid, y1 + 3, 0.1, 0, 0, 0, 0, Zoom, Einh, FHgt)
+                Form_DrawLine(GraphicContent, x1 + wid, y1 - 1, x1 + wid, y1 + 3, 0.1, 0, 0, 0, 0, Zoom, Einh, FHgt)
 
             Next
             ' Each data row is 4 units high. The separator lines span from 1 unit above to 3 units

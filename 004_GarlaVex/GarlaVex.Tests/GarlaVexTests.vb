@@ -136,6 +136,15 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub FieldCountLines_CharsFollowTheWidthNotTheHeight()
+        Dim F = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(COMFormProps)), COMFormProps), n As Integer
+        F.Einheit = "PX"
+        COMGraphic.Field_CountLines(F, Graphics.FromImage(New Bitmap(10, 10)), 400, 1000, New Font("Arial", 10), n)
+        ' A 10 point character is 3 to 15 px wide on average, so 400 px hold 26 to 133 of them.
+        Assert.InRange(n, 26, 133)
+    End Sub
+
+    <Fact>
     Public Sub DrawImagePdf_BoxUpToTheSecondCorner_ImageFillsIt()
         Dim Pfad As String = IO.Path.Combine(IO.Path.GetTempPath, "Bild" & Now.Ticks & ".png")
         Using b As New Bitmap(10, 10) : b.Save(Pfad, Imaging.ImageFormat.Png) : End Using

@@ -71,7 +71,7 @@ Public Class COMGraphic
 
         StrTest = "Dies ist eine Zeile der Testen der Anzahl Zeichen, die in eine Zeile passen"
 
-        mChars = wToPixX(Hgt, g, 1, f.Einheit) * g.MeasureString(StrTest, Fnt).Width / StrTest.Length
+        mChars = wToPixX(Wid, g, 1, f.Einheit) / (g.MeasureString(StrTest, Fnt).Width / StrTest.Length)
 
         ' Assigning the Single to an Integer rounds to the nearest whole number, with halves going
         ' to even.

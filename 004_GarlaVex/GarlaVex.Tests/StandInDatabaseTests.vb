@@ -131,6 +131,20 @@ Public Class StandInDatabaseTests
     End Sub
 
     <Fact>
+    Public Sub TableCopyData_BitAndDecimalColumns_AreCopied()
+        Dim conn As New Type_Conn, Tbl As String = "Kopie" & Now.Ticks
+        Using DB_Open(DB_HDL_DATA, True, conn)
+            For Each t In {Tbl & "A", Tbl & "B"}
+                Table_ExecuteNonQuery(conn, "CREATE TABLE " & t & " (Nr INTEGER, Aktiv BIT NOT NULL, Betrag DECIMAL(10,2))")
+            Next
+            Table_ExecuteNonQuery(conn, "INSERT INTO " & Tbl & "A VALUES (1, 1, 12.5)")
+            COMDBSchema.Table_CopyData(conn, conn, Tbl & "A", Tbl & "B")
+            Dim r As Data.DataRow = Table_Select(conn, Tbl & "B", False, Nothing, Nothing).Rows(0)
+            Assert.Equal("1 True 12.50", r("Nr") & " " & r("Aktiv") & " " & CDec(r("Betrag")).ToString(Globalization.CultureInfo.InvariantCulture))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DgvLoad_GridThatNoFieldNames_GetsOnlyTheIDColumn()
         Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
         Dim r As Data.DataRow = f.List_FormGrids.NewRow

@@ -538,9 +538,15 @@ Public Class COMDBSchema
                         TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, CString(stbl.Rows(i)(j)).TrimEnd)
                     Case "date", "datetime", "integer", "int32", "int16", "int64"
                         TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, stbl.Rows(i)(j))
-                    Case "double"
+                    Case "double", "single", "decimal"
                         dblstr = CString(stbl.Rows(i)(j)).TrimEnd.Replace(",", ".")
                         TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, dblstr)
+                    Case "boolean"
+                        TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, stbl.Rows(i)(j), "BOOLEAN")
+                    Case "byte[]"
+                        TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, If(IsDBNull(stbl.Rows(i)(j)), "", "0x" & BitConverter.ToString(stbl.Rows(i)(j)).Replace("-", "")), "AS_IS")
+                    Case "guid"
+                        TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, stbl.Rows(i)(j).ToString)
                 End Select
             Next j
             Table_RecInsert(d_Conn, TblDefDest, fl, False, False, changes)
@@ -601,9 +607,15 @@ Public Class COMDBSchema
                         TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, CString(stbl.Rows(i)(j)).TrimEnd)
                     Case "date", "datetime", "integer", "int32", "int16", "int64"
                         TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, stbl.Rows(i)(j))
-                    Case "double"
+                    Case "double", "single", "decimal"
                         dblstr = CString(stbl.Rows(i)(j)).TrimEnd.Replace(",", ".")
                         TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, dblstr)
+                    Case "boolean"
+                        TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, stbl.Rows(i)(j), "BOOLEAN")
+                    Case "byte[]"
+                        TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, If(IsDBNull(stbl.Rows(i)(j)), "", "0x" & BitConverter.ToString(stbl.Rows(i)(j)).Replace("-", "")), "AS_IS")
+                    Case "guid"
+                        TypeFldVal_Set(fl, stbl.Columns(j).ColumnName, stbl.Rows(i)(j).ToString)
                 End Select
             Next j
             If SourceIsMainTable And Not IsNothing(pk) Then

@@ -1005,7 +1005,12 @@ Public Class COMDBSchema
             Case "System.Byte".ToUpper
                 Return "char"
             Case "System.Guid".ToUpper
-                Return "integer"
+                Select Case ZielDbTyp
+                    Case DB_TYP.ACCESS
+                        Return "guid"
+                    Case DB_TYP.SQLEXPRESS
+                        Return "uniqueidentifier"
+                End Select
             Case "System.Boolean".ToUpper
                 Return "bit"
             Case Else

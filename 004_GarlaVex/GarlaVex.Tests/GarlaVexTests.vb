@@ -47,6 +47,12 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub ItemCheckSyntax_PlainTextField_HasNoLengthLimit()
+        Assert.Equal("0", Item_CheckSyntax("F", 1, "Bemerkung", "Ware", "TEXT"))
+        Assert.Equal("8009", Item_CheckSyntax("F", 1, "Land", "DEU", "STEXT(2)"))
+    End Sub
+
+    <Fact>
     Public Sub StringSplit_WrapsAtBlanks()
         Assert.Equal({"Ware nicht", "gestellt"}, String_Split("Ware nicht gestellt", 12, True).ToArray)
         Assert.Equal({"abcde", "fgh"}, String_Split("abcdefgh", 5, True).ToArray)

@@ -1917,7 +1917,7 @@ Public Class COMDB
             Case TYP_LONG, TYP_INTEGER
             Case TYP_MEMO, TYP_MTEXT, TYP_MULTI, TYP_SINGLE128, TYP_STEXT, TYP_TEXT
                 Field_GetDBType(FeldTyp, FeldTyp_ML, FeldTypMaxLen, FeldTyp_ISTEXT, FeldNeedsText, FeldNeedsNumber, FeldTyp_Stel)
-                If FeldInhalt.Length > FeldTypMaxLen And Not Wert = TYP_MEMO Then Return "8009"
+                If FeldTypMaxLen > 0 And FeldInhalt.Length > FeldTypMaxLen And Not Wert = TYP_MEMO Then Return "8009"
             Case TYP_DOUBLE     ' keine Checks führen wir nach der Art "9012,33" maximal mit max. Stellen durch
             Case TYP_BOOLEAN
         End Select

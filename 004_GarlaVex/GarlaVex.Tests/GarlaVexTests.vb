@@ -53,6 +53,16 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub ExportReadConfig_SiblingAfterNestedChildren_HangsUnderTheTop()
+        ReDim Preserve FLDTexts(88) : FLDTexts(7) = "Name" : FLDTexts(65) = "ParentID" : FLDTexts(88) = "Tabellenname"
+        Dim cfg As New DataTable
+        cfg.Columns.Add("Name") : cfg.Columns.Add("Tabellenname") : cfg.Columns.Add("RecDef")
+        For Each s In {"A", "B", "C", "E"} : cfg.Rows.Add(s, "T" & s, "") : Next
+        Dim r As DataRow = Export_ReadConfig("A(B(C)),E", cfg).Rows(3)
+        Assert.Equal("E -1 0", r("Satztyp") & " " & r("ParentID") & " " & r("Schachtelungstiefe"))
+    End Sub
+
+    <Fact>
     Public Sub StringSplit_WrapsAtBlanks()
         Assert.Equal({"Ware nicht", "gestellt"}, String_Split("Ware nicht gestellt", 12, True).ToArray)
         Assert.Equal({"abcde", "fgh"}, String_Split("abcdefgh", 5, True).ToArray)

@@ -2053,6 +2053,9 @@ Public Class COMDB
                             tiefe -= 1
                         End If
                         ctr += 1
+                    ElseIf Schema(i) = ")"c Then
+                        parentStak.Pop()
+                        tiefe -= 1
                     End If
                 Case Else
                     item &= Schema(i)

@@ -145,6 +145,11 @@ Public Class StandInDatabaseTests
     End Sub
 
     <Fact>
+    Public Sub DBMakeTablesAlt_AllDefinitions_ReportsSuccess()
+        Assert.True(COMDBSchema.DB_MakeTables_Alt(0, 0))
+    End Sub
+
+    <Fact>
     Public Sub DgvLoad_GridThatNoFieldNames_GetsOnlyTheIDColumn()
         Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
         Dim r As Data.DataRow = f.List_FormGrids.NewRow

@@ -1527,6 +1527,7 @@ Public Class COMDBSchema
                 End If
             End If
             DB_Close(db)
+            DB_MakeTables_Alt = True
 
         End If
         Return DB_MakeTables_Alt

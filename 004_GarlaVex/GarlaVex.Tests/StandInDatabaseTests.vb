@@ -150,6 +150,14 @@ Public Class StandInDatabaseTests
     End Sub
 
     <Fact>
+    Public Sub DBGetTables_SqlServerConnection_ListsItsTables()
+        Dim conn As New Type_Conn
+        Dim dt = DB_GetTables(Configuration.ConfigurationManager.ConnectionStrings("DATA").ConnectionString, DB_TYP.SQLEXPRESS, conn)
+        DB_Close(conn)
+        Assert.Contains("Document", dt.Rows.Cast(Of Data.DataRow).Select(Function(r) CStr(r(0))))
+    End Sub
+
+    <Fact>
     Public Sub DgvLoad_GridThatNoFieldNames_GetsOnlyTheIDColumn()
         Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
         Dim r As Data.DataRow = f.List_FormGrids.NewRow

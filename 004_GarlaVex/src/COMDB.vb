@@ -1107,10 +1107,14 @@ Public Class COMDB
         Dim dt2, st As DataTable
         Dim Rowidx As Integer
 
-        If DB_Open(CInt(DBPath), conn) <> ERR_SUCCESS Then Return Nothing
+        If DB_Open(DBPath, DBTyp, conn) <> ERR_SUCCESS Then Return Nothing
 
-        st = conn.connAccess.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, _
+        If DBTyp = DB_TYP.ACCESS Then
+            st = conn.connAccess.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, _
                                                   New Object() {Nothing, Nothing, Nothing, "TABLE"})
+        Else
+            st = conn.connSQL.GetSchema("Tables", New String() {Nothing, Nothing, Nothing, "BASE TABLE"})
+        End If
 
 
         dt2 = New DataTable

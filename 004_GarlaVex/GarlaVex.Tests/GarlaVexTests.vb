@@ -63,6 +63,17 @@ Public Class GarlaVexTests
     End Sub
 
     <Fact>
+    Public Sub AppConfigChangeConnectionString_ExistingEntry_TakesTheServerAndTheUser()
+        Dim Pfad As String = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None).FilePath, Alt As String = IO.File.ReadAllText(Pfad)
+        Try
+            COMDBSchema.AppConfig_ChangeConnectionString(DB.DATA, "127.0.0.1,14330", "DATASQL", "", "sa", "sa")
+            Assert.Equal("Data Source=127.0.0.1,14330;Initial Catalog=DATASQL;User ID=sa;Password=sa;", Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None).ConnectionStrings.ConnectionStrings("DATASQL").ConnectionString)
+        Finally
+            IO.File.WriteAllText(Pfad, Alt)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub StringSplit_WrapsAtBlanks()
         Assert.Equal({"Ware nicht", "gestellt"}, String_Split("Ware nicht gestellt", 12, True).ToArray)
         Assert.Equal({"abcde", "fgh"}, String_Split("abcdefgh", 5, True).ToArray)

@@ -115,7 +115,7 @@ Public Class COMDBSchema
         End If
         cs = GetDBOpenSegment("Integrated Security", IntegratedSecurity) &
                       "Initial Catalog=Master;" &
-                      GetDBOpenSegment("Data Source", servername)
+                      GetDBOpenSegment("Data Source", servername) & GetDBOpenSegment("User ID", DBUserIDDest) & GetDBOpenSegment("Password", DBPasswdDest)
         Dim connection_database As DbConnection = DB_Open(conn, cs, DB_TYP.SQLEXPRESS, True)
         Try
             conn.LocalHost = True
@@ -166,7 +166,8 @@ Public Class COMDBSchema
         Dim err_message As String
         Dim s As String
         s = (GetDBOpenSegment("Data Source", ServerNameDest) &
-                      GetDBOpenSegment("Initial Catalog", DBNameDest) & GetDBOpenSegment("Integrated Security", "True"))
+                      GetDBOpenSegment("Initial Catalog", DBNameDest) & GetDBOpenSegment("Integrated Security", DBSecurityDest) &
+                      GetDBOpenSegment("User ID", DBUserIDDest) & GetDBOpenSegment("Password", DBPasswdDest))
 
         ' create new connectionstring
         Dim n_con_str As System.Configuration.ConnectionStringSettings
@@ -177,6 +178,7 @@ Public Class COMDBSchema
         ' add new connection
         Dim s_sec As System.Configuration.ConnectionStringsSection
         s_sec = config.ConnectionStrings
+        s_sec.ConnectionStrings.Remove(ConnectionName)
         s_sec.ConnectionStrings.Add(n_con_str)
 
         config.Save(System.Configuration.ConfigurationSaveMode.Modified)
@@ -199,7 +201,7 @@ Public Class COMDBSchema
         Dim i As Integer, j As Integer
         s = (GetDBOpenSegment("Data Source", ServerNameDest) &
                       GetDBOpenSegment("Initial Catalog", DBNameDest) &
-                        GetDBOpenSegment("Integrated Security", "True"))
+                        GetDBOpenSegment("Integrated Security", DBSecurityDest) & GetDBOpenSegment("User ID", DBUserIDDest) & GetDBOpenSegment("Password", DBPasswdDest))
 
 
         Dim connection_database As DbConnection = DB_Open(conn_dest, s, DB_TYP.SQLEXPRESS, True)

@@ -308,6 +308,26 @@ Public Class AdminTests
         Info.Close()
     End Sub
 
+    ''' <summary>With year and month cleared, a day still set filters nothing: declarations of every date are listed.</summary>
+    <Fact>
+    Public Sub Declarations_YearAndMonthCleared_ListsEveryDate()
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing, Nr = Now.Ticks Mod 1000000000
+        TypeFldVal_Set(fl, "ID", "T" & Nr) : TypeFldVal_Set(fl, "Vorgangsnummer", Nr) : TypeFldVal_Set(fl, "Zollstatus", "11") : TypeFldVal_Set(fl, "Zeit_angelegt", "2015-03-04 10:00:00")
+        Using DB_Open(0, False, conn)
+            Table_RecInsert(conn, "AES", fl, False)
+        End Using
+        Dim Info As New SYRIROWinInfo
+        Info.Show()
+        C(Of ComboBox)(Info, "cmbJahr").SelectedIndex = 0 : C(Of ComboBox)(Info, "cmbMonat").SelectedIndex = 0
+        Dim g = C(Of DataGridView)(Info, "dgvAESAnmeldungen"), Bis = Now.AddSeconds(20)
+        Dim Gelistet = Function() g.Columns.Contains("Nr") AndAlso g.Rows.Cast(Of DataGridViewRow).Any(Function(r) CString(r.Cells("Nr").Value) = Nr.ToString)
+        Do Until Gelistet() OrElse Now > Bis ' the window reloads on its timer
+            Application.DoEvents() : Threading.Thread.Sleep(50)
+        Loop
+        Assert.True(Gelistet())
+        Info.Close()
+    End Sub
+
     ''' <summary>The automatic assignment of mails to companies by the sender's domain saves no candidate the user answers with No.</summary>
     <Fact>
     Public Sub Mail_AssignmentAnsweredNo_LeavesTheMailUnassigned()

@@ -1681,7 +1681,7 @@ Public Class SYRIROWinInfo
             End If
             sqlCompanies &= " Zollstatus >= '11'"
 
-            If FilterMonat <> "" Or FilterJahr <> "" Or FilterTag <> "" Then
+            If FilterMonat <> "" Or FilterJahr <> "" Then
 
                 If FirmaNr.Length = 5 Then
                     sql &= " AND "

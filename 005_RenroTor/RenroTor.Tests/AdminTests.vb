@@ -328,6 +328,18 @@ Public Class AdminTests
         Info.Close()
     End Sub
 
+    ''' <summary>The configuration tab visited again lists the import fields once.</summary>
+    <Fact>
+    Public Sub CustomerInfo_ConfigurationTabVisitedAgain_ListsTheFieldsOnce()
+        Dim Info As New SYRIROWinInfo With {.FirmaNr = "01001"}, t = C(Of TabControl)(Info, "TabControl1")
+        Info.Show()
+        For Each p In {"TabPage7", "TabPage1", "TabPage7"} : t.SelectedTab = C(Of TabPage)(Info, p) : Next
+        Dim g = C(Of DataGridView)(Info, "dgvImportConfig")
+        Assert.Equal(3, g.Columns.Count)
+        Assert.Equal(2, g.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        Info.Close()
+    End Sub
+
     ''' <summary>The automatic assignment of mails to companies by the sender's domain saves no candidate the user answers with No.</summary>
     <Fact>
     Public Sub Mail_AssignmentAnsweredNo_LeavesTheMailUnassigned()

@@ -1287,6 +1287,8 @@ Public Class SYRIROWinInfo
 
         Dim Row() As String
 
+        dgvImportConfig.Rows.Clear()
+        dgvImportConfig.Columns.Clear()
         colFelder = New DataGridViewComboBoxColumn
         colFelder.Sorted = True
 

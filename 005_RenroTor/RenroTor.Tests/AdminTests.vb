@@ -340,6 +340,24 @@ Public Class AdminTests
         Info.Close()
     End Sub
 
+    ''' <summary>The mailing list shows the status image of each entry.</summary>
+    <Fact>
+    Public Sub MailingList_ShowsTheStatusImages()
+        Dim conn As New Type_Conn, fl() As Type_FldVal = Nothing
+        TypeFldVal_Set(fl, "ID", Now.Ticks Mod 1000000000) : TypeFldVal_Set(fl, "Firma", "Verteiler GmbH") : TypeFldVal_Set(fl, "Status", STATUSVERTEILER.USER6_0)
+        Using DB_Open(0, False, conn)
+            Table_RecInsert(conn, "ASP_Verteiler", fl, False)
+        End Using
+        Dim Info As New SYRIROWinInfo
+        Info.Show()
+        C(Of TabControl)(Info, "TabControl1").SelectedTab = C(Of TabPage)(Info, "TabPageMailVerteiler")
+        C(Of CheckBox)(Info, "CheckBoxUser6_0").Checked = True
+        Dim Zeilen = C(Of DataGridView)(Info, "dgvMailVerteiler").Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList
+        Assert.NotEmpty(Zeilen)
+        Assert.All(Zeilen, Sub(r) Assert.IsAssignableFrom(Of Drawing.Image)(r.Cells("Status").Value))
+        Info.Close()
+    End Sub
+
     ''' <summary>The automatic assignment of mails to companies by the sender's domain saves no candidate the user answers with No.</summary>
     <Fact>
     Public Sub Mail_AssignmentAnsweredNo_LeavesTheMailUnassigned()

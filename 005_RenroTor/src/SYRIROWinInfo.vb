@@ -871,7 +871,7 @@ Public Class SYRIROWinInfo
         Dim Row As Integer
 
         For Row = 0 To dt.Rows.Count - 1
-            CType(dgvMailVerteiler.Rows(Row).Cells("Status"), DataGridViewImageCell).Value = ImageStatusVerteiler(dt.Rows(Row).Item(W(2082)))
+            CType(dgvMailVerteiler.Rows(Row).Cells("Status"), DataGridViewImageCell).Value = ImageStatusVerteiler(CInteger(dt.Rows(Row).Item(W(2082))))
         Next
 
     End Sub
@@ -954,6 +954,7 @@ Public Class SYRIROWinInfo
             dtMailverteiler = Table_Select(Conn, "ASP_Verteiler", False, Nothing, fa_where, Nothing, Nothing)
 
             dgvMailVerteiler.DataSource = dtMailverteiler
+            DisplayVerteilerImages(dtMailverteiler)
             dgv_SetAutoSizeMode(dgvMailVerteiler)
 
             grpFilter.Text = "Filter (" & dtMailverteiler.Rows.Count.ToString & ")"

@@ -179,6 +179,22 @@ Public Class FormsTests
         Assert.Equal("", w.Controls.Find("Kuerzel", True)(0).Text)
     End Sub
 
+    ''' <summary>An entry of the form's value list taken with the Enter key is a change the form asks to save on closing.</summary>
+    <Fact>
+    Public Sub ValueList_EntryTakenWithEnter_IsToBeSaved()
+        Dim w As WinFormular = Textbausteine(), Geschuetzt = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Control).GetMethod("OnGotFocus", Geschuetzt).Invoke(w.Controls.Find("Kuerzel", True)(0), {EventArgs.Empty})
+        Dim lb As ListBox = CType(GetType(WinFormular).GetField("LB", Geschuetzt).GetValue(w), ListBox), dt As New DataTable
+        dt.Columns.Add("Kuerzel") : dt.Rows.Add("ZLE")
+        lb.DataSource = dt : lb.SelectedIndex = 0
+        GetType(Control).GetMethod("OnKeyDown", Geschuetzt).Invoke(lb, {New KeyEventArgs(Keys.Enter)})
+        Assert.Equal("ZLE", w.Controls.Find("Kuerzel", True)(0).Text)
+        Using d As New Dialoge("No")
+            w.Close()
+            Assert.Equal({"Daten wurden noch nicht gespeichert" & vbCrLf & "jetzt speichern ?"}, d.Meldungen)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Textbausteine_RequiredFieldLeftEmpty_IsRefusedWithItsMessage()
         Leeren("Textbausteine", "Text = 'ZT ohne Kürzel'")

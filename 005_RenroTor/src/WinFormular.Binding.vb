@@ -308,7 +308,7 @@ Partial Public Class WinFormular
         If (e.KeyCode = Keys.Enter) Then
             Dim lb As ListBox = CType(sender, ListBox)
             Dim rowView As DataRowView = DirectCast(lb.SelectedItem, DataRowView)
-            If rowView IsNot Nothing Then Field_Fill(rowView.Row(0).ToString)
+            If rowView IsNot Nothing Then ListBox_Click(sender, e)
         End If
     End Sub
 

@@ -58,6 +58,15 @@ Public Class RenroTorTests
         End Using
     End Sub
 
+    ''' <summary>Cut in a text box with nothing selected cuts nothing, without an error.</summary>
+    <Fact>
+    Public Sub MenuCut_NothingSelected_CutsNothing()
+        Using t As New TextBox With {.Text = "Zoll"}
+            WINModuleGlobals.Menu_Cut(t)
+            Assert.Equal("Zoll", t.Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SplitText_WrapsAtBlanksAndCutsLongWords()
         Assert.Equal({"Ware aus", "Stahl"}, ATLAS.SplitText("Ware aus Stahl", 8).ToArray)

@@ -2138,8 +2138,8 @@ Public Module WINModuleGlobals
             Dim tb As TextBox
 
             tb = f
-            ' Clipboard.SetText throws when the selection is empty.
-            My.Computer.Clipboard.SetText(tb.SelectedText)
+            ' Clipboard.SetText throws on an empty string, so an empty selection leaves the clipboard as it is.
+            If tb.SelectedText <> "" Then My.Computer.Clipboard.SetText(tb.SelectedText)
             tb.SelectedText = ""
 
         End If

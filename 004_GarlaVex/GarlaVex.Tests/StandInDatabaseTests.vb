@@ -158,24 +158,14 @@ Public Class StandInDatabaseTests
     End Sub
 
     <Fact>
-    Public Sub DgvLoad_GridThatNoFieldNames_GetsOnlyTheIDColumn()
-        Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
-        Dim r As Data.DataRow = f.List_FormGrids.NewRow
-        r("ID") = 1 : r("Tabellenname") = "Positionen" : r("Schriftart") = 4 : r("SchriftartHeader") = 4
-        r("X1") = 10 : r("Y1") = 10 : r("Länge") = 100 : r("Höhe") = 50
-        Using b As New Drawing.Bitmap(10, 10), g = Drawing.Graphics.FromImage(b)
-            Assert.Equal({"ID"}, dgv_Load(g, f, r, TblName).Columns.Cast(Of Windows.Forms.DataGridViewColumn).Select(Function(c) c.Name))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub DgvLoad_HeaderFontNotInTheForm_TakesTheStandardFont()
+    Public Sub DgvLoad_GridThatNoFieldNamesAndAHeaderFontTheFormLacks_GetsOnlyTheIDColumnInTheStandardFont()
         Dim f As COMFormProps = Load_f("OhneFelder"), TblName As String = ""
         Dim r As Data.DataRow = f.List_FormGrids.NewRow
         r("ID") = 1 : r("Tabellenname") = "Positionen" : r("Schriftart") = 4 : r("SchriftartHeader") = 99
         r("X1") = 10 : r("Y1") = 10 : r("Länge") = 100 : r("Höhe") = 50
         Using b As New Drawing.Bitmap(10, 10), g = Drawing.Graphics.FromImage(b)
             Dim dgv = dgv_Load(g, f, r, TblName)
+            Assert.Equal({"ID"}, dgv.Columns.Cast(Of Windows.Forms.DataGridViewColumn).Select(Function(c) c.Name))
             Assert.Equal(dgv.DefaultCellStyle.Font.Name, dgv.ColumnHeadersDefaultCellStyle.Font.Name)
         End Using
     End Sub
